@@ -84,6 +84,34 @@ Friend Class clsAudioRecord
             PutData = bRecord
         End SyncLock
     End Function
+    ''' <summary>
+    ''' Creates the file with a 44-byte PCM header whose two size fields Close patches, and starts
+    ''' the recording. With CwRecord the CW blocks given to PutData are appended on Close.
+    ''' </summary>
+    Friend Sub Open(ByVal FileName As String, ByVal Format As WaveFormatType, ByVal CwRecord As Boolean)
+        Close()
+        Dim WaveFormat As Microsoft.DirectX.DirectSound.WaveFormat = clsAudioFunctions.SetWaveFormat(Format)
+        SyncLock SyncObject.SyncRoot
+            fs = New IO.FileStream(FileName, IO.FileMode.Create, IO.FileAccess.ReadWrite)
+            WriteBinary("RIFF")
+            WriteBinary(0)
+            WriteBinary("WAVEfmt ")
+            WriteBinary(16)
+            WriteBinary(CShort(WAVE_FORMAT_PCM))
+            WriteBinary(WaveFormat.Channels)
+            WriteBinary(WaveFormat.SamplesPerSecond)
+            WriteBinary(WaveFormat.AverageBytesPerSecond)
+            WriteBinary(WaveFormat.BlockAlign)
+            WriteBinary(WaveFormat.BitsPerSample)
+            WriteBinary("data")
+            WriteBinary(0)
+            lRecordSize = 0
+            CwRecordBuffer.Clear()
+            lcCwRecord = CwRecord
+            bRecord = True
+        End SyncLock
+        RaiseEvent Record(bRecord, FileName)
+    End Sub
     ' $B<uF@%G!<%?5-O?=*N;(B
     Friend Sub Close()
         SyncLock SyncObject.SyncRoot

@@ -59,7 +59,7 @@ Public Class frmFixedEdges
                     .ManualChangeRelease = True
                 End With
             Next
-            oNetworkClient.SendDataTCP(eTeleDef.FixedEdgesIndex, index.ToString)
+            oNetworkClient.SendDataTCP(eTeleDef.FixedEdgesParamRequest, index.ToString)
             ' If no FixedEdgesParameter reply stops this timer within 400 ms, all four edge rows
             ' are cleared.
             Timer_Watchdog.Start()

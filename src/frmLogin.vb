@@ -100,7 +100,7 @@ Public Class frmLogin
 
             Case eMenueState.NewPwdRequest
                 ' Request of new Passords
-                oNetworkClient.SendDataTCP(NwCmd.NewPwdRequest)
+                oNetworkClient.SendDataTCP(eTeleDef.NewPwdRequest)
                 Lab_PwdRequest.Visible = False
                 MenueState = eMenueState.WaitForIsGenerated
 
@@ -139,7 +139,7 @@ Public Class frmLogin
 
     Private Sub ReceiveDataTCP_Worker(ByVal Command As Byte, ByVal Data As String)
 
-        If (Command = NwCmd.LoginRequestResult) And (AcceptFlag = True) Then
+        If (Command = eTeleDef.LoginResult) And (AcceptFlag = True) Then
             Select Case (CType(CByte(Data), eLoginResult))
                 Case eLoginResult.OK_NormalLogin, eLoginResult.NewPasswordRequired, eLoginResult.First_NormalLogin
                     Me.Close()
@@ -179,12 +179,12 @@ Public Class frmLogin
             End Select
             AcceptFlag = False
 
-        ElseIf (Command = NwCmd.NewPwdIsGenerated) Then
+        ElseIf (Command = eTeleDef.NewPwdIsCreated) Then
             Lab_Result.Text = oLanguage.GetString("neues Kennwort per Mail gesendet an:") & vbCr & vbCr & _
                                    Replace(Data, ";", "")
             MenueState = eMenueState.WaitForQuit
 
-        ElseIf (Command = NwCmd.NewPwdCouldNotGenerated) Then
+        ElseIf (Command = eTeleDef.NewPwdIsNotCreated) Then
             Lab_Result.Text = oLanguage.GetString("neues Kennwort konnte nicht per Mail gesendet werden !") & vbCr & vbCr & Data
             MenueState = eMenueState.WaitForQuit
         End If
@@ -261,7 +261,7 @@ Public Class frmLogin
                 ' 2. ff Aufruf
                 CallComand = eLoginComand.OnlyChangeMode
             End If
-            oNetworkClient.SendDataTCP(NwCmd.LoginRequestTcp, _
+            oNetworkClient.SendDataTCP(eTeleDef.LoginRequest, _
                                        (CByte(CallComand)).ToString, _
                                        TBox_Call.Text, _
                                        Asc(" ").ToString, _

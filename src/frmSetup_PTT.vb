@@ -183,8 +183,8 @@ Friend Class frmSetup_PTT
   ''' </summary>
   Private Function State2AmpelState(ByVal State As clsPTT.ePortMode) As ctlAmpel.eState
     Select Case State
-      Case clsPTT.ePortMode.NotExisting : Return ctlAmpel.eState.Red
-      Case clsPTT.ePortMode.Inactive, clsPTT.ePortMode.Active : Return ctlAmpel.eState.Green
+      Case clsPTT.ePortMode.NotReady : Return ctlAmpel.eState.Red
+      Case clsPTT.ePortMode.Ready, clsPTT.ePortMode.PTT_Aktiv : Return ctlAmpel.eState.Green
       Case Else : Return ctlAmpel.eState.Red
     End Select
   End Function

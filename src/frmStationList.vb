@@ -135,7 +135,7 @@ Friend Class frmStationList
         Pan_DataInput.Tag = oStationList.GetNewGUID
         TBox_IAddress.Text = String.Empty
         Rbt_IPv4.Checked = True
-        CBox_Port.SelectedItem = NetPortPool.Item(0).ToString
+        CBox_Port.SelectedItem = NetPortPool(0).ToString
         Pan_DataInput.Visible = True
     End Sub
 

@@ -189,7 +189,7 @@ Partial Friend Class frmTransceiver
             .AntSelect = Me.oCatInterface.AntSelect
             ' Visibility tests only the ActiveUser bits of the state mask. Enabling requires the
             ' exact OP state.
-            .Visible = ((Me.oClientInfo.MyState And clsClientInfo.eClientState.ActiveUser) <> clsClientInfo.eClientState.OFF) And Me.DisplayEnable
+            .Visible = ((Me.oClientInfo.MyState And clsClientInfo.eClientState.ActiveUser) <> clsClientInfo.eClientState.Disconnect) And Me.DisplayEnable
             .Enabled = (Me.oClientInfo.MyState = clsClientInfo.eClientState.OP)
         End With
         Me.Lab_StartPhase1.Text = Me.oLanguage.GetString("StartPhase")
@@ -341,7 +341,7 @@ Partial Friend Class frmTransceiver
     Private Sub SetRotorDisplayEnable()
         ' The rotor display needs all three: display enabled, network connected and the
         ' active-user bit set.
-        Me.ctlRotor.DisplayEnable = Me.DisplayEnable And Me.oNetworkClient.IsConnected And ((Me.oClientInfo.MyState And clsClientInfo.eClientState.ActiveUser) <> clsClientInfo.eClientState.OFF)
+        Me.ctlRotor.DisplayEnable = Me.DisplayEnable And Me.oNetworkClient.IsConnected And ((Me.oClientInfo.MyState And clsClientInfo.eClientState.ActiveUser) <> clsClientInfo.eClientState.Disconnect)
         Me.RotorRefresh(Me.oCatInterface.RotorNumber)
     End Sub
 

@@ -11,7 +11,6 @@ Partial Friend Class frmTransceiver
 #Region " decalre Class Erweiterungen "
   'Class Variablen
 
-  Private Declare Function UnregisterHotKey Lib "user32" (ByVal hwnd As System.IntPtr, ByVal id As Integer) As Integer
 
 #End Region
 

@@ -122,7 +122,7 @@ Partial Friend Class frmTransceiver
                 With Item
                     ' The broadcast dialog opens only if at least one other active user is
                     ' connected. Exit For keeps it to one opening.
-                    If .ID <> oClientInfo.MyID AndAlso (oClientInfo.Item(.ID).State And eClientState.ActiveUser) <> 0 Then
+                    If .ID <> oClientInfo.MyID AndAlso (oClientInfo.Item(.ID).State And clsClientInfo.eClientState.ActiveUser) <> 0 Then
 
                         With frmMessageDialog
                             .Show()
@@ -146,7 +146,7 @@ Partial Friend Class frmTransceiver
     Private Sub LV_Connects_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) _
                               Handles LV_Connects.MouseClick
 
-        If oClientInfo.MyState And eClientState.ActiveUser Then
+        If oClientInfo.MyState And clsClientInfo.eClientState.ActiveUser Then
             Dim LvLine As ListViewItem = LV_Connects.GetItemAt(e.X, e.Y)
 
             ' The item's Name must hold the client ID as an integer string.
@@ -217,7 +217,7 @@ Partial Friend Class frmTransceiver
                 ' click whichever button had focus.
                 Btn_FocusPort.Focus()
 
-                If oPTT.SpaceKeyMode = clsPTT.enSpaceKeyMode.Ptt Then
+                If oPTT.SpaceKeyMode = clsPTT.eSpaceKeyMode.OnlyApplication Then
                     oPTT.SpaceKeyPTT = True
                 End If
 

@@ -58,7 +58,7 @@ End Class
             Case 1
                 If oClientInfo.MyState = clsClientInfo.eClientState.OP And oCatInterface.EnablePTT Then
                     If State Then
-                        oNetworkClient.SendDataTCP(eUserCmd.PTT_Key, CByte(1).ToString)
+                        oNetworkClient.SendDataTCP(eTeleDef.KeyPressed, CByte(1).ToString)
                     End If
                 End If
             Case 2
@@ -70,7 +70,7 @@ End Class
             Case 3
                 If oClientInfo.MyState = clsClientInfo.eClientState.OP And oCatInterface.EnablePTT Then
                     If State Then
-                        oNetworkClient.SendDataTCP(eUserCmd.PTT_Key, CByte(2).ToString)
+                        oNetworkClient.SendDataTCP(eTeleDef.KeyPressed, CByte(2).ToString)
                     End If
                 End If
             Case 4
@@ -101,9 +101,9 @@ End Class
 #Region "Parameter Change Message"
     Private Sub TB_NoiseBlankerLevel_ValueChanged(ByVal Value As Integer)
         If oCatInterface.Mode = eMode.FM Then
-            oNetworkClient.SendDataTCP(eUserCmd.WBFM_Squelch, Value.ToString)
+            oNetworkClient.SendDataTCP(eTeleDef.Squelch_Value, Value.ToString)
         Else
-            oNetworkClient.SendDataTCP(eUserCmd.NoiseBlanker, Value.ToString)
+            oNetworkClient.SendDataTCP(eTeleDef.NoiseBlanker_Value, Value.ToString)
         End If
     End Sub
 
@@ -450,7 +450,7 @@ End Class
     Private Sub Cmd_PA_Operate_ButtonDown(ByVal KeyCode As UInteger) Handles Cmd_PA_Operate.ButtonDown
         ' No PA command is sent while TrxState is 2, the state shown in red.
         If oCatInterface.TrxState <> 2 Then
-            oNetworkClient.SendDataTCP(eUserCmd.ToggelPaOperate)
+            oNetworkClient.SendDataTCP(eTeleDef.KeyPaOperate)
         End If
     End Sub
 
@@ -483,7 +483,7 @@ End Class
     Private Sub PowerLabel_evLabelClick() Handles PowerLabel.evLabelClick
         ' Release is only requested while the PA is in Operate and TrxState is not 2.
         If (oExpertPA.WorkState = clsExpertPA.eWorkState.Operate) And (oCatInterface.TrxState <> 2) Then
-            oNetworkClient.SendDataTCP(eUserCmd.SetPaOperateRelease)
+            oNetworkClient.SendDataTCP(eTeleDef.KeyPaPower)
         End If
     End Sub
 
@@ -574,7 +574,7 @@ End Class
 
     Private Sub Lab_CTCSS_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Lab_CTCSS.DoubleClick
         If oClientInfo.MyState = clsClientInfo.eClientState.OP Then
-            oNetworkClient.SendDataTCP(eUserCmd.CTCSS_Toggle)
+            oNetworkClient.SendDataTCP(eTeleDef.CTCSS_Clear)
         End If
     End Sub
 
@@ -614,11 +614,6 @@ End Class
         prmCwSpeed.Valid = DisplayEnable And oKeyCW.KeyEnable And Support
         If Not prmCwSpeed.Valid Then prmCwSpeed.Value = (100 - oKeyCW.Speed) * 10
     End Sub
-
-    Private Enum eAudioPlayType
-        RecordKey
-        PTT_Key
-    End Enum
 
     Private Sub Cmd_PTT_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Cmd_PTT.DragEnter
         Dim oAudioFile As New clsAudioPlay
@@ -668,7 +663,7 @@ End Class
 
     Private Sub ctlVFO_Wheel_fInc(ByVal Value As Long) Handles ctlVFO_Wheel.fInc
         ' The wheel increment is multiplied by 10 before sending; for example, 5 is sent as "50".
-        oNetworkClient.SendDataTCP(eUserCmd.RxVFO_Tune, (Value * 10).ToString)
+        oNetworkClient.SendDataTCP(eTeleDef.VFO_A_Increment, (Value * 10).ToString)
     End Sub
 
     Private Sub oModeControl_evChange(ByVal ModeControl As clsModeControl.eModeControl) Handles oModeControl.evChange
@@ -714,7 +709,7 @@ End Class
     Private Sub prmPower_ChangeValue(ByVal Data As Integer) Handles prmPower.ChangeValue
         ' While the PA operates the slider is invalid, and no power command is sent.
         If Not oExpertPA.Operate Then
-            oNetworkClient.SendDataTCP(eUserCmd.TxVFO_Power, Data.ToString)
+            oNetworkClient.SendDataTCP(eTeleDef.PwrValue, Data.ToString)
         End If
     End Sub
 

@@ -122,7 +122,7 @@ Public Class frmUpdate
         TimerRestart.Stop()
 
         If bRestart = True Then
-            oNetworkClient.SendDataTCP(CByte(clsNetworkClient.tNetworkHeaderCommands.FileVersion), clsUploadData.FileCursor.ToString, 1.ToString, frmMain.Get_MAC_FirstAdapter, Environment.MachineName, Environment.UserName)
+            oNetworkClient.SendDataTCP(CByte(eTeleDef.StartDownload), clsUploadData.FileCursor.ToString, 1.ToString, frmMain.Get_MAC_FirstAdapter, Environment.MachineName, Environment.UserName)
 
             Btn_Download.Enabled = False
         End If
@@ -131,7 +131,7 @@ Public Class frmUpdate
     Private Sub Btn_Download_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_Download.Click
         Lab_Aktion.Text = String.Empty
 
-        oNetworkClient.SendDataTCP(CByte(clsNetworkClient.tNetworkHeaderCommands.FileVersion), CStr(0), 1.ToString, frmMain.Get_MAC_FirstAdapter, Environment.MachineName, Environment.UserName)
+        oNetworkClient.SendDataTCP(CByte(eTeleDef.StartDownload), CStr(0), 1.ToString, frmMain.Get_MAC_FirstAdapter, Environment.MachineName, Environment.UserName)
 
         Btn_Download.Enabled = False
     End Sub
@@ -151,9 +151,9 @@ Public Class frmUpdate
     End Sub
 
     Private Sub ReceiveDataTCP_Worker(ByVal Command As Byte, ByVal Data As String)
-        If Command = clsNetworkClient.tNetworkHeaderCommands.FileVersionSizeStep Then
+        If Command = eTeleDef.StartUpload Then
             clsUploadData.FileBufferInit(VersionToLoad, CInt(Data))
-        ElseIf Command = clsNetworkClient.tNetworkHeaderCommands.FileVersionDone Then
+        ElseIf Command = eTeleDef.StopUpload Then
             Dim Path As String
 
             Path = Me.Lab_DownloadPath.Text & "\TrxClient_Install.exe"
@@ -188,7 +188,7 @@ Public Class frmUpdate
     End Sub
 
     Private Sub ReceiveDataArrayTCP_Worker(ByVal Command As Byte, ByVal Data() As Byte)
-        If Command = clsNetworkClient.tNetworkHeaderCommands.FileVersionSizeStepData Then
+        If Command = eTeleDef.UploadData Then
             clsUploadData.FileBufferAddData(Data)
 
             Lab_Aktion.Text = "Download " &

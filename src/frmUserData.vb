@@ -130,7 +130,7 @@ Public Class frmUserData
         End With
         ' CInt of a Boolean gives -1 for True and 0 for False, so the server gets "-1" for public
         ' and "0" for private.
-        oNetworkClient.SendDataTCP(eKenwoodCAT.UserInfo_Data, CInt(eUserInfo.FirstName).ToString, CInt(Data).ToString)
+        oNetworkClient.SendDataTCP(eTeleDef.ChangeSingleUserData, CInt(eSingleUserData.FirstNamePub).ToString, CInt(Data).ToString)
     End Sub
     Private Sub ctlLastName_evSelectedChanged(ByVal Data As Boolean) Handles ctlLastName.evSelectedChanged
         With oClientInfo
@@ -138,7 +138,7 @@ Public Class frmUserData
             oCI.User.LastName.Pub = Data
             .Item(.MyID) = oCI
         End With
-        oNetworkClient.SendDataTCP(eKenwoodCAT.UserInfo_Data, CInt(eUserInfo.LastName).ToString, CInt(Data).ToString)
+        oNetworkClient.SendDataTCP(eTeleDef.ChangeSingleUserData, CInt(eSingleUserData.LastNamePub).ToString, CInt(Data).ToString)
     End Sub
     Private Sub ctlPhone_evSelectedChanged(ByVal Data As Boolean) Handles ctlPhone.evSelectedChanged
         With oClientInfo
@@ -146,7 +146,7 @@ Public Class frmUserData
             oCI.User.Phone.Pub = Data
             .Item(.MyID) = oCI
         End With
-        oNetworkClient.SendDataTCP(eKenwoodCAT.UserInfo_Data, CInt(eUserInfo.Phone).ToString, CInt(Data).ToString)
+        oNetworkClient.SendDataTCP(eTeleDef.ChangeSingleUserData, CInt(eSingleUserData.PhonePub).ToString, CInt(Data).ToString)
     End Sub
 
     Private Sub ctlDOK_evSelectedChanged(ByVal Data As Boolean) Handles ctlDOK.evSelectedChanged
@@ -155,7 +155,7 @@ Public Class frmUserData
             oCI.User.DOK.Pub = Data
             .Item(.MyID) = oCI
         End With
-        oNetworkClient.SendDataTCP(eKenwoodCAT.UserInfo_Data, CInt(eUserInfo.DOK).ToString, CInt(Data).ToString)
+        oNetworkClient.SendDataTCP(eTeleDef.ChangeSingleUserData, CInt(eSingleUserData.DokPub).ToString, CInt(Data).ToString)
     End Sub
     Private Sub ctlMail_evSelectedChanged(ByVal Data As Boolean) Handles ctlMail.evSelectedChanged
         With oClientInfo
@@ -163,7 +163,7 @@ Public Class frmUserData
             oCI.User.Mail.Pub = Data
             .Item(.MyID) = oCI
         End With
-        oNetworkClient.SendDataTCP(eKenwoodCAT.UserInfo_Data, CInt(eUserInfo.Mail).ToString, CInt(Data).ToString)
+        oNetworkClient.SendDataTCP(eTeleDef.ChangeSingleUserData, CInt(eSingleUserData.MailPub).ToString, CInt(Data).ToString)
     End Sub
 
 
@@ -177,7 +177,7 @@ Public Class frmUserData
             oCI.User.Phone.Value = Data
             .Item(.MyID) = oCI
         End With
-        oNetworkClient.SendDataTCP(eKenwoodCAT.UserInfo_Data, CInt(eUserInfo.Phone_Value).ToString, Data)
+        oNetworkClient.SendDataTCP(eTeleDef.ChangeSingleUserData, CInt(eSingleUserData.PhoneValue).ToString, Data)
     End Sub
     Private Sub ctlDOK_evTextChanged(ByVal Data As String) Handles ctlDOK.evTextChanged
         With oClientInfo
@@ -185,7 +185,7 @@ Public Class frmUserData
             oCI.User.DOK.Value = Data
             .Item(.MyID) = oCI
         End With
-        oNetworkClient.SendDataTCP(eKenwoodCAT.UserInfo_Data, CInt(eUserInfo.DOK_Value).ToString, Data)
+        oNetworkClient.SendDataTCP(eTeleDef.ChangeSingleUserData, CInt(eSingleUserData.DokValue).ToString, Data)
     End Sub
     Private Sub ctlMail_evTextChanged(ByVal Data As String) Handles ctlMail.evTextChanged
         With oClientInfo
@@ -193,7 +193,7 @@ Public Class frmUserData
             oCI.User.Mail.Value = Data
             .Item(.MyID) = oCI
         End With
-        oNetworkClient.SendDataTCP(eKenwoodCAT.UserInfo_Data, CInt(eUserInfo.Mail_Value).ToString, Data)
+        oNetworkClient.SendDataTCP(eTeleDef.ChangeSingleUserData, CInt(eSingleUserData.MailValue).ToString, Data)
     End Sub
 
 End Class

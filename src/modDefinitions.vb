@@ -250,6 +250,13 @@ Friend Module modDefinitions
         Center
     End Enum
 
+    ''' <summary>
+    ''' TrxState 2: the transceiver transmits, and the meter shows SWR.
+    ''' </summary>
+    Friend Enum eTrxState As Byte
+        SWR = 2
+    End Enum
+
     Friend Enum eSingleUserData As Integer
         FirstNamePub
         FirstNameValue

@@ -1,0 +1,585 @@
+' Stand-in for the remote station's server: the transceiver state it keeps (in place of a real
+' transceiver), antennas, rotor, expert PA, memory channels, scope and receive/transmit audio.
+Imports System.IO
+Imports System.Threading
+
+Friend Class clsSrvStation
+
+    ' ----- bands (10 Hz units) --------------------------------------------------------------------
+    Private ReadOnly BandName() As String = {"160m", "80m", "60m", "40m", "30m", "20m", "17m", "15m", "12m", "10m", "6m", "2m"}
+    Private ReadOnly BandLow() As UInteger = {181000, 350000, 535150, 700000, 1010000, 1400000, 1806800, 2100000, 2489000, 2800000, 5000000, 14400000}
+    Private ReadOnly BandHigh() As UInteger = {200000, 380000, 536650, 720000, 1015000, 1435000, 1816800, 2145000, 2499000, 2970000, 5200000, 14600000}
+    Private ReadOnly BandFreq(11) As UInteger
+    Private ReadOnly BandMode(11) As eMode
+    Private ReadOnly Edges(11, 3, 1) As Integer         ' band, row, low/high in kHz
+    Private ReadOnly Widths() As Integer = {300, 500, 1000, 1800, 2100, 2400, 2700, 3000, 6000}
+    Private ReadOnly SpanHalf() As Integer = {25, 50, 100, 250, 500, 1000}   ' 100 Hz units
+
+    ' ----- transceiver state ----------------------------------------------------------------------
+    Friend FrequenzA As UInteger = 1420000
+    Friend FrequenzB As UInteger = 0
+    Friend Mode As eMode = eMode.USB
+    Friend SMeter As Byte, SWR As Byte, TrxState As Byte
+    Friend Power As Byte = 50
+    Friend GainRF As Byte = 100, Squelch As Byte = 0
+    Friend NoiseBlanker As Boolean, NoiseBlankerLevel As Byte = 5
+    Friend NoiseReduction As Boolean, NoiseReductionLevel As Byte = 5
+    Friend NotchZF As Boolean, NotchDigital As Boolean, NotchLevel As UShort = 100
+    Friend Clarifier As Boolean, ClarOffset As Short
+    Friend ATT As Byte, IPO As Byte, Split As Boolean, Tuner As Byte, HiSWR As Boolean, OVF As Boolean
+    Friend RoofingFilter As Byte = 1, WithDSP As UShort = 2400
+    Friend CTCSS As UShort
+    Friend AntSelect As Byte = &H8
+    Friend RotorBearing(5) As Integer
+    Private RotorDir(5) As Integer                      ' -1, 0, +1
+    Private RotorTarget(5) As Integer                   ' -1 = none
+    Friend ScopeType As eScopeType = eScopeType.Center
+    Friend ScopeHold As Boolean, ScopeEdge As Byte = 1, ScopeRefLevel As Short, ScopeSpan As Integer = 2
+    Private ScopeHoldCenter As UInteger
+    ' expert PA
+    Friend PaWorkState As Integer = 1, PaPowerState As Integer = 0
+    Private PaUntil As Date = Date.MinValue
+    Private TuneUntil As Date = Date.MinValue
+    ' PTT
+    Friend PttClientID As Integer = 0
+    Private PttLast As Date
+    Private Fading As Double = 1.0
+    ' memory channels
+    Friend MemRelease(11) As Boolean, MemName(11) As String, MemVFO(11) As UInteger, MemDfTx(11) As Integer, MemMode(11) As eMode, MemCTCSS(11) As UShort
+
+    ' ----- antennas: connector type, antennas "active,name,rotor" ---------------------------------
+    Private ReadOnly ConnType() As Integer = {1, 2}
+    Private ReadOnly ConnAnts()() As String = {New String() {"True,Dipol 80-40m,0", "True,Beam 20-10m,1", "False,Reserve,0"},
+                                                New String() {"True,Vertical 160m,0", "True,Yagi 6m,2"}}
+    Private ReadOnly RotorDef() As String = {"True,1,0,Beam rotor", "True,0,0,6m rotor"}
+
+    ' ----- audio ----------------------------------------------------------------------------------
+    Private RxSamples() As Short = Nothing
+    Private RxPos As Integer = 0
+    Private ReadOnly TxWavFile As String
+    Private TxBytes As Long = 0
+
+    Friend Sub New(ByVal RxWav As String, ByVal TxWav As String)
+        For b As Integer = 0 To 11
+            BandFreq(b) = BandLow(b) + CUInt((BandHigh(b) - BandLow(b)) \ 10)
+            BandMode(b) = If(b < 4, eMode.LSB, eMode.USB)
+            If b = 11 Then BandMode(b) = eMode.FM
+            Dim LowK As Integer = CInt(BandLow(b) \ 100), HighK As Integer = CInt(BandHigh(b) \ 100)
+            Dim StepK As Integer = Math.Max(1, (HighK - LowK) \ 4)
+            For r As Integer = 0 To 3
+                Edges(b, r, 0) = LowK + r * StepK
+                Edges(b, r, 1) = If(r = 3, HighK, LowK + (r + 1) * StepK)
+            Next
+        Next
+        For i As Integer = 0 To 11
+            MemName(i) = "" : MemMode(i) = eMode.LSB
+        Next
+        MemRelease(0) = True : MemName(0) = "Relais" : MemVFO(0) = 14560000 : MemDfTx(0) = -60000 : MemMode(0) = eMode.FM : MemCTCSS(0) = 885
+        MemRelease(1) = True : MemName(1) = "20m SSB" : MemVFO(1) = 1420000 : MemMode(1) = eMode.USB
+        For r As Integer = 0 To 5
+            RotorTarget(r) = -1
+        Next
+        LoadRxWav(RxWav)
+        TxWavFile = TxWav
+    End Sub
+
+    ' ----- telegrams to the clients ---------------------------------------------------------------
+    Friend Function AntRotFields() As String
+        Dim Rotor As Integer = RotorNumber()
+        Return String.Join(";", {AntSelect.ToString, "False", Rotor.ToString, "True", "True", (Rotor > 0).ToString,
+                                 (Rotor > 0 AndAlso (RotorDir(Rotor - 1) <> 0 OrElse RotorTarget(Rotor - 1) >= 0)).ToString,
+                                 If(Rotor > 0, RotorBearing(Rotor - 1), 0).ToString, "False"})
+    End Function
+
+    Private Function RotorNumber() As Integer
+        Dim Conn As Integer = (AntSelect And &H30) >> 4, Ant As Integer = AntSelect And 7
+        If Conn < ConnAnts.Length AndAlso Ant < ConnAnts(Conn).Length Then Return CInt(Val(ConnAnts(Conn)(Ant).Split(","c)(2)))
+        Return 0
+    End Function
+
+    Private Function PaEnabled() As Boolean
+        Return ConnType(Math.Min(ConnType.Length - 1, (AntSelect And &H30) >> 4)) = 2
+    End Function
+
+    Friend Function BuildRxData(ByVal c As clsSrvClient) As String
+        Dim f As New List(Of String)
+        Dim Props As ULong = eTrxProperties.RoofingFilter Or eTrxProperties.AntennaSwitch Or eTrxProperties.PowerSet Or eTrxProperties.RF_GainSet Or
+                             eTrxProperties.NB_Set Or eTrxProperties.NotchSet Or eTrxProperties.ATT Or eTrxProperties.AMP Or eTrxProperties.DNF Or
+                             eTrxProperties.Tuner Or eTrxProperties.Scope
+        f.Add("True") : f.Add("True") : f.Add("TrxServer") : f.Add("Stand-in TRX") : f.Add(Props.ToString)
+        f.Add(String.Join("|", BandName)) : f.Add("OFF|AMP1|AMP2") : f.Add("False")
+        f.Add(FrequenzA.ToString) : f.Add(FrequenzB.ToString) : f.Add(CInt(Mode).ToString)
+        f.Add(SMeter.ToString) : f.Add(SWR.ToString) : f.Add(TrxState.ToString)
+        f.Add(Power.ToString) : f.Add(If(PaEnabled() AndAlso PaWorkState = 3, 1, 0).ToString)
+        f.Add(GainRF.ToString) : f.Add(Squelch.ToString)
+        f.Add(NoiseBlanker.ToString) : f.Add(NoiseBlankerLevel.ToString)
+        f.Add(NoiseReduction.ToString) : f.Add(NoiseReductionLevel.ToString)
+        f.Add(NotchZF.ToString) : f.Add(NotchDigital.ToString) : f.Add(NotchLevel.ToString)
+        f.Add(Clarifier.ToString) : f.Add(ClarOffset.ToString)
+        f.Add(ATT.ToString) : f.Add(IPO.ToString) : f.Add(Split.ToString) : f.Add(Tuner.ToString)
+        f.Add(HiSWR.ToString) : f.Add(OVF.ToString) : f.Add(RoofingFilter.ToString) : f.Add(WithDSP.ToString)
+        f.Add((WithDSP <= 1000).ToString)
+        f.Add((c.User IsNot Nothing AndAlso c.State = eClientState.OP).ToString)
+        f.Add(CTCSS.ToString)
+        f.Add(AntRotFields())
+        f.Add(CInt(ScopeType).ToString) : f.Add(ScopeHold.ToString) : f.Add(ScopeEdge.ToString) : f.Add("0") : f.Add(ScopeRefLevel.ToString)
+        Dim PaOn As Boolean = PaEnabled()
+        Dim PaOut As Integer = If(PaOn AndAlso PaWorkState = 3 AndAlso TrxState = 2, {227, 682, 2048}(Math.Min(2, PaPowerState)) * Power \ 100, 0)
+        f.Add(PaOn.ToString) : f.Add((PaOn AndAlso c.User IsNot Nothing AndAlso c.User.PA AndAlso c.State = eClientState.OP).ToString)
+        f.Add(PaWorkState.ToString) : f.Add(PaPowerState.ToString) : f.Add((Tuner = 2).ToString) : f.Add("35")
+        f.Add((PaWorkState = 3).ToString) : f.Add("False") : f.Add(PaOut.ToString) : f.Add((PaOut \ 40).ToString)
+        f.Add(If(TrxState = 2, 120, 0).ToString) : f.Add("227") : f.Add("682") : f.Add("2048")
+        Return String.Join(";", f)
+    End Function
+
+    ''' <summary>
+    ''' Sends the state to every client whose last copy differs: only the antenna/rotor part as
+    ''' AntRotStatus when nothing else changed, else the whole RxDataTele.
+    ''' </summary>
+    Friend Sub SendState()
+        For Each c As clsSrvClient In Clients
+            Dim Now_ As String = BuildRxData(c)
+            If Now_ = c.LastRxData Then Continue For
+            Dim a() As String = Now_.Split(";"c), b() As String = c.LastRxData.Split(";"c)
+            Dim OnlyAntRot As Boolean = (a.Length = b.Length)
+            If OnlyAntRot Then
+                For i As Integer = 0 To a.Length - 1
+                    If (i < 38 OrElse i > 46) AndAlso a(i) <> b(i) Then OnlyAntRot = False : Exit For
+                Next
+            End If
+            If OnlyAntRot Then
+                c.Send(eTeleDef.AntRotStatus, String.Join(";", a, 38, 9))
+            Else
+                c.Send(eTeleDef.RxDataTele, Now_)
+            End If
+            c.LastRxData = Now_
+        Next
+    End Sub
+
+    Friend Sub SendConfig(ByVal c As clsSrvClient)
+        c.Send(eTeleDef.PowerScale2Client, "5,100,##0|0,180,##0")
+        Dim Conns As New List(Of String)
+        For i As Integer = 0 To ConnType.Length - 1
+            Conns.Add(ConnType(i).ToString & ":" & String.Join(";", ConnAnts(i)))
+        Next
+        c.Send(eTeleDef.AntConfig2Client, String.Join("|", Conns))
+        c.Send(eTeleDef.RotorData2Client, String.Join("|", RotorDef))
+        SendMemory(c)
+    End Sub
+
+    Private Sub SendMemory(ByVal c As clsSrvClient)
+        Dim e As New List(Of String)
+        For i As Integer = 0 To 11
+            e.Add(String.Join(":", {MemRelease(i).ToString, Clean(MemName(i)).Replace(":", " "), MemVFO(i).ToString, MemDfTx(i).ToString, CInt(MemMode(i)).ToString, MemCTCSS(i).ToString}))
+        Next
+        c.Send(eTeleDef.Memory2Client, String.Join("|", e))
+    End Sub
+
+    Friend Function FixedEdgesBands() As String
+        Dim l As New List(Of String)
+        For b As Integer = 0 To 11
+            l.Add((BandLow(b) / 100000.0).ToString("0.000") & "_" & (BandHigh(b) / 100000.0).ToString("0.000"))
+        Next
+        Return String.Join(",", l)
+    End Function
+
+    Friend Function FixedEdgesOfBand(ByVal Band As Integer) As String
+        If Band < 0 OrElse Band > 11 Then Return ""
+        Dim l As New List(Of String)
+        For r As Integer = 0 To 3
+            l.Add(Edges(Band, r, 0).ToString) : l.Add(Edges(Band, r, 1).ToString)
+        Next
+        Return String.Join(";", l)
+    End Function
+
+    Friend Sub SetFixedEdge(ByVal Band As Integer, ByVal Row As Integer, ByVal LowK As Integer, ByVal HighK As Integer)
+        If Band < 0 OrElse Band > 11 OrElse Row < 0 OrElse Row > 3 OrElse LowK >= HighK OrElse LowK < 0 Then Exit Sub
+        Edges(Band, Row, 0) = LowK : Edges(Band, Row, 1) = HighK
+    End Sub
+
+    ' ----- commands -------------------------------------------------------------------------------
+    Private Function Band(ByVal f As UInteger) As Integer
+        For b As Integer = 0 To 11
+            If f >= BandLow(b) AndAlso f <= BandHigh(b) Then Return b
+        Next
+        Return -1
+    End Function
+
+    Private Sub SetFreqA(ByVal f As Long)
+        FrequenzA = CUInt(Math.Max(1000L, Math.Min(50000000L, f)))
+    End Sub
+
+    Private Shared Function ClampByte(ByVal v As Integer) As Byte
+        Return CByte(Math.Max(0, Math.Min(255, v)))
+    End Function
+
+    Private Sub SelectBand(ByVal b As Integer)
+        If b < 0 OrElse b > 11 Then Exit Sub
+        Dim Cur As Integer = Band(FrequenzA)
+        If Cur >= 0 Then BandFreq(Cur) = FrequenzA : BandMode(Cur) = Mode
+        FrequenzA = BandFreq(b) : Mode = BandMode(b)
+    End Sub
+
+    Friend Sub Command(ByVal c As clsSrvClient, ByVal Cmd As eTeleDef, ByVal s As clsStringSplit)
+        Dim v As Integer = s.GetInt(0)
+        Select Case Cmd
+            Case eTeleDef.KeyPressed : KeyPressed(CType(v, eKey))
+            Case eTeleDef.VFO_A_Increment, eTeleDef.VFO_Wheel_Increment : SetFreqA(CLng(FrequenzA) + v)
+            Case eTeleDef.PwrValue : Power = CByte(Math.Max(0, Math.Min(100, v)))
+            Case eTeleDef.NoiseBlanker_Value : NoiseBlankerLevel = ClampByte(v)
+            Case eTeleDef.GainRF_Value : GainRF = ClampByte(v)
+            Case eTeleDef.ClarOffset_Value : ClarOffset = CShort(Math.Max(-1000, Math.Min(1000, v)))
+            Case eTeleDef.Notch_Value : NotchLevel = CUShort(Math.Max(0, Math.Min(65535, v)))
+            Case eTeleDef.NoiseReduction_Value : NoiseReductionLevel = ClampByte(v)
+            Case eTeleDef.Squelch_Value : Squelch = ClampByte(v)
+            Case eTeleDef.SetAntRequest
+                Dim Conn As Integer = (v And &H30) >> 4, Ant As Integer = v And 7
+                If Conn < ConnAnts.Length AndAlso Ant < ConnAnts(Conn).Length AndAlso ConnAnts(Conn)(Ant).StartsWith("True") Then AntSelect = CByte((Conn << 4) Or 8 Or Ant)
+            Case eTeleDef.SetAnschlussRequest
+                If v >= 0 AndAlso v < ConnAnts.Length Then
+                    For a As Integer = 0 To ConnAnts(v).Length - 1
+                        If ConnAnts(v)(a).StartsWith("True") Then AntSelect = CByte((v << 4) Or 8 Or a) : Exit For
+                    Next
+                End If
+            Case eTeleDef.RotorCommand
+                Dim r As Integer = v - 1
+                If r >= 0 AndAlso r < RotorDef.Length Then
+                    Select Case CType(s.GetInt(1), eRotorCommand)
+                        Case eRotorCommand.RotorLeft : RotorDir(r) = -1 : RotorTarget(r) = -1
+                        Case eRotorCommand.RotorRight : RotorDir(r) = 1 : RotorTarget(r) = -1
+                        Case eRotorCommand.RotorStop : RotorDir(r) = 0 : RotorTarget(r) = -1
+                        Case eRotorCommand.RotorPosition : RotorDir(r) = 0 : RotorTarget(r) = Math.Max(0, Math.Min(RotorMax(r), s.GetInt(2)))
+                    End Select
+                End If
+            Case eTeleDef.KeyPaOperate
+                If PaEnabled() AndAlso TrxState <> 2 Then
+                    If PaWorkState = 1 Then PaWorkState = 2 : PaUntil = Date.UtcNow.AddSeconds(1)
+                    If PaWorkState = 3 Then PaWorkState = 4 : PaUntil = Date.UtcNow.AddSeconds(1)
+                End If
+            Case eTeleDef.KeyPaPower
+                If PaEnabled() AndAlso PaWorkState = 3 AndAlso TrxState <> 2 Then
+                    PaPowerState = {3, 5, 6}(Math.Min(2, PaPowerState)) : PaUntil = Date.UtcNow.AddMilliseconds(500)
+                End If
+            Case eTeleDef.CTCSS_Clear : CTCSS = 0
+            Case eTeleDef.MemoryActivated
+                Dim m As Integer = v - 1
+                If m >= 0 AndAlso m <= 11 AndAlso MemRelease(m) Then
+                    FrequenzA = MemVFO(m) : Mode = MemMode(m) : CTCSS = MemCTCSS(m)
+                    Split = MemDfTx(m) <> 0
+                    If Split Then FrequenzB = CUInt(Math.Max(0L, CLng(MemVFO(m)) + MemDfTx(m)))
+                End If
+            Case eTeleDef.MemoryChange
+                If v >= 0 AndAlso v <= 11 Then
+                    Dim m As New clsStringSplit(s.GetStr(1), ":"c)
+                    MemRelease(v) = m.GetBool(0) : MemName(v) = m.GetStr(1)
+                    MemVFO(v) = CUInt(Math.Max(0, m.GetInt(2))) : MemDfTx(v) = m.GetInt(3)
+                    MemMode(v) = CType(m.GetInt(4), eMode) : MemCTCSS(v) = CUShort(Math.Max(0, m.GetInt(5)))
+                    For Each o As clsSrvClient In Clients
+                        SendMemory(o)
+                    Next
+                End If
+            Case eTeleDef.MemoryRemove
+                If v >= 0 AndAlso v <= 11 Then
+                    MemRelease(v) = False : MemName(v) = "" : MemVFO(v) = 0 : MemDfTx(v) = 0 : MemMode(v) = eMode.LSB : MemCTCSS(v) = 0
+                    For Each o As clsSrvClient In Clients
+                        SendMemory(o)
+                    Next
+                End If
+            Case eTeleDef.ScopeSpanChange : ScopeSpan = (ScopeSpan + 1) Mod SpanHalf.Length
+            Case eTeleDef.ScopeEdgeChange : ScopeEdge = CByte(ScopeEdge Mod 4 + 1)
+            Case eTeleDef.ScopeHoldChange
+                ScopeHold = Not ScopeHold
+                ScopeHoldCenter = FrequenzA
+            Case eTeleDef.ScopeRefLevel : ScopeRefLevel = CShort(Math.Max(-200, Math.Min(200, v)))
+        End Select
+    End Sub
+
+    Private Function RotorMax(ByVal r As Integer) As Integer
+        Return If(RotorDef(r).Split(","c)(1) = "1", 450, 360)
+    End Function
+
+    Private Sub KeyPressed(ByVal Key As eKey)
+        Select Case Key
+            Case eKey.TUNER_Short : Tuner = If(Tuner = 0, CByte(1), CByte(0))
+            Case eKey.TUNER_Long : Tuner = 2 : TuneUntil = Date.UtcNow.AddSeconds(2)
+            Case eKey.ATT : ATT = If(ATT >= 18, CByte(0), CByte(ATT + 6))
+            Case eKey.IPO : IPO = CByte((IPO + 1) Mod 3)
+            Case eKey.NB : NoiseBlanker = Not NoiseBlanker
+            Case eKey.SPLIT
+                Split = Not Split
+                If Split AndAlso FrequenzB = 0 Then FrequenzB = FrequenzA
+            Case eKey.QSPLIT : Split = True : FrequenzB = FrequenzA + 100UI
+            Case eKey.USB : Mode = eMode.USB
+            Case eKey.LSB : Mode = eMode.LSB
+            Case eKey.CW : Mode = If(Mode = eMode.CW, eMode.CW_R, eMode.CW) : If WithDSP > 1000 Then WithDSP = 500
+            Case eKey.FM : Mode = eMode.FM
+            Case eKey.AM : Mode = eMode.AM
+            Case eKey.VFO_Change
+                If FrequenzB = 0 Then FrequenzB = FrequenzA
+                Dim t As UInteger = FrequenzA : FrequenzA = FrequenzB : FrequenzB = t
+            Case eKey.VFO_Copy : FrequenzB = FrequenzA
+            Case eKey.Band_UP : SelectBand((Math.Max(0, Band(FrequenzA)) + 1) Mod 12)
+            Case eKey.Band_DOWN : SelectBand((Math.Max(0, Band(FrequenzA)) + 11) Mod 12)
+            Case eKey.ZF_UP, eKey.ZF_DOWN
+                Dim i As Integer = Array.IndexOf(Widths, CInt(WithDSP))
+                If i < 0 Then i = 5
+                i = Math.Max(0, Math.Min(Widths.Length - 1, i + If(Key = eKey.ZF_UP, 1, -1)))
+                WithDSP = CUShort(Widths(i))
+            Case eKey.RX_Clarifier : Clarifier = Not Clarifier
+            Case eKey.RoofingFilter : RoofingFilter = CByte(RoofingFilter Mod 3 + 1)
+            Case eKey.DNF : NotchDigital = Not NotchDigital
+            Case eKey.ZF_NOTCH : NotchZF = Not NotchZF
+            Case eKey.BandSelect1 To eKey.BandSelect12 : SelectBand(CInt(Key) - CInt(eKey.BandSelect1))
+            Case eKey.NR : NoiseReduction = Not NoiseReduction
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' A client leaving control (logout, listener mode, disconnect) drops its PTT.
+    ''' </summary>
+    Friend Sub ReleaseClient(ByVal c As clsSrvClient)
+        If PttClientID = c.ID Then PttClientID = 0
+        c.WantScope = c.WantScope AndAlso Clients.Contains(c)
+    End Sub
+
+    ' ----- signal model: a few carriers per band; S-meter and scope read the same model ----------
+    Private Function Level(ByVal f As Double) As Double
+        Dim L As Double = 20
+        Dim b As Integer = Band(CUInt(Math.Max(0, f)))
+        If b >= 0 Then
+            Dim k As Integer = 1
+            Dim c As Double = BandLow(b) + 1500
+            Do While c < BandHigh(b)
+                Dim Strength As Double = 40 + (k * 37) Mod 150
+                Dim d As Double = (f - c) / 120.0
+                If Math.Abs(d) < 5 Then L += Strength * Math.Exp(-d * d) * Fading
+                k += 1
+                c = BandLow(b) + k * 1500 + (k * 370) Mod 700
+            Loop
+        End If
+        Return L
+    End Function
+
+    Private Function Received(ByVal L As Double) As Double
+        Dim v As Double = L * GainRF / 100.0 - ATT * 3 + IPO * 12
+        If NoiseBlanker Then v -= 2
+        Return Math.Max(0, v)
+    End Function
+
+    Private Sub Meter()
+        Dim Tx As Boolean = PttClientID <> 0
+        If Tx Then
+            TrxState = 2
+            SMeter = ClampByte(CInt(Power * 2.5))
+            SWR = If(Tuner <> 0, CByte(10), CByte(20 + 10 * (AntSelect And 7)))
+            HiSWR = SWR > 60
+            OVF = False
+        Else
+            Dim v As Double = Received(Level(FrequenzA + If(Clarifier, ClarOffset, 0)))
+            SMeter = ClampByte(CInt(v))
+            OVF = v >= 250
+            SWR = 0
+            HiSWR = False
+            TrxState = If(SMeter > Math.Max(CInt(Squelch), 60), CByte(1), CByte(0))
+        End If
+    End Sub
+
+    ' ----- 200 ms tick: transitions, rotor, PTT timeout, meters, scope ------------------------------
+    Friend Sub TickLoop()
+        Dim n As Integer = 0
+        Do
+            Thread.Sleep(200)
+            n += 1
+            SyncLock Sync
+                Dim Now_ As Date = Date.UtcNow
+                If Tuner = 2 AndAlso Now_ >= TuneUntil Then Tuner = 1
+                If (PaWorkState = 2 OrElse PaWorkState = 4) AndAlso Now_ >= PaUntil Then PaWorkState = If(PaWorkState = 2, 3, 1)
+                If PaPowerState >= 3 AndAlso Now_ >= PaUntil Then PaPowerState = {0, 0, 0, 1, 2, 2, 0}(PaPowerState)
+                For r As Integer = 0 To RotorDef.Length - 1
+                    If RotorDir(r) <> 0 Then
+                        RotorBearing(r) = Math.Max(0, Math.Min(RotorMax(r), RotorBearing(r) + 6 * RotorDir(r)))
+                        If RotorBearing(r) = 0 OrElse RotorBearing(r) = RotorMax(r) Then RotorDir(r) = 0
+                    ElseIf RotorTarget(r) >= 0 Then
+                        Dim d As Integer = RotorTarget(r) - RotorBearing(r)
+                        RotorBearing(r) += Math.Sign(d) * Math.Min(6, Math.Abs(d))
+                        If RotorBearing(r) = RotorTarget(r) Then RotorTarget(r) = -1
+                    End If
+                Next
+                If PttClientID <> 0 AndAlso (Now_ - PttLast).TotalMilliseconds > 500 Then PttClientID = 0
+                If n Mod 5 = 0 Then Fading = 0.85 + 0.15 * Math.Sin(Now_.TimeOfDay.TotalSeconds * 2 * Math.PI / 10)
+                Meter()
+                SendState()
+                For Each c As clsSrvClient In Clients
+                    If c.WantScope AndAlso c.UdpEP IsNot Nothing AndAlso c.IsLoggedIn Then SendUdp(c, ScopeDatagram())
+                Next
+            End SyncLock
+        Loop
+    End Sub
+
+    Private Function ScopeDatagram() As Byte()
+        Const Columns As Integer = 475
+        Dim d(10 + Columns) As Byte
+        Dim Low As Double, High As Double, P1 As UInteger, P2 As UInteger, Out As Boolean = False
+        If ScopeType = eScopeType.Fix Then
+            Dim b As Integer = Band(FrequenzA)
+            If b < 0 Then
+                Out = True
+                P1 = FrequenzA : P2 = FrequenzA + 10000UI
+            Else
+                P1 = CUInt(Edges(b, ScopeEdge - 1, 0) * 100) : P2 = CUInt(Edges(b, ScopeEdge - 1, 1) * 100)
+            End If
+            Low = P1 : High = P2
+        Else
+            Dim Center As UInteger = If(ScopeHold, ScopeHoldCenter, FrequenzA)
+            P1 = Center : P2 = CUInt(SpanHalf(ScopeSpan))
+            Low = CDbl(Center) - P2 * 10.0 : High = CDbl(Center) + P2 * 10.0
+        End If
+        d(0) = CByte(eTeletypeUDP.WaveScope)
+        d(1) = CByte(ScopeType)
+        d(2) = If(Out, CByte(1), CByte(0))
+        Array.Copy(BitConverter.GetBytes(P1), 0, d, 3, 4)
+        Array.Copy(BitConverter.GetBytes(P2), 0, d, 7, 4)
+        For i As Integer = 0 To Columns - 1
+            Dim f As Double = Low + (High - Low) * i / Columns
+            Dim v As Double = If(Out, 0, Received(Level(f)) * 160 / 255 + ScopeRefLevel / 5.0)
+            d(11 + i) = CByte(Math.Max(0, Math.Min(160, CInt(v))))
+        Next
+        Return d
+    End Function
+
+    ' ----- audio ----------------------------------------------------------------------------------
+    Private Sub LoadRxWav(ByVal FileName As String)
+        If String.IsNullOrEmpty(FileName) OrElse Not File.Exists(FileName) Then Exit Sub
+        Try
+            Dim b() As Byte = File.ReadAllBytes(FileName)
+            Dim Channels As Integer = 1, Rate As Integer = 8000, Bits As Integer = 16
+            Dim p As Integer = 12
+            Dim DataStart As Integer = -1, DataLen As Integer = 0
+            Do While p + 8 <= b.Length
+                Dim Id As String = System.Text.Encoding.ASCII.GetString(b, p, 4)
+                Dim Size As Integer = BitConverter.ToInt32(b, p + 4)
+                If Id = "fmt " Then
+                    Channels = BitConverter.ToInt16(b, p + 10) : Rate = BitConverter.ToInt32(b, p + 12) : Bits = BitConverter.ToInt16(b, p + 22)
+                ElseIf Id = "data" Then
+                    DataStart = p + 8 : DataLen = Math.Min(Size, b.Length - DataStart) : Exit Do
+                End If
+                p += 8 + Size + (Size And 1)
+            Loop
+            If DataStart < 0 Then Exit Sub
+            Dim Frame As Integer = Channels * Bits \ 8
+            Dim nIn As Integer = DataLen \ Frame
+            Dim nOut As Integer = CInt(CLng(nIn) * 8000 \ Rate)
+            Dim s(Math.Max(0, nOut) - 1) As Short
+            For i As Integer = 0 To nOut - 1
+                Dim j As Integer = DataStart + CInt(CLng(i) * Rate \ 8000) * Frame
+                s(i) = If(Bits = 8, CShort((b(j) - 128) * 256), BitConverter.ToInt16(b, j))
+            Next
+            If s.Length > 0 Then RxSamples = s
+            Console.WriteLine("Receive audio from {0}: {1} s", FileName, nOut \ 8000)
+        Catch ex As Exception
+            Console.WriteLine("Receive WAV not read: " & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' One 512-sample block (8 kHz, 16 bit) every 64 ms to every logged-in client.
+    ''' </summary>
+    Friend Sub AudioLoop()
+        Dim Clock As Stopwatch = Stopwatch.StartNew()
+        Dim Blocks As Long = 0
+        Do
+            Dim Due As Long = Blocks * 64
+            Dim Wait As Long = Due - Clock.ElapsedMilliseconds
+            If Wait > 0 Then Thread.Sleep(CInt(Wait))
+            Blocks += 1
+            Dim Audio(1023) As Byte
+            SyncLock Sync
+                If RxSamples IsNot Nothing AndAlso PttClientID = 0 Then
+                    For i As Integer = 0 To 511
+                        Array.Copy(BitConverter.GetBytes(RxSamples(RxPos)), 0, Audio, i * 2, 2)
+                        RxPos = (RxPos + 1) Mod RxSamples.Length
+                    Next
+                End If
+                Dim Header(conHeaderBufferLength - 1) As Byte
+                For Each c As clsSrvClient In Clients
+                    If Not c.IsLoggedIn Then Continue For
+                    c.RxTeleNumber += 1UL
+                    Dim d() As Byte = Scramble(c.RxTeleNumber, Header, Audio, c.RandomBuffer)
+                    If c.UdpEP IsNot Nothing AndAlso Not c.AudioViaTCP Then
+                        SendUdp(c, d)
+                    Else
+                        c.SendBytes(eTeleDef.AudioData, d)
+                    End If
+                Next
+            End SyncLock
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' The layout of clsAudioFunctions.ScrambleIn (type 0 = eTeletypeUDP.Audio).
+    ''' </summary>
+    Private Shared Function Scramble(ByVal TeleNumber As ULong, ByVal Header() As Byte, ByVal Audio() As Byte, ByVal R() As Byte) As Byte()
+        Dim o(9 + Header.Length + Audio.Length - 1) As Byte
+        o(0) = CByte(eTeletypeUDP.Audio)
+        Dim n() As Byte = BitConverter.GetBytes(TeleNumber)
+        Dim p As Integer = 1
+        For Each x As Byte In n
+            o(p) = x Xor R(p) : p += 1
+        Next
+        For Each x As Byte In Header
+            o(p) = x Xor R(p) : p += 1
+        Next
+        For Each x As Byte In Audio
+            o(p) = x Xor R(p) : p += 1
+        Next
+        Return o
+    End Function
+
+    ''' <summary>
+    ''' Transmit audio block of a client (UDP or TCP AudioData): PTT in header byte 8.
+    ''' </summary>
+    Friend Sub TxAudio(ByVal c As clsSrvClient, ByVal d() As Byte)
+        Dim HeaderEnd As Integer = 9 + conHeaderBufferLength
+        If d.Length < HeaderEnd OrElse d(0) <> eTeletypeUDP.Audio OrElse d.Length > c.RandomBuffer.Length Then Exit Sub
+        Dim Ptt As Boolean = (d(9 + 8) Xor c.RandomBuffer(9 + 8)) = 1
+        If Ptt AndAlso c.State = eClientState.OP AndAlso (PttClientID = 0 OrElse PttClientID = c.ID) Then
+            PttClientID = c.ID
+            PttLast = Date.UtcNow
+        ElseIf Not Ptt AndAlso PttClientID = c.ID Then
+            PttClientID = 0
+        End If
+        If PttClientID = c.ID AndAlso d.Length > HeaderEnd AndAlso Not String.IsNullOrEmpty(TxWavFile) Then
+            Dim Audio(d.Length - HeaderEnd - 1) As Byte
+            For i As Integer = 0 To Audio.Length - 1
+                Audio(i) = d(HeaderEnd + i) Xor c.RandomBuffer(HeaderEnd + i)
+            Next
+            WriteTxWav(Audio)
+        End If
+        Meter()
+        SendState()
+    End Sub
+
+    Private Sub WriteTxWav(ByVal Audio() As Byte)
+        Try
+            Using fs As New FileStream(TxWavFile, FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                If fs.Length < 44 Then
+                    Dim h As New List(Of Byte)
+                    h.AddRange(System.Text.Encoding.ASCII.GetBytes("RIFF")) : h.AddRange(BitConverter.GetBytes(36))
+                    h.AddRange(System.Text.Encoding.ASCII.GetBytes("WAVEfmt ")) : h.AddRange(BitConverter.GetBytes(16))
+                    h.AddRange(BitConverter.GetBytes(CShort(1))) : h.AddRange(BitConverter.GetBytes(CShort(1)))
+                    h.AddRange(BitConverter.GetBytes(8000)) : h.AddRange(BitConverter.GetBytes(16000))
+                    h.AddRange(BitConverter.GetBytes(CShort(2))) : h.AddRange(BitConverter.GetBytes(CShort(16)))
+                    h.AddRange(System.Text.Encoding.ASCII.GetBytes("data")) : h.AddRange(BitConverter.GetBytes(0))
+                    fs.SetLength(0) : fs.Write(h.ToArray, 0, 44)
+                End If
+                fs.Seek(0, SeekOrigin.End)
+                fs.Write(Audio, 0, Audio.Length)
+                Dim DataLen As Integer = CInt(fs.Length - 44)
+                fs.Seek(4, SeekOrigin.Begin) : fs.Write(BitConverter.GetBytes(DataLen + 36), 0, 4)
+                fs.Seek(40, SeekOrigin.Begin) : fs.Write(BitConverter.GetBytes(DataLen), 0, 4)
+            End Using
+        Catch
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,23 @@
+Imports TrxClient
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+<Collection("UI")>
+Public Class StartTests
+
+    ''' <summary>The program's start: frmMain creates the shared objects and shows the panel.</summary>
+    <Fact>
+    Public Sub Start_BuildsSharedObjects_AndShowsTransceiver()
+        Ui(Sub() TrxClient.My.MyProject.Forms.frmMain.Show())
+        Assert.True(WaitFor(Function() TrxClient.My.MyProject.Forms.frmTransceiver.Visible))
+        Ui(Sub()
+               Dim Main As frmMain = TrxClient.My.MyProject.Forms.frmMain
+               Assert.NotNull(Main.oNetworkClient)
+               Assert.NotNull(Main.oAudioOut)
+               Assert.NotNull(Main.oKeyCW)
+               Assert.Same(Main, TrxClient.My.MyProject.Forms.frmTransceiver.MdiParent)
+               Assert.Equal(frmMain.eActiveChild.Transceiver, Main.ActiveChild)
+           End Sub)
+    End Sub
+
+End Class
