@@ -13,8 +13,8 @@ Public Class clsIniFile
         If FileLocation = FileLocation.UserEnvironment Then
             Dim Path As String = System.Reflection.Assembly.GetExecutingAssembly.Location
             ' InStrRev is 1-based and Substring is 0-based, so this keeps only the text after the
-            ' last backslash. For example, C:\Apps\Trx.Client.exe gives Trx.Client.exe.
-            Path = Path.Substring(InStrRev(Path, "\"))
+            ' last directory separator. For example, C:\Apps\Trx.Client.exe gives Trx.Client.exe.
+            Path = Path.Substring(InStrRev(Path, IO.Path.DirectorySeparatorChar))
             ' Everything from the first dot on is dropped, so Trx.Client.exe becomes Trx, and the
             ' file ends up at %USERPROFILE%\.Trx\Trx.ini.
             Path = Path.Substring(0, InStr(Path, ".") - 1)

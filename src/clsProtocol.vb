@@ -61,7 +61,7 @@ Public Class clsProtocol
         Dim lcFilename As String
 
         lcFilename = System.Reflection.Assembly.GetExecutingAssembly.Location
-        lcFilename = lcFilename.Substring(InStrRev(lcFilename, "\"))
+        lcFilename = lcFilename.Substring(InStrRev(lcFilename, IO.Path.DirectorySeparatorChar))
         ' Cuts at the first dot: "Client.exe" gives "Client".
         lcFilename = lcFilename.Substring(0, InStr(lcFilename, ".") - 1)
 

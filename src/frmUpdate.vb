@@ -214,8 +214,8 @@ Public Class frmUpdate
         'Pfad der Assembly - C:\...\Test.exe
         sTemp = System.Reflection.Assembly.GetExecutingAssembly.Location
 
-        'Letztes \ finden und alles davor ausschneiden - Test.exe
-        sTemp = sTemp.Substring(InStrRev(sTemp, "\"))
+        'Letzten Pfadtrenner finden und alles davor ausschneiden - Test.exe
+        sTemp = sTemp.Substring(InStrRev(sTemp, IO.Path.DirectorySeparatorChar))
 
         'Ab . löschen - Test
         sTemp = sTemp.Substring(0, InStr(sTemp, ".") - 1)

@@ -1,0 +1,114 @@
+Imports System.IO
+Imports System.Threading
+Imports TrxClient
+
+<Collection("UI")>
+Public Class HighSpeedTimerTests
+
+    ''' <summary>
+    ''' clsKeyCW counts 1 ms ticks: over a second they keep real time, and a tick held up for
+    ''' 300 ms is followed by the missed ones instead of losing them.
+    ''' </summary>
+    <Fact>
+    Public Sub Elapsed_KeepsOneTickPerMillisecond_CatchingUpAfterAStall()
+        Dim Ticks As Integer = 0
+        Dim Timer As New clsHighSpeedTimer(1, 1)
+        AddHandler Timer.Elapsed, Sub(sender, e)
+                                      If Interlocked.Increment(Ticks) = 100 Then Thread.Sleep(300)
+                                  End Sub
+        Dim Clock As Stopwatch = Stopwatch.StartNew
+        Timer.Start()
+        Thread.Sleep(1000)
+        Dim Count As Integer = Volatile.Read(Ticks)
+        Dim Ms As Long = Clock.ElapsedMilliseconds
+        Timer.Stop()
+        Timer.Dispose()
+        Assert.InRange(Count, CInt(Ms * 0.9), CInt(Ms * 1.1))
+    End Sub
+
+End Class
+
+<Collection("UI")>
+Public Class UploadDataTests
+
+    ''' <summary>
+    ''' A downloaded file arrives in blocks, its last 4 bytes the CRC-32 of the rest: a good buffer
+    ''' is written without them, one changed byte is refused as ChecksumError and writes nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub FileBufferCheckAndWriteFile_WritesGoodFile_RefusesChangedByte()
+        Dim Content(2999) As Byte
+        Call New Random(7).NextBytes(Content)
+        Dim Crc As UInteger = New clsCRC32(modDefinitions.CRC_Polynom).CalculateChecksum(Content, 0, Content.Length)
+        Dim Telegram() As Byte = Content.Concat(BitConverter.GetBytes(Crc)).ToArray
+        Dim Dir As String = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString)
+        Directory.CreateDirectory(Dir)
+
+        Assert.Equal(clsUploadData.enFileState.OK, Receive(Telegram, Path.Combine(Dir, "good.exe")))
+        Assert.Equal(Content, File.ReadAllBytes(Path.Combine(Dir, "good.exe")))
+
+        Telegram(1234) = Telegram(1234) Xor CByte(&H10)
+        Assert.Equal(clsUploadData.enFileState.ChecksumError, Receive(Telegram, Path.Combine(Dir, "bad.exe")))
+        Assert.False(File.Exists(Path.Combine(Dir, "bad.exe")))
+
+        ' The table and start/end values are those of the plain CRC-32 (check value of "123456789").
+        Assert.Equal(&HCBF43926UI, New clsCRC32(&HEDB88320UI).CalculateChecksum(Text.Encoding.ASCII.GetBytes("123456789"), 0, 9))
+    End Sub
+
+    ''' <summary>Hands Telegram to clsUploadData in 1 KB blocks, as the update download does.</summary>
+    Private Function Receive(ByVal Telegram() As Byte, ByVal FileName As String) As clsUploadData.enFileState
+        Assert.True(clsUploadData.FileBufferInit(1, Telegram.Length))
+        For Offset As Integer = 0 To Telegram.Length - 1 Step 1024
+            Dim Block() As Byte = Telegram.Skip(Offset).Take(1024).ToArray
+            Assert.True(clsUploadData.FileBufferAddData(Block))
+        Next
+        Return clsUploadData.FileBufferCheckAndWriteFile(FileName)
+    End Function
+
+End Class
+
+<Collection("UI")>
+Public Class IniFileTests
+
+    ''' <summary>
+    ''' Settings go through GetPrivateProfileString/WritePrivateProfileString: values are written,
+    ''' replaced and read back, keys and sections listed, a key and a section removed.
+    ''' </summary>
+    <Fact>
+    Public Sub IniFile_WritesReadsListsAndRemoves()
+        Dim Ini As New clsIniFile(clsIniFile.FileLocation.None) With {
+            .FileName = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString & ".ini")}
+        Dim Value As String = Nothing
+        Assert.True(Ini.SetInfoString("Audio", "Volume", "-2000"))
+        Assert.True(Ini.SetInfoString("Audio", "Mute", "1"))
+        Assert.True(Ini.SetInfoString("Station", "Call", "DL1ABC"))
+        Assert.True(Ini.SetInfoString("Audio", "Volume", "-1000"))
+
+        Assert.True(Ini.GetInfoString("Audio", "Volume", Value))
+        Assert.Equal("-1000", Value)
+        Assert.False(Ini.GetInfoString("Station", "Volume", Value))
+        Assert.Equal("", Value)
+        Assert.Equal({"Volume", "Mute"}, Keys(Ini, "Audio"))
+        Assert.Equal({"Audio", "Station"}, Sections(Ini))
+
+        Assert.True(Ini.RemoveInfoString("Audio", "Volume"))
+        Assert.Equal({"Mute"}, Keys(Ini, "Audio"))
+        Assert.True(Ini.RemoveSection("Audio"))
+        Assert.Equal({"Station"}, Sections(Ini))
+        Assert.True(Ini.GetInfoString("Station", "Call", Value))
+        Assert.Equal("DL1ABC", Value)
+    End Sub
+
+    Private Function Keys(ByVal Ini As clsIniFile, ByVal Section As String) As String()
+        Dim List() As String = Nothing
+        Assert.True(Ini.GetInfoStringArray(Section, List))
+        Return List
+    End Function
+
+    Private Function Sections(ByVal Ini As clsIniFile) As String()
+        Dim List() As String = Nothing
+        Assert.True(Ini.GetInfoSectionArray(List))
+        Return List
+    End Function
+
+End Class
