@@ -524,7 +524,9 @@ Friend Class frmSetup_FKeys
     End Sub
 
     Private Sub frmSetup_FKeys_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
-        ' Deletes the temp folder and every recording in it.
+        ' Deletes the temp folder and every recording in it. Mono disposes an MDI child twice, and
+        ' the folder is gone after the first time.
+        If TempDirInfo Is Nothing Then Exit Sub
         TempDirInfo.Delete(True)
         TempDirInfo = Nothing
 
