@@ -865,8 +865,8 @@ Friend Class clsNetworkClient
             Catch
             End Try
             If IsConnected() Then
-                TcpSocket.Disconnect(False)
                 TcpSocket.Shutdown(SocketShutdown.Both)
+                TcpSocket.Disconnect(False)
             End If
 
             TcpSocket.Close()
