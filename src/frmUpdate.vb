@@ -166,7 +166,7 @@ Public Class frmUpdate
                         Process.Start(Path, "/DIR=" & Chr(34) & System.IO.Path.GetDirectoryName(Application.ExecutablePath) & Chr(34))
                     Else
                         Btn_Exit.Enabled = False
-                        MsgBox(oLanguage.GetString("Download beendet !"), MsgBoxStyle.Exclamation)
+                        MsgBox(oLanguage.GetString("Download beendet!"), MsgBoxStyle.Exclamation)
                     End If
 
                     frmMain.Close()
