@@ -253,8 +253,8 @@ Friend Class clsNetworkClient
         If IP.Address = String.Empty Then
             If Not TcpSocket Is Nothing Then
                 If IsConnected() Then
-                    TcpSocket.Disconnect(False)
                     TcpSocket.Shutdown(SocketShutdown.Both)
+                    TcpSocket.Disconnect(False)
                 End If
                 TcpSocket.Close()
             End If
@@ -272,8 +272,8 @@ Friend Class clsNetworkClient
                     _lastSelectHostIP = SelectHostIP
                     If TcpSocket IsNot Nothing Then
                         If IsConnected() Then
-                            TcpSocket.Disconnect(False)
                             TcpSocket.Shutdown(SocketShutdown.Both)
+                            TcpSocket.Disconnect(False)
                         End If
                         TcpSocket.Close()
                     End If
@@ -385,15 +385,17 @@ Friend Class clsNetworkClient
 
                     '## Finish
                 Case enWaitAndConnect_State.Finish
-                    ' The UDP client is closed and the readers are aborted before Connect(False)
-                    ' is raised. No receive event can follow the disconnect event.
-                    UdpClose()
+                    ' The readers are aborted and the UDP client is closed before Connect(False)
+                    ' is raised. No receive event can follow the disconnect event. The UDP reader
+                    ' is aborted while it still waits on its client: without one it spins on
+                    ' exceptions, and aborting it then ends the process under Mono.
                     If Not (IsNothing(thReadTcpData)) Then
                         thReadTcpData.Abort()
                     End If
                     If Not (IsNothing(thReadUdpData)) Then
                         thReadUdpData.Abort()
                     End If
+                    UdpClose()
 
                     ' Reset here so evUdpAvialable fires again on the next connection.
                     lcUdpAvilable = False
@@ -849,8 +851,6 @@ Friend Class clsNetworkClient
     Friend Sub Close()
         If Not IsNothing(TcpSocket) Then
 
-            UdpClose()
-
             Try
                 thWaitAndCheckConnect.Abort()
             Catch
@@ -864,6 +864,8 @@ Friend Class clsNetworkClient
                 thReadUdpData.Abort()
             Catch
             End Try
+
+            UdpClose()
             If IsConnected() Then
                 TcpSocket.Shutdown(SocketShutdown.Both)
                 TcpSocket.Disconnect(False)

@@ -1,0 +1,254 @@
+Imports System.Collections.Concurrent
+Imports System.Windows.Forms
+Imports TrxClient
+
+''' <summary>
+''' The client's own classes against the running stand-in station server: frmMain connects to it
+''' through its station list, as frmStationList selects a station; logins and commands go out as the
+''' forms send them, and the asserts read what frmMain's shared objects show from the answers.
+''' The tests share frmMain's connection to the class's server (ServerTestsStation).
+''' </summary>
+<Collection("UI")>
+Public Class ServerTests
+    Implements IClassFixture(Of ServerTestsStation)
+
+    Private ReadOnly Server As StationServer
+
+    Public Sub New(ByVal Station As ServerTestsStation)
+        Server = Station.Server
+        Ui(Sub() Main.Show())
+    End Sub
+
+    ''' <summary>The program's frmMain; only on the UI thread (My.Forms is per thread).</summary>
+    Private Shared ReadOnly Property Main As frmMain
+        Get
+            Return TrxClient.My.MyProject.Forms.frmMain
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Login with a wrong password is refused (frmLogin shows why, the client stays logged out);
+    ''' the right one logs in: the own record carries the call and the listener state.
+    ''' </summary>
+    <Fact>
+    Public Sub Login_WrongPassword_IsRefused_RightPassword_LogsIn()
+        Connect()
+        ' From logged out: a user already logged in logs out first, as with the menu.
+        If Ui(Function() Main.Logout_Item.Enabled) Then
+            Ui(Sub() Main.Logout_Item.PerformClick())
+            Assert.True(WaitFor(Function() Main.oClientInfo.MyState = clsClientInfo.eClientState.Logout), "no logout")
+        End If
+        Dim Login As frmLogin = Ui(Function()
+                                       Dim f As New frmLogin
+                                       f.TBox_Call.Text = "DL1TST"
+                                       f.Show()
+                                       f.TBox_Password.Text = "9999"
+                                       f.Btn_OK.PerformClick()
+                                       Return f
+                                   End Function)
+        Try
+            Assert.True(WaitFor(Function() Login.Pan_Result.Visible), "no login result shown")
+            Ui(Sub()
+                   ' DL1TST has a mail address: a new password may be requested.
+                   Assert.True(Login.Lab_PwdRequest.Visible)
+                   Assert.Equal(0, CInt(Main.oClientInfo.MyState And (clsClientInfo.eClientState.ActiveUser Or clsClientInfo.eClientState.SWL_Passive)))
+                   Assert.Equal(String.Empty, Main.oClientInfo.MyUserCall)
+                   Assert.False(Main.Logout_Item.Enabled)
+               End Sub)
+
+            ' As the user goes on: OK takes the message away, then the right password.
+            Ui(Sub()
+                   Login.Btn_OK.PerformClick()
+                   Login.TBox_Password.Text = "1234"
+                   Login.Btn_OK.PerformClick()
+               End Sub)
+            Assert.True(WaitFor(Function() Main.oClientInfo.MyState = clsClientInfo.eClientState.SWL_Passive), "not logged in: " & Server.Log)
+            Assert.True(WaitFor(Function() Login.IsDisposed OrElse Not Login.Visible), "frmLogin stays open after a good login")
+            Ui(Sub()
+                   Assert.Equal("DL1TST", Main.oClientInfo.MyUserCall)
+                   Assert.Equal(clsClientInfo.eClientState.OP, Main.oClientInfo.MyMaxState)
+                   Assert.True(Main.Logout_Item.Enabled)
+               End Sub)
+        Finally
+            Ui(Sub() If Not Login.IsDisposed Then Login.Close())
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The operator's key press (as frmTransceiver's buttons send it) comes back as the state:
+    ''' the mode on the panel's interface and in the logbook's current QSO data.
+    ''' </summary>
+    <Fact>
+    Public Sub KeyPressed_CW_ChangesModeInStateSentBack()
+        Connect()
+        BecomeOperator()
+        Assert.Equal(eMode.USB, Ui(Function() Main.oCatInterface.Mode))
+
+        Ui(Sub() Main.oNetworkClient.SendDataTCP(8, CUInt(eKey.CW).ToString))
+
+        Assert.True(WaitFor(Function() Main.oCatInterface.Mode = eMode.CW), "mode not changed: " & Server.Log)
+        Ui(Sub() Assert.Equal(eMode.CW, Main.oLogInterface.Mode))
+    End Sub
+
+    ''' <summary>
+    ''' PTT from the button reaches the station in the transmit blocks: the state sent back shows
+    ''' the transmitter on, and off again after release.
+    ''' </summary>
+    <Fact>
+    Public Sub ButtonPTT_KeysTheStation_ReleaseUnkeys()
+        Connect()
+        BecomeOperator()
+        ' frmTransceiver releases PTT for the operator with EnablePTT from the station.
+        Assert.True(WaitFor(Function() Main.oPTT.Enable), "PTT not enabled for the operator")
+
+        Dim Keyed As Boolean = False
+        Dim OnState As clsCatInterface.evTrxStateEventHandler = Sub(State As Byte) If State = 2 Then Keyed = True
+        Ui(Sub() AddHandler Main.oCatInterface.evTrxState, OnState)
+        Try
+            Ui(Sub() Main.oPTT.ButtonPTT = True)
+            Assert.True(WaitFor(Function() Keyed), "station did not transmit: " & Server.Log)
+
+            Ui(Sub() Main.oPTT.ButtonPTT = False)
+            Assert.True(WaitFor(Function() Main.oCatInterface.TrxState <> 2), "station still transmits")
+        Finally
+            Ui(Sub()
+                   Main.oPTT.ButtonPTT = False
+                   RemoveHandler Main.oCatInterface.evTrxState, OnState
+               End Sub)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A QSO logged as frmLogbuch sends it (20 fields) is in the next page of the logbook.
+    ''' A client of its own, logged in as the listener, so that frmMain is not needed.
+    ''' </summary>
+    <Fact>
+    Public Sub LoggedQso_ComesBackInNextPage()
+        Dim Received As New BlockingCollection(Of KeyValuePair(Of Byte, String))
+        Dim Owner As Form = Nothing
+        Dim Client As clsNetworkClient = Nothing
+        Ui(Sub()
+               Owner = New Form
+               Dim h As IntPtr = Owner.Handle
+               Client = New clsNetworkClient(Owner, False, CryptKey_TCP)
+               AddHandler Client.ReceiveDataTCP, Sub(Command As Byte, Data As String) Received.Add(New KeyValuePair(Of Byte, String)(Command, Data))
+               Client.StartConnect(New clsNetworkClient.strucIpAddress With {.Address = "127.0.0.1", .Port = CUInt(Server.Port), .Type = clsNetworkClient.enIpType.IPv4})
+           End Sub)
+        Try
+            NextOf(Received, eTeleDef.ConnectInfo2Client)
+            Client.SendDataTCP(eTeleDef.LoginRequest, CByte(eLoginComand.CompleteWithPassword).ToString, "DL2SWL", Asc(" ").ToString, New clsSimpleCrypt(CryptKey_Pwd).EnCrypt2String("5678"))
+            Dim Result As eLoginResult = CType(CInt(NextOf(Received, eTeleDef.LoginResult)), eLoginResult)
+            Assert.True(Result = eLoginResult.OK_NormalLogin OrElse Result = eLoginResult.First_NormalLogin, "login: " & Result.ToString)
+
+            Dim QsoTime As New Date(2024, 5, 1, 12, 30, 0, DateTimeKind.Utc)
+            Client.SendDataTCP(eTeleDef.LoggingData,
+                               "DL2SWL",
+                               HexDate(QsoTime),
+                               "" & ";" & "DL9XYZ" & ";" & "P",
+                               "59" & ";" & "57",
+                               "Hans" & ";" & "Berlin" & ";" & "JO62QM",
+                               "Test QSO",
+                               "1420000;USB;D01;50 %;Dipol;-1;-1;0;-1")
+            NextOf(Received, eTeleDef.LoggingFinished)
+
+            ' The logbook window opens its view: all QSOs, 20 lines.
+            Client.SendDataTCP(eTeleDef.LogViewStatus, "1", "20")
+            Dim Line As New clsStringSplit(NextOf(Received, eTeleDef.LogData), ";"c)
+            Assert.Equal("1", Line.GetStr(0))
+            Assert.Equal(HexDate(QsoTime), Line.GetStr(3))
+            Assert.Equal("DL9XYZ", Line.GetStr(5))
+            Assert.Equal("P", Line.GetStr(6))
+            Assert.Equal("DL2SWL", Line.GetStr(7))
+            Assert.Equal("59", Line.GetStr(8))
+            Assert.Equal("57", Line.GetStr(9))
+            Assert.Equal("Hans", Line.GetStr(10))
+            Assert.Equal("JO62QM", Line.GetStr(13))
+            Assert.Equal("Test QSO", Line.GetStr(14))
+            Assert.Equal("1420000", Line.GetStr(15))
+            Assert.Equal("USB", Line.GetStr(16))
+            Assert.Equal("True", Line.GetStr(20))
+            Assert.Equal("False", Line.GetStr(21))
+            Assert.Equal("True", Line.GetStr(22))
+        Finally
+            Ui(Sub()
+                   Client.Close()
+                   Owner.Dispose()
+               End Sub)
+        End Try
+    End Sub
+
+    ' ---------------------------------------------------------------------------------------------
+
+    ''' <summary>
+    ''' Adds the stand-in to the station list and selects it, as frmStationList does; frmMain
+    ''' connects. Waits until the station's first state telegram is in. Once connected, stays so.
+    ''' </summary>
+    Private Sub Connect()
+        If Ui(Function() Main.oNetworkClient.IsConnected AndAlso Main.oClientInfo.MyID > 0 AndAlso Main.oNetworkClient.RemoteIP.Port = CUInt(Server.Port)) Then Exit Sub
+        Ui(Sub()
+               Dim Station As clsStationList.strucStationData
+               Station.ID = Main.oStationList.GetNewGUID
+               Station.Name = "Stand-in"
+               Station.LogBook = String.Empty
+               Station.IP.Address = "127.0.0.1"
+               Station.IP.Port = CUInt(Server.Port)
+               Station.IP.Type = clsNetworkClient.enIpType.IPv4
+               Main.oStationList.SelectedStation = Main.oStationList.SetStation(Station)
+           End Sub)
+        Assert.True(WaitFor(Function() Main.oNetworkClient.IsConnected AndAlso Main.oClientInfo.MyID > 0 _
+                                AndAlso Main.oClientInfo.IsExist(Main.oClientInfo.MyID) AndAlso Main.oCatInterface.Connect, 20000),
+                    "frmMain not connected: " & Server.Log)
+    End Sub
+
+    ''' <summary>Login as frmLogin sends it, then the operator mode as frmTransceiver sends it.</summary>
+    Private Sub BecomeOperator()
+        If Ui(Function() Main.oClientInfo.MyState = clsClientInfo.eClientState.OP) Then Exit Sub
+        If Ui(Function() Main.oClientInfo.MyState <> clsClientInfo.eClientState.SWL_Passive) Then Ui(Sub() Main.oNetworkClient.SendDataTCP(eTeleDef.LoginRequest, CByte(eLoginComand.CompleteWithPassword).ToString, "DL1TST", Asc(" ").ToString, New clsSimpleCrypt(CryptKey_Pwd).EnCrypt2String("1234")))
+        Assert.True(WaitFor(Function() Main.oClientInfo.MyState = clsClientInfo.eClientState.SWL_Passive AndAlso Main.oClientInfo.MyMaxState = clsClientInfo.eClientState.OP), "login failed: " & Server.Log)
+        Ui(Sub() Main.oNetworkClient.SendDataTCP(5, 1.ToString, Main.oClientInfo.MyUserCall, CInt(Main.oClientInfo.MyMaxState).ToString, String.Empty, CInt(Main.oAudioOut.DelayMode).ToString))
+        Assert.True(WaitFor(Function() Main.oClientInfo.MyState = clsClientInfo.eClientState.OP AndAlso Main.oCatInterface.EnablePTT), "not operator: " & Server.Log)
+    End Sub
+
+    ''' <summary>The data of the next telegram Command, skipping others; fails after 10 s.</summary>
+    Private Function NextOf(ByVal Received As BlockingCollection(Of KeyValuePair(Of Byte, String)), ByVal Command As eTeleDef) As String
+        Dim Clock As Stopwatch = Stopwatch.StartNew
+        Dim Item As KeyValuePair(Of Byte, String)
+        Do While Received.TryTake(Item, CInt(Math.Max(0, 10000 - Clock.ElapsedMilliseconds)))
+            If Item.Key = Command Then Return Item.Value
+        Loop
+        Throw New Xunit.Sdk.XunitException("no " & Command.ToString & " telegram: " & Server.Log)
+    End Function
+
+    ''' <summary>Dates travel as the 8 bytes of ToOADate in hex (frmLogbuch's DoubleToHexString).</summary>
+    Private Shared Function HexDate(ByVal Value As Date) As String
+        Return String.Concat(BitConverter.GetBytes(Value.ToOADate).Select(Function(b) b.ToString("X2")))
+    End Function
+
+End Class
+
+''' <summary>
+''' The stand-in server of ServerTests. At the end the server goes first, so that frmMain sees the
+''' connection drop, then the empty address stops frmMain's reconnecting.
+''' </summary>
+Public Class ServerTestsStation
+    Implements IDisposable
+
+    Friend ReadOnly Server As New StationServer
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Server.Dispose()
+        WaitFor(Function() Not TrxClient.My.MyProject.Forms.frmMain.oCatInterface.Connect)
+        Ui(Sub()
+               Dim Main As frmMain = TrxClient.My.MyProject.Forms.frmMain
+               Main.oNetworkClient.StartConnect(New clsNetworkClient.strucIpAddress With {.Address = String.Empty})
+               Main.oStationList.SelectedStation = String.Empty
+           End Sub)
+        ' 500 ms later the connect thread of the empty address starts, closes the socket and ends.
+        Dim Field As Reflection.FieldInfo = GetType(clsNetworkClient).GetField("thWaitAndCheckConnect", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Threading.Thread.Sleep(600)
+        WaitFor(Function()
+                    Dim t As Threading.Thread = CType(Field.GetValue(TrxClient.My.MyProject.Forms.frmMain.oNetworkClient), Threading.Thread)
+                    Return t Is Nothing OrElse Not t.IsAlive
+                End Function)
+    End Sub
+End Class
