@@ -9,6 +9,6 @@ for out in src/bin/Debug/net48 tests/TrxClient.Tests/bin/Debug/net48; do
     gcc -shared -fPIC -O2 -o "$out/libtrxwinapi.so" stubs/WinApi/winapi.c -lX11
 done
 # The tests keep their settings in a folder of their own.
-export USERPROFILE="$(mktemp -d)" MONO_IOMAP=all
+export USERPROFILE="$(mktemp -d)" MONO_IOMAP=all MONO_WINFORMS_XIM_STYLE=disabled
 cd tests/TrxClient.Tests/bin/Debug/net48
 mono "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" TrxClient.Tests.dll -noshadow -parallel none "$@"
