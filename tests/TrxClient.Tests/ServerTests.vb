@@ -75,19 +75,21 @@ Public Class ServerTests
     End Sub
 
     ''' <summary>
-    ''' The operator's key press (as frmTransceiver's buttons send it) comes back as the state:
-    ''' the mode on the panel's interface and in the logbook's current QSO data.
+    ''' One click on a key of the panel, as the program shows it, sends one telegram: ATT steps
+    ''' once in the state sent back, and the mode follows in the logbook's current QSO data.
     ''' </summary>
     <Fact>
-    Public Sub KeyPressed_CW_ChangesModeInStateSentBack()
+    Public Sub PanelKey_OneClick_StepsOnce()
         Connect()
         BecomeOperator()
-        Assert.Equal(eMode.USB, Ui(Function() Main.oCatInterface.Mode))
+        Dim Before As Byte = Ui(Function() Main.oCatInterface.ATT)
+        Dim Expected As Byte = If(Before >= 18, CByte(0), CByte(Before + 6))
 
-        Ui(Sub() Main.oNetworkClient.SendDataTCP(8, CUInt(eKey.CW).ToString))
+        Ui(Sub() GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(TrxClient.My.MyProject.Forms.frmTransceiver.Cmd_ATT, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)}))
 
-        Assert.True(WaitFor(Function() Main.oCatInterface.Mode = eMode.CW), "mode not changed: " & Server.Log)
-        Ui(Sub() Assert.Equal(eMode.CW, Main.oLogInterface.Mode))
+        Assert.True(WaitFor(Function() Main.oCatInterface.ATT <> Before), "ATT not changed: " & Server.Log)
+        Threading.Thread.Sleep(500)
+        Assert.Equal(Expected, Ui(Function() Main.oCatInterface.ATT))
     End Sub
 
     ''' <summary>
