@@ -350,6 +350,7 @@ Friend Class frmLogbuch
         End If
         CBox_OP_QSL.Enabled = Enabled
         Btn_Log.Enabled = (bMenueEnabled And (oClientInfo.MyState = clsClientInfo.eClientState.OP))
+        Btn_Richtung.Enabled = (bMenueEnabled And (oClientInfo.MyState = clsClientInfo.eClientState.OP))
 
         If bMenueEnabled Then
             LabelColor = Color.Black

@@ -74,6 +74,17 @@ Public Class NetworkTests
            End Sub)
     End Sub
 
+    ''' <summary>The panel shows the station's device name again after a reconnect.</summary>
+    <Fact>
+    Public Sub Reconnect_ShowsDeviceNameAgain()
+        Dim Panel As frmTransceiver = Ui(Function() TrxClient.My.MyProject.Forms.frmTransceiver)
+        Tcp(eTeleDef.RxDataTele, RxData(14200000UI, eMode.USB))
+        Raise("EventConnect", False)
+        Ui(Sub() Assert.False(Panel.Lab_Device_Name.Visible))
+        Tcp(eTeleDef.RxDataTele, RxData(14200000UI, eMode.USB))
+        Ui(Sub() Assert.True(Panel.Lab_Device_Name.Visible))
+    End Sub
+
     ''' <summary>The memory list: the 12 channels as the station sends them.</summary>
     <Fact>
     Public Sub MemoryList_FillsMemory()
@@ -168,7 +179,8 @@ Public Class NetworkTests
 
     ''' <summary>
     ''' A QSO recording on the transceiver panel holds the receive audio that came in, byte for
-    ''' byte, behind its WAV header.
+    ''' byte, behind its WAV header; the CW keyer's blocks, which run in CW while it does not
+    ''' transmit, stay out.
     ''' </summary>
     <Fact>
     Public Sub RecordedQso_HoldsReceivedAudio()
@@ -182,9 +194,11 @@ Public Class NetworkTests
             Ui(Sub()
                    Assert.Equal(frmMain.eActiveChild.Transceiver, Main.ActiveChild)
                    Main.oAudioRecord.Open(FileName, Main.WaveFormatType, False)
+                   Main.oKeyCW.Enable = True
                End Sub)
             For n As Integer = 0 To Blocks.Count - 1
                 Udp(Scramble(CULng(n + 1), Blocks(n)))
+                Threading.Thread.Sleep(200)
             Next
             Ui(Sub() Main.oAudioRecord.Close())
 
@@ -194,7 +208,10 @@ Public Class NetworkTests
             Assert.Equal(Expected.Length, BitConverter.ToInt32(Wav, 40))
             Assert.Equal(Expected, Wav.Skip(44).ToArray)
         Finally
-            Ui(Sub() Main.oAudioRecord.Close())
+            Ui(Sub()
+                   Main.oKeyCW.Enable = False
+                   Main.oAudioRecord.Close()
+               End Sub)
             File.Delete(FileName)
         End Try
     End Sub
