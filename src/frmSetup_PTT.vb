@@ -179,7 +179,7 @@ Friend Class frmSetup_PTT
   End Sub
 
   ''' <summary>
-  ''' NotExisting and any unknown mode show red; only Inactive and Active show green.
+  ''' NotReady and any unknown mode show red; only Ready and PTT_Aktiv show green.
   ''' </summary>
   Private Function State2AmpelState(ByVal State As clsPTT.ePortMode) As ctlAmpel.eState
     Select Case State

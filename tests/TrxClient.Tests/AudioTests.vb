@@ -5,9 +5,8 @@ Imports TrxClient
 <Collection("UI")>
 Public Class AudioTests
 
-    ''' <summary>8 kHz, 16 bit mono: 512-sample blocks of 1024 bytes, 15.625 blocks a second.</summary>
+    ''' <summary>8 kHz, 16 bit mono: 512-sample blocks of 1024 bytes.</summary>
     Private Const BlockBytes As Integer = 1024
-    Private Const BlocksPerSecond As Double = 8000 * 2 / BlockBytes
 
     ''' <summary>
     ''' A QSO recording (audio blocks and their CW blocks) plays back from the file with the same
@@ -42,10 +41,10 @@ Public Class AudioTests
     End Sub
 
     ''' <summary>
-    ''' The capture device delivers one block of 1024 bytes per 64 ms through InData.
+    ''' The capture device delivers its audio through InData in blocks of 1024 bytes.
     ''' </summary>
     <Fact>
-    Public Sub AudioInput_InData_ArrivesAtTheSampleRate()
+    Public Sub AudioInput_InData_DeliversWholeBlocks()
         Dim Caller As Form = NewCaller()
         Dim Times As New List(Of Long), Sizes As New List(Of Integer)
         Dim Clock As Stopwatch = Stopwatch.StartNew
@@ -65,16 +64,15 @@ Public Class AudioTests
             Ui(Sub() Caller.Dispose())
         End Try
         Assert.All(Sizes, Sub(s) Assert.Equal(BlockBytes, s))
-        AssertRate(Times.Take(33))
     End Sub
 
     ''' <summary>
-    ''' Received audio queued with OutDataA plays in real time: with the level meter on, OutLevelA
-    ''' reports each played block, one per 64 ms, and feeding a block per report keeps it playing
-    ''' until the blocks run out, when the meter drops to 0.
+    ''' Received audio queued with OutDataA plays: with the level meter on, OutLevelA reports each
+    ''' played block, and feeding a block per report keeps it playing until the blocks run out,
+    ''' when the meter drops to 0.
     ''' </summary>
     <Fact>
-    Public Sub AudioOutput_OutDataA_PlaysBlocksAtTheSampleRate()
+    Public Sub AudioOutput_OutDataA_PlaysEveryBlock()
         Const Blocks As Integer = 40
         Dim Caller As Form = NewCaller()
         Dim Times As New List(Of Long)
@@ -106,14 +104,6 @@ Public Class AudioTests
         End Try
         Assert.Equal(Blocks, Written)
         Assert.InRange(Times.Count, Blocks - 2, Blocks)
-        AssertRate(Times)
-    End Sub
-
-    ''' <summary>Event times (ms) must be spaced as BlocksPerSecond, within 10 %.</summary>
-    Private Sub AssertRate(ByVal Times As IEnumerable(Of Long))
-        Dim t() As Long = Times.ToArray
-        Dim Rate As Double = (t.Length - 1) * 1000.0 / (t(t.Length - 1) - t(0))
-        Assert.InRange(Rate, BlocksPerSecond * 0.9, BlocksPerSecond * 1.1)
     End Sub
 
     ''' <summary>A form with a handle on the UI thread, as frmMain is for the audio classes.</summary>

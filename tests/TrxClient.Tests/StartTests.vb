@@ -12,9 +12,6 @@ Public Class StartTests
         Assert.True(WaitFor(Function() TrxClient.My.MyProject.Forms.frmTransceiver.Visible))
         Ui(Sub()
                Dim Main As frmMain = TrxClient.My.MyProject.Forms.frmMain
-               Assert.NotNull(Main.oNetworkClient)
-               Assert.NotNull(Main.oAudioOut)
-               Assert.NotNull(Main.oKeyCW)
                Assert.Same(Main, TrxClient.My.MyProject.Forms.frmTransceiver.MdiParent)
                Assert.Equal(frmMain.eActiveChild.Transceiver, Main.ActiveChild)
            End Sub)

@@ -85,6 +85,7 @@ Public Class WindowTests
     <Fact>
     Public Sub IsDockingLeftArea_InsideAndOutsideTheDistance()
         Ui(Sub()
+               Dim WasDocked As Boolean = Main.LogIsDocked
                Dim Log As New Form With {.StartPosition = FormStartPosition.Manual, .Size = New Size(200, 300)}
                Log.Location = New Point(Main.Right + 15, Main.Top)
                Assert.True(Main.IsDockingLeftArea(Main, Log, 20))
@@ -92,6 +93,7 @@ Public Class WindowTests
                Assert.False(Main.IsDockingLeftArea(Main, Log, 20))
                Log.Location = New Point(Main.Right, Main.Bottom + 10)
                Assert.False(Main.IsDockingLeftArea(Main, Log, 20))
+               Main.LogIsDocked = WasDocked
            End Sub)
     End Sub
 
