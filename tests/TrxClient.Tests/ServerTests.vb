@@ -13,9 +13,11 @@ Public Class ServerTests
     Implements IClassFixture(Of ServerTestsStation)
 
     Private ReadOnly Server As StationServer
+    Private ReadOnly TxWav As String
 
     Public Sub New(ByVal Station As ServerTestsStation)
         Server = Station.Server
+        TxWav = Station.TxWav
         Ui(Sub() Main.Show())
     End Sub
 
@@ -118,6 +120,48 @@ Public Class ServerTests
                    RemoveHandler Main.oCatInterface.evTrxState, OnState
                End Sub)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' A clip played on the panel while PTT is held goes on air: its samples, not silence, are in
+    ''' the station's transmit audio.
+    ''' </summary>
+    <Fact>
+    Public Sub PlayedClip_WithPTT_ReachesTheStation()
+        Connect()
+        BecomeOperator()
+        Assert.True(WaitFor(Function() Main.oPTT.Enable), "PTT not enabled for the operator")
+        Dim Clip As String = IO.Path.Combine(IO.Path.GetTempPath, "TrxClip_" & Guid.NewGuid.ToString("N") & ".wav")
+        Dim Recorder As New clsAudioRecord
+        Recorder.Open(Clip, WaveFormatType.WAVE_FORMAT_08M16, False)
+        For Block As Integer = 0 To 7
+            Dim Audio(1023) As Byte
+            For i As Integer = 0 To 511
+                BitConverter.GetBytes(CShort(8000 * Math.Sin(2 * Math.PI * i / 8))).CopyTo(Audio, 2 * i)
+            Next
+            Recorder.PutData(Audio)
+        Next
+        Recorder.Close()
+        Dim WasOpen As Boolean = Ui(Function() Main.oAudioOut.IsOpen)
+        Try
+            Ui(Sub()
+                   If Not WasOpen Then Assert.True(Main.oAudioOut.OpenDevice(0, Main.WaveFormatType))
+                   Main.oPTT.ButtonPTT = True
+                   Main.oAudioOut.PlayStart(clsAudioRecord.eRecorderMode.Fone, Clip, "F1")
+               End Sub)
+            Assert.True(WaitFor(Function() Main.oAudioOut.PlayFileData), "clip does not play")
+            Assert.True(WaitFor(Function() Not Main.oAudioOut.PlayFileData), "clip does not end")
+        Finally
+            Ui(Sub()
+                   Main.oPTT.ButtonPTT = False
+                   If Not WasOpen Then Main.oAudioOut.Close()
+               End Sub)
+            IO.File.Delete(Clip)
+        End Try
+        Threading.Thread.Sleep(500)
+        Dim Wav() As Byte = IO.File.ReadAllBytes(TxWav)
+        Dim Peak As Integer = Enumerable.Range(0, (Wav.Length - 44) \ 2).Max(Function(i) Math.Abs(CInt(BitConverter.ToInt16(Wav, 44 + 2 * i))))
+        Assert.True(Peak > 4000, "no clip in the transmit audio, peak " & Peak.ToString & ": " & Server.Log)
     End Sub
 
     ''' <summary>
@@ -229,16 +273,25 @@ Public Class ServerTests
 End Class
 
 ''' <summary>
-''' The stand-in server of ServerTests. At the end the server goes first, so that frmMain sees the
-''' connection drop, then the empty address stops frmMain's reconnecting.
+''' The stand-in server of ServerTests, writing what is transmitted to TxWav. At the end the server
+''' goes first, so that frmMain sees the connection drop, then the empty address stops frmMain's
+''' reconnecting.
 ''' </summary>
 Public Class ServerTestsStation
     Implements IDisposable
 
-    Friend ReadOnly Server As New StationServer
+    Friend ReadOnly Server As StationServer
+    Friend ReadOnly TxWav As String = IO.Path.Combine(IO.Path.GetTempPath, "TrxTx_" & Guid.NewGuid.ToString("N") & ".wav")
+
+    Public Sub New()
+        Environment.SetEnvironmentVariable("TRX_SERVER_TX_WAV", TxWav)
+        Server = New StationServer
+        Environment.SetEnvironmentVariable("TRX_SERVER_TX_WAV", Nothing)
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Server.Dispose()
+        IO.File.Delete(TxWav)
         WaitFor(Function() Not TrxClient.My.MyProject.Forms.frmMain.oCatInterface.Connect)
         Ui(Sub()
                Dim Main As frmMain = TrxClient.My.MyProject.Forms.frmMain
