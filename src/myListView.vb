@@ -27,7 +27,7 @@ Public Class myListView
     End Property
 
     Private Function GetVisibleLines() As Integer
-        If Me.Handle.Equals(IntPtr.Zero) = False Then
+        If Me.IsHandleCreated Then
             Dim iLines As Integer = SendMessage(Me.Handle, LVM_GETCOUNTPERPAGE, 0, 0)
             ' Any non-positive answer becomes -1, so callers must handle -1 as well as a real
             ' count.

@@ -4,14 +4,16 @@
  * through the <dllmap> lines in the program's app.config (TrxClient.exe.config).
  *
  *   kernel32  GetPrivateProfileStringA / WritePrivateProfileStringA  real INI file reads/writes
- *   user32    GetAsyncKeyState    key / mouse button state from the X server ($DISPLAY)
- *   user32    RegisterHotKey / UnregisterHotKey / SendMessageA / GetForegroundWindow
+ *   user32    GetAsyncKeyState    key / left mouse button state from the X server ($DISPLAY)
+ *   user32    GetForegroundWindow the Form whose top-level X window has the keyboard focus
+ *   user32    SendMessageA        LVM_GETCOUNTPERPAGE: rows that fit in a ListView, asked of Mono
+ *   user32    RegisterHotKey / UnregisterHotKey
  *   uxtheme   SetWindowTheme      dwmapi  DwmIsCompositionEnabled
  *   shell32   SHFileOperation     deletes the files named in pFrom
- *   winmm     timeGetTime         milliseconds from a monotonic clock
  *
  * Build: gcc -shared -fPIC -O2 -o <out>/libtrxwinapi.so stubs/WinApi/winapi.c -lX11
  */
+#include <dlfcn.h>
 #include <errno.h>
 #include <pthread.h>
 #include <stdint.h>
@@ -19,7 +21,6 @@
 #include <stdlib.h>
 #include <string.h>
 #include <strings.h>
-#include <time.h>
 #include <unistd.h>
 #include <X11/Xlib.h>
 #include <X11/keysym.h>
@@ -316,12 +317,12 @@ int64_t GetAsyncKeyState(int64_t vKey)
             XNextEvent(x_dpy, &ev);
             if (ev.type == MappingNotify) XRefreshKeyboardMapping(&ev.xmapping);
         }
-        if (vk == 0x01 || vk == 0x02 || vk == 0x04) {      /* VK_LBUTTON, VK_RBUTTON, VK_MBUTTON */
+        if (vk == 0x01) {                                  /* VK_LBUTTON */
             Window root, child;
             int rx, ry, wx, wy;
             unsigned int mask = 0;
             XQueryPointer(x_dpy, DefaultRootWindow(x_dpy), &root, &child, &rx, &ry, &wx, &wy, &mask);
-            down = (mask & (vk == 0x01 ? Button1Mask : vk == 0x02 ? Button3Mask : Button2Mask)) != 0;
+            down = (mask & Button1Mask) != 0;
         } else {
             if (vk == 0x20) sym = XK_space;                              /* VK_SPACE */
             else if (vk >= 0x70 && vk <= 0x87) sym = XK_F1 + (vk - 0x70);  /* VK_F1..VK_F24 */
@@ -341,10 +342,80 @@ int64_t GetAsyncKeyState(int64_t vKey)
 int RegisterHotKey(void *hWnd, int id, int fsModifiers, int vk) { return 1; }
 int UnregisterHotKey(void *hWnd, int id) { return 1; }
 
-/* No native window messages: LVM_GETCOUNTPERPAGE gets 0, which the callers treat as unknown. */
-int SendMessageA(void *hWnd, int uMsg, int wParam, int lParam) { return 0; }
+/* Mono draws the ListView itself, so the rows per page are asked of the running Mono through its
+ * embedding functions: the height of the list's item area, less the column header when shown,
+ * divided by the list's row height (ListView.item_size). An empty list has no row height in Mono
+ * yet; then the header's height stands for it (Mono makes it a little taller than a row), so the
+ * count fits. Other messages get 0. */
+#define LVM_GETCOUNTPERPAGE 0x1028
 
-int GetForegroundWindow(void) { return 0; }
+static void *mono_fn(const char *name) { return dlsym(RTLD_DEFAULT, name); }
+
+int SendMessageA(void *hWnd, int uMsg, int wParam, int lParam)
+{
+    void *(*image_loaded)(const char *) = mono_fn("mono_image_loaded");
+    void *(*class_from_name)(void *, const char *, const char *) = mono_fn("mono_class_from_name");
+    void *(*method_from_name)(void *, const char *, int) = mono_fn("mono_class_get_method_from_name");
+    void *(*invoke)(void *, void *, void **, void **) = mono_fn("mono_runtime_invoke");
+    void *(*isinst)(void *, void *) = mono_fn("mono_object_isinst");
+    void *(*field_from_name)(void *, const char *) = mono_fn("mono_class_get_field_from_name");
+    void (*field_value)(void *, void *, void *) = mono_fn("mono_field_get_value");
+    void *image, *control, *listview, *list, *items = NULL, *header = NULL, *args[1] = { &hWnd };
+    int32_t row[2] = { 0, 0 }, items_bounds[4] = { 0 }, header_bounds[4] = { 0 };
+    unsigned char header_visible = 0;
+
+    if (uMsg != LVM_GETCOUNTPERPAGE || !image_loaded || !(image = image_loaded("System.Windows.Forms")))
+        return 0;
+    control = class_from_name(image, "System.Windows.Forms", "Control");
+    listview = class_from_name(image, "System.Windows.Forms", "ListView");
+    list = invoke(method_from_name(control, "FromHandle", 1), NULL, args, NULL);
+    if (!list || !isinst(list, listview)) return 0;
+    field_value(list, field_from_name(listview, "item_size"), row);
+    field_value(list, field_from_name(listview, "item_control"), &items);
+    field_value(list, field_from_name(listview, "header_control"), &header);
+    if (items) field_value(items, field_from_name(control, "bounds"), items_bounds);
+    if (header) {
+        field_value(header, field_from_name(control, "bounds"), header_bounds);
+        field_value(header, field_from_name(control, "is_visible"), &header_visible);
+    }
+    if (row[1] <= 0 && header_visible) row[1] = header_bounds[3];
+    if (row[1] <= 0) return 0;
+    return (items_bounds[3] - (header_visible ? header_bounds[3] : 0)) / row[1];
+}
+
+/* The top-level X window with the keyboard focus (with focus PointerRoot: the one under the
+ * pointer), answered as Mono's handle of that Form: Mono's Handle is the client window, the first
+ * child of the top-level window Mono makes for the Form. 0 when there is none. */
+int GetForegroundWindow(void)
+{
+    Window focus = 0, root, parent, *children = NULL, top;
+    int revert, rx, ry, wx, wy;
+    unsigned int n = 0, mask;
+
+    pthread_mutex_lock(&x_lock);
+    if (!x_tried) {
+        x_tried = 1;
+        x_dpy = XOpenDisplay(NULL);
+    }
+    if (x_dpy) {
+        root = DefaultRootWindow(x_dpy);
+        XGetInputFocus(x_dpy, &focus, &revert);
+        if (focus == PointerRoot || focus == None) {
+            focus = None;
+            XQueryPointer(x_dpy, root, &root, &focus, &rx, &ry, &wx, &wy, &mask);
+        }
+        for (top = focus; top != None && top != root; top = parent) {
+            if (!XQueryTree(x_dpy, top, &root, &parent, &children, &n)) { top = None; break; }
+            if (parent == root) break;
+            if (children) XFree(children);
+            children = NULL;
+        }
+        focus = (top != None && top != root && n > 0) ? children[0] : 0;
+        if (children) XFree(children);
+    }
+    pthread_mutex_unlock(&x_lock);
+    return (int)focus;
+}
 
 /* ------------------------------------------------------------------ uxtheme / dwmapi --- */
 
@@ -412,14 +483,4 @@ int SHFileOperation(struct shfileop *op)
         if (unlink(path) != 0) err = errno;
     }
     return err;
-}
-
-/* --------------------------------------------------------------------------- winmm --- */
-
-/* Declared "As Long": milliseconds of the monotonic clock (time since boot, like Windows). */
-int64_t timeGetTime(void)
-{
-    struct timespec ts;
-    clock_gettime(CLOCK_MONOTONIC, &ts);
-    return (int64_t)ts.tv_sec * 1000 + ts.tv_nsec / 1000000;
 }
