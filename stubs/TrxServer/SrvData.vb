@@ -161,8 +161,9 @@ Friend Class clsSrvLogbook
     End Function
 
     ''' <summary>
-    ''' LoggingData: op, hex date, prefix, call, suffix, RST tx, RST rx, name, QTH, locator, comment,
-    ''' freq, mode, DOK, power, antenna, direction, My, Club-QSL, OP-QSL.
+    ''' LoggingData: op, hex date, prefix, call, suffix, report sent as R;S;T, report received as
+    ''' R;S;T (T " " without tone), name, QTH, locator, comment, freq, mode, DOK, power, antenna,
+    ''' direction, My, Club-QSL, OP-QSL (24 fields). A report is kept as its digits, "59" / "599".
     ''' </summary>
     Friend Sub Add(ByVal c As clsSrvClient, ByVal s As clsStringSplit)
         Dim q As New clsSrvQso
@@ -172,12 +173,12 @@ Friend Class clsSrvLogbook
         Dim d As Double = HexToDouble(s.GetStr(1))
         q.Time = If(d <> 0, Date.FromOADate(d), Date.UtcNow)
         q.Prefix = s.GetStr(2).ToUpper : q.WorkedCall = s.GetStr(3).ToUpper : q.Suffix = s.GetStr(4).ToUpper
-        q.RstTx = s.GetStr(5) : q.RstRx = s.GetStr(6)
-        q.Name = s.GetStr(7) : q.QTH = s.GetStr(8) : q.Locator = s.GetStr(9) : q.Comment = s.GetStr(10)
-        q.Freq = If(IsNumeric(s.GetStr(11)), s.GetStr(11), "0")
-        q.Mode = s.GetStr(12) : q.DOK = s.GetStr(13) : q.Power = s.GetStr(14) : q.Ant = s.GetStr(15)
-        q.Direction = If(IsNumeric(s.GetStr(16)), s.GetStr(16), "-1")
-        q.My = Flag(s.GetStr(17)) : q.ClubQsl = Flag(s.GetStr(18)) : q.OpQsl = Flag(s.GetStr(19))
+        q.RstTx = (s.GetStr(5) & s.GetStr(6) & s.GetStr(7)).Trim : q.RstRx = (s.GetStr(8) & s.GetStr(9) & s.GetStr(10)).Trim
+        q.Name = s.GetStr(11) : q.QTH = s.GetStr(12) : q.Locator = s.GetStr(13) : q.Comment = s.GetStr(14)
+        q.Freq = If(IsNumeric(s.GetStr(15)), s.GetStr(15), "0")
+        q.Mode = s.GetStr(16) : q.DOK = s.GetStr(17) : q.Power = s.GetStr(18) : q.Ant = s.GetStr(19)
+        q.Direction = If(IsNumeric(s.GetStr(20)), s.GetStr(20), "-1")
+        q.My = Flag(s.GetStr(21)) : q.ClubQsl = Flag(s.GetStr(22)) : q.OpQsl = Flag(s.GetStr(23))
         Qsos.Add(q)
     End Sub
 

@@ -1,4 +1,3 @@
-Imports System.Collections.Concurrent
 Imports System.Windows.Forms
 Imports TrxClient
 
@@ -119,61 +118,40 @@ Public Class ServerTests
     End Sub
 
     ''' <summary>
-    ''' A QSO logged as frmLogbuch sends it (20 fields) is in the next page of the logbook.
-    ''' A client of its own, logged in as the listener, so that frmMain is not needed.
+    ''' The operator opens the logbook from its menu item and logs a QSO with the form: it comes
+    ''' back from the station as a row with the call, mode and reports of the form.
     ''' </summary>
     <Fact>
-    Public Sub LoggedQso_ComesBackInNextPage()
-        Dim Received As New BlockingCollection(Of KeyValuePair(Of Byte, String))
-        Dim Owner As Form = Nothing
-        Dim Client As clsNetworkClient = Nothing
+    Public Sub LoggedQso_ComesBackAsRowOfTheLogbook()
+        Connect()
+        BecomeOperator()
+        Dim Log As frmLogbuch = Nothing
         Ui(Sub()
-               Owner = New Form
-               Dim h As IntPtr = Owner.Handle
-               Client = New clsNetworkClient(Owner, False, CryptKey_TCP)
-               AddHandler Client.ReceiveDataTCP, Sub(Command As Byte, Data As String) Received.Add(New KeyValuePair(Of Byte, String)(Command, Data))
-               Client.StartConnect(New clsNetworkClient.strucIpAddress With {.Address = "127.0.0.1", .Port = CUInt(Server.Port), .Type = clsNetworkClient.enIpType.IPv4})
+               Main.LogbuchSichtbar_Item.PerformClick()
+               Log = TrxClient.My.MyProject.Forms.frmLogbuch
            End Sub)
         Try
-            NextOf(Received, eTeleDef.ConnectInfo2Client)
-            Client.SendDataTCP(eTeleDef.LoginRequest, CByte(eLoginComand.CompleteWithPassword).ToString, "DL2SWL", Asc(" ").ToString, New clsSimpleCrypt(CryptKey_Pwd).EnCrypt2String("5678"))
-            Dim Result As eLoginResult = CType(CInt(NextOf(Received, eTeleDef.LoginResult)), eLoginResult)
-            Assert.True(Result = eLoginResult.OK_NormalLogin OrElse Result = eLoginResult.First_NormalLogin, "login: " & Result.ToString)
-
-            Dim QsoTime As New Date(2024, 5, 1, 12, 30, 0, DateTimeKind.Utc)
-            Client.SendDataTCP(eTeleDef.LoggingData,
-                               "DL2SWL",
-                               HexDate(QsoTime),
-                               "" & ";" & "DL9XYZ" & ";" & "P",
-                               "59" & ";" & "57",
-                               "Hans" & ";" & "Berlin" & ";" & "JO62QM",
-                               "Test QSO",
-                               "1420000;USB;D01;50 %;Dipol;-1;-1;0;-1")
-            NextOf(Received, eTeleDef.LoggingFinished)
-
-            ' The logbook window opens its view: all QSOs, 20 lines.
-            Client.SendDataTCP(eTeleDef.LogViewStatus, "1", "20")
-            Dim Line As New clsStringSplit(NextOf(Received, eTeleDef.LogData), ";"c)
-            Assert.Equal("1", Line.GetStr(0))
-            Assert.Equal(HexDate(QsoTime), Line.GetStr(3))
-            Assert.Equal("DL9XYZ", Line.GetStr(5))
-            Assert.Equal("P", Line.GetStr(6))
-            Assert.Equal("DL2SWL", Line.GetStr(7))
-            Assert.Equal("59", Line.GetStr(8))
-            Assert.Equal("57", Line.GetStr(9))
-            Assert.Equal("Hans", Line.GetStr(10))
-            Assert.Equal("JO62QM", Line.GetStr(13))
-            Assert.Equal("Test QSO", Line.GetStr(14))
-            Assert.Equal("1420000", Line.GetStr(15))
-            Assert.Equal("USB", Line.GetStr(16))
-            Assert.Equal("True", Line.GetStr(20))
-            Assert.Equal("False", Line.GetStr(21))
-            Assert.Equal("True", Line.GetStr(22))
-        Finally
+            Assert.True(WaitFor(Function() Log.Btn_Log.Enabled AndAlso Log.BookName <> ""), "logbook not ready: " & Server.Log)
+            Dim Sent As String = "", Rcvd As String = "", Mode As String = ""
             Ui(Sub()
-                   Client.Close()
-                   Owner.Dispose()
+                   Log.TBox_Call.Text = "DL9XYZ"
+                   Sent = Log.Rapport_Sent.Data.Replace(";", "").Trim
+                   Rcvd = Log.Rapport_Rcvd.Data.Replace(";", "").Trim
+                   Mode = Main.oLogInterface.ModeString
+                   Log.Btn_Log.PerformClick()
                End Sub)
+            Dim Row As ListViewItem = Nothing
+            Assert.True(WaitFor(Function()
+                                    Row = Log.LV_Logs.Items.Cast(Of ListViewItem).FirstOrDefault(Function(r) r.SubItems(2).Text = "DL9XYZ")
+                                    Return Row IsNot Nothing
+                                End Function), "no row: " & Server.Log)
+            Ui(Sub()
+                   Assert.Equal(Sent, Row.SubItems(6).Text)
+                   Assert.Equal(Rcvd, Row.SubItems(7).Text)
+                   Assert.Equal(Mode, Row.SubItems(12).Text)
+               End Sub)
+        Finally
+            Ui(Sub() Log.Close())
         End Try
     End Sub
 
@@ -208,21 +186,6 @@ Public Class ServerTests
         Ui(Sub() Main.oNetworkClient.SendDataTCP(5, 1.ToString, Main.oClientInfo.MyUserCall, CInt(Main.oClientInfo.MyMaxState).ToString, String.Empty, CInt(Main.oAudioOut.DelayMode).ToString))
         Assert.True(WaitFor(Function() Main.oClientInfo.MyState = clsClientInfo.eClientState.OP AndAlso Main.oCatInterface.EnablePTT), "not operator: " & Server.Log)
     End Sub
-
-    ''' <summary>The data of the next telegram Command, skipping others; fails after 10 s.</summary>
-    Private Function NextOf(ByVal Received As BlockingCollection(Of KeyValuePair(Of Byte, String)), ByVal Command As eTeleDef) As String
-        Dim Clock As Stopwatch = Stopwatch.StartNew
-        Dim Item As KeyValuePair(Of Byte, String)
-        Do While Received.TryTake(Item, CInt(Math.Max(0, 10000 - Clock.ElapsedMilliseconds)))
-            If Item.Key = Command Then Return Item.Value
-        Loop
-        Throw New Xunit.Sdk.XunitException("no " & Command.ToString & " telegram: " & Server.Log)
-    End Function
-
-    ''' <summary>Dates travel as the 8 bytes of ToOADate in hex (frmLogbuch's DoubleToHexString).</summary>
-    Private Shared Function HexDate(ByVal Value As Date) As String
-        Return String.Concat(BitConverter.GetBytes(Value.ToOADate).Select(Function(b) b.ToString("X2")))
-    End Function
 
 End Class
 
