@@ -612,7 +612,7 @@ End Class
     End Sub
     Private Sub oKeyCW_evStationSupport(ByVal Support As Boolean) Handles oKeyCW.evStationSupport
         prmCwSpeed.Valid = DisplayEnable And oKeyCW.KeyEnable And Support
-        If Not prmCwSpeed.Valid Then prmCwSpeed.Value = (100 - oKeyCW.Speed) * 10
+        If prmCwSpeed.Valid Then prmCwSpeed.Value = (100 - oKeyCW.Speed) * 10
     End Sub
 
     Private Sub Cmd_PTT_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Cmd_PTT.DragEnter

@@ -71,7 +71,7 @@ Namespace Microsoft.DirectX.DirectSound
 
         Public Sub Play(ByVal priority As Integer, ByVal flags As BufferPlayFlags)
             SyncLock Sync
-                Cursor.Start((flags And BufferPlayFlags.Looping) <> 0, ClockSeconds())
+                Cursor.Start(ClockSeconds())
             End SyncLock
         End Sub
 
@@ -117,7 +117,7 @@ Namespace Microsoft.DirectX.DirectSound
         Private SourcePos As Long
 
         Public Sub New(ByVal description As CaptureBufferDescription, ByVal parent As Capture)
-            Source = CaptureSource.Load(description.Format)
+            Source = CaptureSource.Load(Environment.GetEnvironmentVariable(CaptureSource.CaptureVariable), description.Format)
             SyncLock Sync
                 Cursor = New BufferCursor(description.BufferBytes, description.Format)
                 Cursor.Passed = AddressOf Captured
@@ -126,7 +126,7 @@ Namespace Microsoft.DirectX.DirectSound
 
         Public Sub Start(ByVal looping As Boolean)
             SyncLock Sync
-                Cursor.Start(looping, ClockSeconds())
+                Cursor.Start(ClockSeconds())
             End SyncLock
         End Sub
 

@@ -133,7 +133,7 @@ Namespace Microsoft.DirectX.DirectSound
             Array.Copy(Mix, samples, Mix, 0, Mix.Length - samples)
             Array.Clear(Mix, Mix.Length - samples, samples)
             MixBase = upTo
-            WavOutput.Append(Channels, Rate, pcm)
+            WavOutput.Append(WavOutput.FileName(), Channels, Rate, pcm)
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose

@@ -65,7 +65,6 @@ Namespace Microsoft.DirectX.DirectSound
         Friend ReadOnly Format As WaveFormat
         Friend ReadOnly BlockAlign As Integer
         Friend Running As Boolean
-        Private Looping As Boolean
         Private Position As Integer
         ''' <summary>Clock time and byte offset where the current run started.</summary>
         Friend StartTime As Double
@@ -91,14 +90,6 @@ Namespace Microsoft.DirectX.DirectSound
         Friend Sub Advance(ByVal t As Double)
             If Not Running Then Exit Sub
             Dim frames As Long = CLng(Math.Floor((t - StartTime) * Format.AverageBytesPerSecond / BlockAlign))
-            Dim finished As Boolean = False
-            If Not Looping Then
-                Dim lastFrame As Long = (Data.Length - StartPos) \ BlockAlign
-                If frames >= lastFrame Then
-                    frames = lastFrame
-                    finished = True
-                End If
-            End If
             If frames > DoneFrames Then
                 Dim a As Long = StartPos + DoneFrames * BlockAlign
                 Dim b As Long = StartPos + frames * BlockAlign
@@ -115,14 +106,10 @@ Namespace Microsoft.DirectX.DirectSound
                 DoneFrames = frames
                 Position = CInt(b Mod len)
             End If
-            If finished Then
-                Running = False
-                RemoveCursor(Me)
-            End If
         End Sub
 
-        Friend Sub Start(ByVal looping As Boolean, ByVal t As Double)
-            Me.Looping = looping
+        ''' <summary>Starts the cursor; it wraps around at the end of the buffer until Stop.</summary>
+        Friend Sub Start(ByVal t As Double)
             If Running Then Exit Sub
             StartPos = Position
             StartTime = t

@@ -1,7 +1,7 @@
 ' Stand-in for Managed DirectX DirectSound: the enums and small structures the callers use
 ' (LockFlag, CooperativeLevel, BufferPlayFlags, WaveFormatTag, WaveFormat, BufferPositionNotify,
 ' BufferStatus, DeviceInformation).
-Namespace Microsoft.DirectX.DirectSound
+Namespace Global.Microsoft.DirectX.DirectSound
 
     Public Enum LockFlag As Integer
         None = 0
@@ -12,8 +12,6 @@ Namespace Microsoft.DirectX.DirectSound
     End Enum
 
     Public Enum BufferPlayFlags As Integer
-        ''' <summary>Play to the end of the buffer once, then stop.</summary>
-        [Default] = 0
         ''' <summary>Wrap around at the end of the buffer until Stop.</summary>
         Looping = 1
     End Enum

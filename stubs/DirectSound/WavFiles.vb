@@ -1,9 +1,10 @@
 ' Stand-in for Managed DirectX DirectSound: the WAV files that take the place of the sound card.
 ' TRX_OUTPUT_WAV names the file the output mix is appended to (16-bit PCM); TRX_CAPTURE_WAV names
-' the file whose samples capture delivers in a loop (silence when unset).
+' the file whose samples capture delivers in a loop (silence when unset). The stand-in station
+' server links this file for its receive and transmit audio files.
 Imports System.IO
 
-Namespace Microsoft.DirectX.DirectSound
+Namespace Global.Microsoft.DirectX.DirectSound
 
     Friend Module WavOutput
         Friend Const OutputVariable As String = "TRX_OUTPUT_WAV"
@@ -17,14 +18,14 @@ Namespace Microsoft.DirectX.DirectSound
         End Function
 
         ''' <summary>
-        ''' Appends 16-bit PCM frames and patches the RIFF and data sizes, so the file is valid
-        ''' after every call. The first call creates the file; a later call with another channel
-        ''' count or rate starts it anew in that format. Called under Engine.Sync.
+        ''' Appends 16-bit PCM frames to the file name and patches the RIFF and data sizes, so the
+        ''' file is valid after every call. The first call creates the file; a later call with
+        ''' another channel count or rate starts it anew in that format. Called under one lock.
         ''' </summary>
-        Friend Sub Append(ByVal channels As Integer, ByVal rate As Integer, ByVal pcm() As Byte)
+        Friend Sub Append(ByVal name As String, ByVal channels As Integer, ByVal rate As Integer, ByVal pcm() As Byte)
             If Stream Is Nothing OrElse channels <> FileChannels OrElse rate <> FileRate Then
                 If Stream IsNot Nothing Then Stream.Dispose()
-                Stream = New FileStream(FileName(), FileMode.Create, FileAccess.Write, FileShare.ReadWrite)
+                Stream = New FileStream(name, FileMode.Create, FileAccess.Write, FileShare.ReadWrite)
                 FileChannels = channels
                 FileRate = rate
                 DataBytes = 0
@@ -58,12 +59,11 @@ Namespace Microsoft.DirectX.DirectSound
         Friend Const CaptureVariable As String = "TRX_CAPTURE_WAV"
 
         ''' <summary>
-        ''' Samples of the TRX_CAPTURE_WAV file converted to format (nearest sample for another
-        ''' rate, first channel repeated / extra channels dropped, 8/16 bit), or Nothing when the
-        ''' variable is unset.
+        ''' Samples of the WAV file name converted to format (nearest sample for another rate,
+        ''' first channel repeated / extra channels dropped, 8/16 bit), or Nothing when name is
+        ''' empty.
         ''' </summary>
-        Friend Function Load(ByVal format As WaveFormat) As Byte()
-            Dim name As String = Environment.GetEnvironmentVariable(CaptureVariable)
+        Friend Function Load(ByVal name As String, ByVal format As WaveFormat) As Byte()
             If String.IsNullOrEmpty(name) Then Return Nothing
             Dim file() As Byte = IO.File.ReadAllBytes(name)
             If file.Length < 12 OrElse Text.Encoding.ASCII.GetString(file, 0, 4) <> "RIFF" OrElse Text.Encoding.ASCII.GetString(file, 8, 4) <> "WAVE" Then

@@ -302,19 +302,4 @@ Friend Module modHandlers
                     End Sub)
     End Sub
 
-    ''' <summary>
-    ''' For a test's own use only: Plus membership is a paid status the users file cannot give.
-    ''' </summary>
-    Friend Sub SetPlusMember(ByVal UserCall As String, ByVal PlusMember As Boolean, ByVal PlusTime As Date?)
-        SyncLock Sync
-            Dim u As clsSrvUser = Users.Find(UserCall)
-            If u Is Nothing Then Exit Sub
-            u.PlusMember = PlusMember
-            u.PlusTime = PlusTime
-            For Each c As clsSrvClient In Clients
-                If c.User Is u Then BroadcastClientInfo(c)
-            Next
-        End SyncLock
-    End Sub
-
 End Module

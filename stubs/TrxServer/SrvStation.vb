@@ -47,17 +47,19 @@ Friend Class clsSrvStation
     ' memory channels
     Friend MemRelease(11) As Boolean, MemName(11) As String, MemVFO(11) As UInteger, MemDfTx(11) As Integer, MemMode(11) As eMode, MemCTCSS(11) As UShort
 
-    ' ----- antennas: connector type, antennas "active,name,rotor" ---------------------------------
-    Private ReadOnly ConnType() As Integer = {1, 2}
-    Private ReadOnly ConnAnts()() As String = {New String() {"True,Dipol 80-40m,0", "True,Beam 20-10m,1", "False,Reserve,0"},
-                                                New String() {"True,Vertical 160m,0", "True,Yagi 6m,2"}}
-    Private ReadOnly RotorDef() As String = {"True,1,0,Beam rotor", "True,0,0,6m rotor"}
+    ' ----- antennas: the transceiver's internal switch between its connectors (type 1 transceiver,
+    ' 2 through the expert PA, 3 an external antenna switch), each with its antennas
+    ' "active,name,rotor number" -------------------------------------------------------------------
+    Private ReadOnly ConnType() As Integer = {1, 2, 3}
+    Private ReadOnly ConnAnts()() As String = {New String() {"True,Windom 80-10m,0"},
+                                                New String() {"True,Vertical 160m,0"},
+                                                New String() {"True,Beam 20-10m,1", "True,Dipol 40m,0", "False,Reserve,0", "True,Loop 80m,0"}}
+    Private ReadOnly RotorDef() As String = {"True,1,0,Beam rotor"}
 
     ' ----- audio ----------------------------------------------------------------------------------
-    Private RxSamples() As Short = Nothing
+    Private RxAudio() As Byte = Nothing                 ' 8 kHz mono 16 bit
     Private RxPos As Integer = 0
     Private ReadOnly TxWavFile As String
-    Private TxBytes As Long = 0
 
     Friend Sub New(ByVal RxWav As String, ByVal TxWav As String)
         For b As Integer = 0 To 11
@@ -86,7 +88,7 @@ Friend Class clsSrvStation
     ' ----- telegrams to the clients ---------------------------------------------------------------
     Friend Function AntRotFields() As String
         Dim Rotor As Integer = RotorNumber()
-        Return String.Join(";", {AntSelect.ToString, "False", Rotor.ToString, "True", "True", (Rotor > 0).ToString,
+        Return String.Join(";", {AntSelect.ToString, "True", Rotor.ToString, "True", "True", (Rotor > 0).ToString,
                                  (Rotor > 0 AndAlso (RotorDir(Rotor - 1) <> 0 OrElse RotorTarget(Rotor - 1) >= 0)).ToString,
                                  If(Rotor > 0, RotorBearing(Rotor - 1), 0).ToString, "False"})
     End Function
@@ -105,7 +107,7 @@ Friend Class clsSrvStation
         Dim f As New List(Of String)
         Dim Props As ULong = eTrxProperties.RoofingFilter Or eTrxProperties.AntennaSwitch Or eTrxProperties.PowerSet Or eTrxProperties.RF_GainSet Or
                              eTrxProperties.NB_Set Or eTrxProperties.NotchSet Or eTrxProperties.ATT Or eTrxProperties.AMP Or eTrxProperties.DNF Or
-                             eTrxProperties.Tuner Or eTrxProperties.Scope
+                             eTrxProperties.Tuner Or eTrxProperties.Scope Or eTrxProperties.SpecialPttPort
         f.Add("True") : f.Add("True") : f.Add("TrxServer") : f.Add("Stand-in TRX") : f.Add(Props.ToString)
         f.Add(String.Join("|", BandName)) : f.Add("OFF|AMP1|AMP2") : f.Add("False")
         f.Add(FrequenzA.ToString) : f.Add(FrequenzB.ToString) : f.Add(CInt(Mode).ToString)
@@ -127,7 +129,7 @@ Friend Class clsSrvStation
         Dim PaOut As Integer = If(PaOn AndAlso PaWorkState = 3 AndAlso TrxState = 2, {227, 682, 2048}(Math.Min(2, PaPowerState)) * Power \ 100, 0)
         f.Add(PaOn.ToString) : f.Add((PaOn AndAlso c.User IsNot Nothing AndAlso c.User.PA AndAlso c.State = eClientState.OP).ToString)
         f.Add(PaWorkState.ToString) : f.Add(PaPowerState.ToString) : f.Add((Tuner = 2).ToString) : f.Add("35")
-        f.Add((PaWorkState = 3).ToString) : f.Add("False") : f.Add(PaOut.ToString) : f.Add((PaOut \ 40).ToString)
+        f.Add((PaOn AndAlso (PaWorkState = 1 OrElse PaWorkState = 3)).ToString) : f.Add("False") : f.Add(PaOut.ToString) : f.Add((PaOut \ 40).ToString)
         f.Add(If(TrxState = 2, 120, 0).ToString) : f.Add("227") : f.Add("682") : f.Add("2048")
         Return String.Join(";", f)
     End Function
@@ -375,7 +377,7 @@ Friend Class clsSrvStation
             HiSWR = SWR > 60
             OVF = False
         Else
-            Dim v As Double = Received(Level(FrequenzA + If(Clarifier, ClarOffset, 0)))
+            Dim v As Double = Received(Level(FrequenzA + If(Clarifier, ClarOffset / 10.0, 0)))
             SMeter = ClampByte(CInt(v))
             OVF = v >= 250
             SWR = 0
@@ -449,33 +451,9 @@ Friend Class clsSrvStation
 
     ' ----- audio ----------------------------------------------------------------------------------
     Private Sub LoadRxWav(ByVal FileName As String)
-        If String.IsNullOrEmpty(FileName) OrElse Not File.Exists(FileName) Then Exit Sub
         Try
-            Dim b() As Byte = File.ReadAllBytes(FileName)
-            Dim Channels As Integer = 1, Rate As Integer = 8000, Bits As Integer = 16
-            Dim p As Integer = 12
-            Dim DataStart As Integer = -1, DataLen As Integer = 0
-            Do While p + 8 <= b.Length
-                Dim Id As String = System.Text.Encoding.ASCII.GetString(b, p, 4)
-                Dim Size As Integer = BitConverter.ToInt32(b, p + 4)
-                If Id = "fmt " Then
-                    Channels = BitConverter.ToInt16(b, p + 10) : Rate = BitConverter.ToInt32(b, p + 12) : Bits = BitConverter.ToInt16(b, p + 22)
-                ElseIf Id = "data" Then
-                    DataStart = p + 8 : DataLen = Math.Min(Size, b.Length - DataStart) : Exit Do
-                End If
-                p += 8 + Size + (Size And 1)
-            Loop
-            If DataStart < 0 Then Exit Sub
-            Dim Frame As Integer = Channels * Bits \ 8
-            Dim nIn As Integer = DataLen \ Frame
-            Dim nOut As Integer = CInt(CLng(nIn) * 8000 \ Rate)
-            Dim s(Math.Max(0, nOut) - 1) As Short
-            For i As Integer = 0 To nOut - 1
-                Dim j As Integer = DataStart + CInt(CLng(i) * Rate \ 8000) * Frame
-                s(i) = If(Bits = 8, CShort((b(j) - 128) * 256), BitConverter.ToInt16(b, j))
-            Next
-            If s.Length > 0 Then RxSamples = s
-            Console.WriteLine("Receive audio from {0}: {1} s", FileName, nOut \ 8000)
+            RxAudio = CaptureSource.Load(FileName, clsAudioFunctions.SetWaveFormat(WaveFormatType.WAVE_FORMAT_08M16))
+            If RxAudio IsNot Nothing Then Console.WriteLine("Receive audio from {0}: {1} s", FileName, RxAudio.Length \ 16000)
         Catch ex As Exception
             Console.WriteLine("Receive WAV not read: " & ex.Message)
         End Try
@@ -494,17 +472,18 @@ Friend Class clsSrvStation
             Blocks += 1
             Dim Audio(1023) As Byte
             SyncLock Sync
-                If RxSamples IsNot Nothing AndAlso PttClientID = 0 Then
-                    For i As Integer = 0 To 511
-                        Array.Copy(BitConverter.GetBytes(RxSamples(RxPos)), 0, Audio, i * 2, 2)
-                        RxPos = (RxPos + 1) Mod RxSamples.Length
+                If RxAudio IsNot Nothing AndAlso PttClientID = 0 Then
+                    For i As Integer = 0 To 1023
+                        Audio(i) = RxAudio(RxPos)
+                        RxPos = (RxPos + 1) Mod RxAudio.Length
                     Next
                 End If
                 Dim Header(conHeaderBufferLength - 1) As Byte
                 For Each c As clsSrvClient In Clients
                     If Not c.IsLoggedIn Then Continue For
                     c.RxTeleNumber += 1UL
-                    Dim d() As Byte = Scramble(c.RxTeleNumber, Header, Audio, c.RandomBuffer)
+                    Dim d(9 + Header.Length + Audio.Length - 1) As Byte
+                    clsAudioFunctions.ScrambleIn(CByte(eTeletypeUDP.Audio), c.RxTeleNumber, Header, Audio, c.RandomBuffer, d)
                     If c.UdpEP IsNot Nothing AndAlso Not c.AudioViaTCP Then
                         SendUdp(c, d)
                     Else
@@ -516,27 +495,8 @@ Friend Class clsSrvStation
     End Sub
 
     ''' <summary>
-    ''' The layout of clsAudioFunctions.ScrambleIn (type 0 = eTeletypeUDP.Audio).
-    ''' </summary>
-    Private Shared Function Scramble(ByVal TeleNumber As ULong, ByVal Header() As Byte, ByVal Audio() As Byte, ByVal R() As Byte) As Byte()
-        Dim o(9 + Header.Length + Audio.Length - 1) As Byte
-        o(0) = CByte(eTeletypeUDP.Audio)
-        Dim n() As Byte = BitConverter.GetBytes(TeleNumber)
-        Dim p As Integer = 1
-        For Each x As Byte In n
-            o(p) = x Xor R(p) : p += 1
-        Next
-        For Each x As Byte In Header
-            o(p) = x Xor R(p) : p += 1
-        Next
-        For Each x As Byte In Audio
-            o(p) = x Xor R(p) : p += 1
-        Next
-        Return o
-    End Function
-
-    ''' <summary>
-    ''' Transmit audio block of a client (UDP or TCP AudioData): PTT in header byte 8.
+    ''' Transmit audio block of a client (UDP or TCP AudioData): PTT in header byte 8. The audio
+    ''' goes to the TX WAV file as 16 bit (ScrambleOut widens 8-bit blocks).
     ''' </summary>
     Friend Sub TxAudio(ByVal c As clsSrvClient, ByVal d() As Byte)
         Dim HeaderEnd As Integer = 9 + conHeaderBufferLength
@@ -549,37 +509,12 @@ Friend Class clsSrvStation
             PttClientID = 0
         End If
         If PttClientID = c.ID AndAlso d.Length > HeaderEnd AndAlso Not String.IsNullOrEmpty(TxWavFile) Then
-            Dim Audio(d.Length - HeaderEnd - 1) As Byte
-            For i As Integer = 0 To Audio.Length - 1
-                Audio(i) = d(HeaderEnd + i) Xor c.RandomBuffer(HeaderEnd + i)
-            Next
-            WriteTxWav(Audio)
+            Dim Header(conHeaderBufferLength - 1) As Byte, Audio(1023) As Byte
+            clsAudioFunctions.ScrambleOut(d, Header, c.RandomBuffer, Audio)
+            WavOutput.Append(TxWavFile, 1, 8000, Audio)
         End If
         Meter()
         SendState()
-    End Sub
-
-    Private Sub WriteTxWav(ByVal Audio() As Byte)
-        Try
-            Using fs As New FileStream(TxWavFile, FileMode.OpenOrCreate, FileAccess.ReadWrite)
-                If fs.Length < 44 Then
-                    Dim h As New List(Of Byte)
-                    h.AddRange(System.Text.Encoding.ASCII.GetBytes("RIFF")) : h.AddRange(BitConverter.GetBytes(36))
-                    h.AddRange(System.Text.Encoding.ASCII.GetBytes("WAVEfmt ")) : h.AddRange(BitConverter.GetBytes(16))
-                    h.AddRange(BitConverter.GetBytes(CShort(1))) : h.AddRange(BitConverter.GetBytes(CShort(1)))
-                    h.AddRange(BitConverter.GetBytes(8000)) : h.AddRange(BitConverter.GetBytes(16000))
-                    h.AddRange(BitConverter.GetBytes(CShort(2))) : h.AddRange(BitConverter.GetBytes(CShort(16)))
-                    h.AddRange(System.Text.Encoding.ASCII.GetBytes("data")) : h.AddRange(BitConverter.GetBytes(0))
-                    fs.SetLength(0) : fs.Write(h.ToArray, 0, 44)
-                End If
-                fs.Seek(0, SeekOrigin.End)
-                fs.Write(Audio, 0, Audio.Length)
-                Dim DataLen As Integer = CInt(fs.Length - 44)
-                fs.Seek(4, SeekOrigin.Begin) : fs.Write(BitConverter.GetBytes(DataLen + 36), 0, 4)
-                fs.Seek(40, SeekOrigin.Begin) : fs.Write(BitConverter.GetBytes(DataLen), 0, 4)
-            End Using
-        Catch
-        End Try
     End Sub
 
 End Class

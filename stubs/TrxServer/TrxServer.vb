@@ -546,10 +546,7 @@ Friend Class clsSrvClient
         Decoder = New clsTeleCodec(ID, CryptKey_TCP, AddressOf OnData, AddressOf OnDataArray, AddressOf OnCheckClient, AddressOf OnCheckServer)
         Encoder = New clsTeleCodec(CryptKey_TCP)
         RandomKey = New Random().Next(1, Integer.MaxValue)
-        Dim tr As New Random(RandomKey)
-        For i As Integer = 0 To RandomBuffer.Length - 1
-            RandomBuffer(i) = CByte(tr.Next(0, 255))
-        Next
+        clsAudioFunctions.CreateRandomData(RandomKey, RandomBuffer)
     End Sub
 
     Friend ReadOnly Property IsLoggedIn As Boolean
