@@ -45,9 +45,10 @@ Public Class myListView
     End Function
 
     ''' <summary>
-    ''' The count depends on the client height, so it is recomputed on every resize.
+    ''' The count depends on the client height, so it is recomputed on every resize and once the
+    ''' handle exists.
     ''' </summary>
-    Private Sub myListView_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub myListView_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize, Me.HandleCreated
         lcVisibleLines = GetVisibleLines()
     End Sub
 End Class
