@@ -4,12 +4,9 @@
 ' TrxClient, not a rebuild: loopback TCP + UDP, the client's own protocol classes (linked from src/).
 ' =====================================================================================================
 '
-' The OPEN telegram formats it uses (also in /work/shared/OPEN_FORMATS.md):
+' The telegram formats it uses, and who reads or sends them on the client side:
 '
-' # OPEN telegram formats (designed for the stand-in station server; frmMain codes the client side from this list)
-'
-' Same list as the comment block at the top of stubs/TrxServer/TrxServer.vb.
-' General rules (as PROTOCOL.md): TCP string telegrams, fields joined with ";" (SendDataTCP), read with
+' General rules: TCP string telegrams, fields joined with ";" (SendDataTCP), read with
 ' clsStringSplit. Booleans are sent as "True"/"False" (read with CBool / GetBool). Integers decimal,
 ' invariant culture, no thousands separator. Frequencies in 10 Hz. Dates = 16 hex chars (the 8 LE
 ' bytes of Date.ToOADate, as frmLogbuch's DoubleToHexString). "(empty)" = telegram without payload.
@@ -50,20 +47,20 @@
 ' On disconnect: ClientRemove2Client to every remaining client.
 '
 ' ## Session (client -> server)
-' - LoginRequest &H04 (FIXED, frmLogin). Results: 1 unknown call, 3 user locked (maxstate 2),
+' - LoginRequest &H04 (sent by frmLogin). Results: 1 unknown call, 3 user locked (maxstate 2),
 '   2 call already logged in on another connection, 4 wrong password (user without mail) or
 '   9 wrong password (user has a mail: new password possible), 10 login OK with a one-time password
 '   (frmMain should open frmPassword), 12 first login of this call since server start, 0 other logins.
 '   After a good login: LoginResult, ClientInfo2Client (State 32 SWL_Passive) to all,
 '   ChangeMaximalPossibleState, RxDataTele.
-' - Login &H05 (FIXED sender, frmTransceiver.5): `"1;UserCall;<state>;;<DelayMode>"`. State 32, or the
+' - Login &H05 (sent by frmTransceiver.5): `"1;UserCall;<state>;;<DelayMode>"`. State 32, or the
 '   user's MaxPossibleState when no other client holds OP/SWL_Active/SysAdmin; otherwise the server
 '   answers LoginResult &H2C "5" (OperatorIsRunning) and the state stays. Reply: ClientInfo2Client to all.
 ' - LogoutTrigger &H03 (empty): log out; State = Logout (2), UserCall "" -> ClientInfo2Client to all.
 ' - NewPwdRequest &H1E (empty): for the call of the client's last failed LoginRequest. User with mail:
 '   a one-time 4-digit password is set (the stand-in writes it to mail_out.txt beside it) ->
 '   NewPwdIsCreated "<mail>"; else NewPwdIsNotCreated "<reason>".
-' - ChangePwd &H06 (FIXED): ChangePwdResult &H2D "<ePwdChangeResult>": checks in this order
+' - ChangePwd &H06 (sent by frmPassword): ChangePwdResult &H2D "<ePwdChangeResult>": checks in this order
 '   OldPasswordInvalid, NewPasswordsNotEqual, NewEqualOldPassword, NewPasswordRuleError (4-16
 '   characters, no ";", not starting with "!"), else Ok.
 ' - ChangeSingleUserData &H56 `"<eSingleUserData>;<value>"` (Pub values "-1"/"0") -> ClientInfo2Client to all.
@@ -90,7 +87,7 @@
 '   18 NoiseBlanker (bool)  19 NoiseBlankerLevel (Byte)
 '   20 NoiseReduction (bool)  21 NoiseReductionLevel (Byte)
 '   22 NotchZF (bool)  23 NotchDigital (bool)  24 NotchLevel (UShort)
-'   25 Clarifier (bool)  26 ClarOffset (Int16, 10 Hz, -1000..1000)
+'   25 Clarifier (bool)  26 ClarOffset (Int16, Hz, -1000..1000; the panel shows +-1.00 kHz)
 '   27 ATT (Byte, dB; 0 = off)  28 IPO (Byte, index into IPO_Values; 0 = off)
 '   29 Split (bool)  30 Tuner (Byte: 0 off, 1 on, 2 tuning)  31 HiSWR (bool)  32 OVF (bool)
 '   33 RoofingFilter (Byte code as frmTransceiver.6 RoofingFilterInfo)
@@ -116,11 +113,12 @@
 ' - AntRotStatus &H47  fields 38-46 of RxDataTele alone, same order (9 fields): sent instead of
 '   RxDataTele when only these fields changed (rotor turning, every 200 ms), and once on connect.
 '   frmMain assigns them (no DataClock needed, but harmless).
-' - PowerScale2Client &H42  `"min,max,format|..."` (FIXED reader SetPowerScale), e.g.
+' - PowerScale2Client &H42  `"min,max,format|..."` (read by SetPowerScale), e.g.
 '   `"5,100,##0|1,25,#0"`. "." decimal.
 ' - AntConfig2Client &H40  connectors joined with "|", each `"<type>:<ant>;<ant>;..."`, each ant
-'   `"<active bool>,<name>,<rotor number 1-based, 0 none>"`, e.g.
-'   `"1:True,Dipol 80m,0;True,Beam,1|2:True,Vertical,0"`.
+'   `"<active bool>,<name>,<rotor number 1-based, 0 none>"`; type 1 transceiver, 2 through the
+'   expert PA, 3 an external antenna switch (the panel offers its antennas in a drop-down), e.g.
+'   `"1:True,Windom,0|2:True,Vertical,0|3:True,Beam,1;True,Dipol,0"`.
 '   frmMain: oAntenne.ClearData(); for each "|" part oAntenne.Anschluss_Add(part); oAntenne.DataComplete().
 ' - RotorData2Client &H44  rotors joined with "|", position = 0-based rotor index for SetRotorInfo,
 '   each `"<Enable bool>,<eRotorType number>,<WP Byte>,<Name>"` (WP = stop point, degrees / 2).
@@ -143,7 +141,7 @@
 '   3 PROC and 14 DIGITAL have no state field: ignored.
 ' - VFO_A_Increment &H07 / VFO_Wheel_Increment &H27  `"<signed step, 10 Hz>"`.
 ' - Level commands `"<value>"`: PwrValue &H0A (0-100), NoiseBlanker_Value &H0B, GainRF_Value &H0C,
-'   ClarOffset_Value &H0D (-1000..1000), Notch_Value &H0E, NoiseReduction_Value &H6E,
+'   ClarOffset_Value &H0D (-1000..1000 Hz), Notch_Value &H0E, NoiseReduction_Value &H6E,
 '   Squelch_Value &H26 (Byte values clamped 0-255).
 ' - Only the client whose State is OP (or SWL_Active / SysAdmin) changes the transceiver; commands
 '   of other clients are ignored (the state is sent back to them unchanged).
@@ -203,6 +201,23 @@
 '   frmMain passes it to oCatInterface.WaveScopeDataAccept. The scope state itself comes in
 '   RxDataTele fields 47-51.
 '
+' ## Logbook (both directions, frmLogbuch and frmLogExport)
+' - LoggingData &H0F, 24 fields: op call; hex date (UTC); prefix; call; suffix; report sent R;S;T;
+'   report received R;S;T (T is " " without a tone digit: ctlRapport.Data); name; QTH; locator;
+'   comment; frequency (10 Hz); mode; DOK; power; antenna; direction ("-1" none); My; Club-QSL;
+'   OP-QSL ("-1"/"0"). The stand-in keeps a report as its digits ("59", "599"). Reply LoggingFinished.
+' - LogViewStatus &H12 `"<list type 1-4>;<lines>"`, LogSliderChanged &H13 `"<first record>;<lines>"`:
+'   the stand-in answers NumberOfViewRecords &H31 `"<count>"` (view only) and one LogData &H30 per
+'   record of the page, newest first: `"<position>;<total>;<id>;<hex date>;<prefix>;<call>;<suffix>;
+'   <op call>;<report sent>;<report received>;<name>;<QTH>;<DOK>;<locator>;<comment>;<frequency>;
+'   <mode>;<power>;<antenna>;<direction>;<My>;<Club-QSL>;<OP-QSL>;<QSL sent date>;<QSL received date>"`
+'   (flags "True"/"False", QSL dates hex or ""). Fewer than one line asked gives a page of 20.
+' - LogDataChanged &H17 `"<id>;<field name>;<value>"`, LogCallChanged &H18 `"<id>;<call>;<prefix>;
+'   <suffix>"`, LogDataDelete &H20 `"<id>"`: only the QSO's operator or an admin (QSL dates also a QSL
+'   manager); the viewers of the book get their page again.
+' - RequLogExportInfo, CreateLogExportData, RequLogExportData: the 23 ADIF-ready fields frmLogExport
+'   writes (date yyyyMMdd, time HHmmss, frequency in MHz).
+
 ' ## Stand-in behaviour worth knowing (not format)
 ' - Receive audio and scope datagrams go only to logged-in clients (State SWL_Passive/OP/SWL_Active/
 '   SysAdmin); audio over UDP once the port check is done, else as TCP AudioData.
