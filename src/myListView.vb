@@ -27,7 +27,7 @@ Public Class myListView
     End Property
 
     Private Function GetVisibleLines() As Integer
-        If Me.Handle.Equals(IntPtr.Zero) = False Then
+        If Me.IsHandleCreated Then
             Dim iLines As Integer = SendMessage(Me.Handle, LVM_GETCOUNTPERPAGE, 0, 0)
             ' Any non-positive answer becomes -1, so callers must handle -1 as well as a real
             ' count.
@@ -45,9 +45,10 @@ Public Class myListView
     End Function
 
     ''' <summary>
-    ''' The count depends on the client height, so it is recomputed on every resize.
+    ''' The count depends on the client height, so it is recomputed on every resize and once the
+    ''' handle exists.
     ''' </summary>
-    Private Sub myListView_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub myListView_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize, Me.HandleCreated
         lcVisibleLines = GetVisibleLines()
     End Sub
 End Class
