@@ -40,6 +40,8 @@ Public Class myListView
     End Function
 
     Public Function InitVisibleLines() As Integer
+        ' Mono makes the handle of a list only when it is shown; the form that asks has its own.
+        If Not Me.IsHandleCreated Then Me.CreateHandle()
         lcVisibleLines = GetVisibleLines()
         Return lcVisibleLines
     End Function
