@@ -40,48 +40,49 @@ Friend Class clsSrvUsers
                 Comments.Add(Line)
                 Continue For
             End If
-            Dim f() As String = Line.Split(";"c)
-            Dim u As New clsSrvUser
-            u.UserCall = Get_(f, 0).ToUpper
-            u.Password = Get_(f, 1)
-            u.MaxState = CInt(Val(If(Get_(f, 2) = "", "32", Get_(f, 2))))
-            u.Mail = Get_(f, 3)
-            u.Admin = Get_(f, 4).ToLower = "true"
-            u.QslManager = Get_(f, 5).ToLower = "true"
-            u.PA = Get_(f, 6).ToLower = "true"
-            u.FirstName = Get_(f, 7)
-            u.LastName = Get_(f, 8)
-            u.Phone = Get_(f, 9)
-            u.DOK = Get_(f, 10)
-            Dim p As String = Get_(f, 11)
+            Dim Fields() As String = Line.Split(";"c)
+            Dim User As New clsSrvUser
+            User.UserCall = Get_(Fields, 0).ToUpper
+            User.Password = Get_(Fields, 1)
+            User.MaxState = CInt(Val(If(Get_(Fields, 2) = "", "32", Get_(Fields, 2))))
+            User.Mail = Get_(Fields, 3)
+            User.Admin = Get_(Fields, 4).ToLower = "true"
+            User.QslManager = Get_(Fields, 5).ToLower = "true"
+            User.PA = Get_(Fields, 6).ToLower = "true"
+            User.FirstName = Get_(Fields, 7)
+            User.LastName = Get_(Fields, 8)
+            User.Phone = Get_(Fields, 9)
+            User.DOK = Get_(Fields, 10)
+            Dim PubFlags As String = Get_(Fields, 11)
             For i As Integer = 0 To 4
-                u.Pub(i) = p.Length > i AndAlso p(i) = "1"c
+                User.Pub(i) = PubFlags.Length > i AndAlso PubFlags(i) = "1"c
             Next
-            If u.UserCall <> "" Then List.Add(u)
+            If User.UserCall <> "" Then List.Add(User)
         Next
     End Sub
 
-    Private Shared Function Get_(ByVal f() As String, ByVal i As Integer) As String
-        If i < f.Length Then Return f(i).Trim
+    Private Shared Function Get_(ByVal Fields() As String, ByVal Index As Integer) As String
+        If Index < Fields.Length Then Return Fields(Index).Trim
         Return ""
     End Function
 
     Friend Function Find(ByVal UserCall As String) As clsSrvUser
         If UserCall Is Nothing Then Return Nothing
-        For Each u As clsSrvUser In List
-            If String.Equals(u.UserCall, UserCall.Trim, StringComparison.OrdinalIgnoreCase) Then Return u
+        For Each User As clsSrvUser In List
+            If String.Equals(User.UserCall, UserCall.Trim, StringComparison.OrdinalIgnoreCase) Then Return User
         Next
         Return Nothing
     End Function
 
     Friend Sub Save()
         Dim Lines As New List(Of String)(Comments)
-        For Each u As clsSrvUser In List
-            Dim p As String = ""
+        For Each User As clsSrvUser In List
+            Dim PubFlags As String = ""
             For i As Integer = 0 To 4
-                p &= If(u.Pub(i), "1", "0")
+                PubFlags &= If(User.Pub(i), "1", "0")
             Next
-            Lines.Add(String.Join(";", {u.UserCall, u.Password, u.MaxState.ToString, u.Mail, u.Admin.ToString, u.QslManager.ToString, u.PA.ToString, u.FirstName, u.LastName, u.Phone, u.DOK, p}))
+            Lines.Add(String.Join(";", {User.UserCall, User.Password, User.MaxState.ToString, User.Mail, User.Admin.ToString, User.QslManager.ToString,
+                    User.PA.ToString, User.FirstName, User.LastName, User.Phone, User.DOK, PubFlags}))
         Next
         Try
             File.WriteAllLines(FileName, Lines)
@@ -145,18 +146,18 @@ Friend Class clsSrvLogbook
         If WorkedCall Is Nothing Then Return ""
         WorkedCall = WorkedCall.ToUpper
         For i As Integer = 0 To Prefixes.GetUpperBound(0)
-            Dim p As String = Prefixes(i, 0)
-            If WorkedCall.StartsWith(p) AndAlso p.Length > BestLen Then
+            Dim Prefix As String = Prefixes(i, 0)
+            If WorkedCall.StartsWith(Prefix) AndAlso Prefix.Length > BestLen Then
                 Best = Prefixes(i, 1)
-                BestLen = p.Length
+                BestLen = Prefix.Length
             End If
         Next
         Return Best
     End Function
 
     Private Shared Function Flag(ByVal Text As String) As Boolean
-        Dim v As Integer
-        If Integer.TryParse(Text, v) Then Return v <> 0
+        Dim Number As Integer
+        If Integer.TryParse(Text, Number) Then Return Number <> 0
         Return Text.Trim.ToLower = "true"
     End Function
 
@@ -165,162 +166,169 @@ Friend Class clsSrvLogbook
     ''' R;S;T (T " " without tone), name, QTH, locator, comment, freq, mode, DOK, power, antenna,
     ''' direction, My, Club-QSL, OP-QSL (24 fields). A report is kept as its digits, "59" / "599".
     ''' </summary>
-    Friend Sub Add(ByVal c As clsSrvClient, ByVal s As clsStringSplit)
-        Dim q As New clsSrvQso
-        q.ID = NextID : NextID += 1
-        q.Book = c.LogBook
-        q.Op = c.User.UserCall
-        Dim d As Double = HexToDouble(s.GetStr(1))
-        q.Time = If(d <> 0, Date.FromOADate(d), Date.UtcNow)
-        q.Prefix = s.GetStr(2).ToUpper : q.WorkedCall = s.GetStr(3).ToUpper : q.Suffix = s.GetStr(4).ToUpper
-        q.RstTx = (s.GetStr(5) & s.GetStr(6) & s.GetStr(7)).Trim : q.RstRx = (s.GetStr(8) & s.GetStr(9) & s.GetStr(10)).Trim
-        q.Name = s.GetStr(11) : q.QTH = s.GetStr(12) : q.Locator = s.GetStr(13) : q.Comment = s.GetStr(14)
-        q.Freq = If(IsNumeric(s.GetStr(15)), s.GetStr(15), "0")
-        q.Mode = s.GetStr(16) : q.DOK = s.GetStr(17) : q.Power = s.GetStr(18) : q.Ant = s.GetStr(19)
-        q.Direction = If(IsNumeric(s.GetStr(20)), s.GetStr(20), "-1")
-        q.My = Flag(s.GetStr(21)) : q.ClubQsl = Flag(s.GetStr(22)) : q.OpQsl = Flag(s.GetStr(23))
-        Qsos.Add(q)
+    Friend Sub Add(ByVal Client As clsSrvClient, ByVal Fields As clsStringSplit)
+        Dim Qso As New clsSrvQso
+        Qso.ID = NextID : NextID += 1
+        Qso.Book = Client.LogBook
+        Qso.Op = Client.User.UserCall
+        Dim OADate As Double = HexToDouble(Fields.GetStr(1))
+        Qso.Time = If(OADate <> 0, Date.FromOADate(OADate), Date.UtcNow)
+        Qso.Prefix = Fields.GetStr(2).ToUpper : Qso.WorkedCall = Fields.GetStr(3).ToUpper : Qso.Suffix = Fields.GetStr(4).ToUpper
+        Qso.RstTx = (Fields.GetStr(5) & Fields.GetStr(6) & Fields.GetStr(7)).Trim
+        Qso.RstRx = (Fields.GetStr(8) & Fields.GetStr(9) & Fields.GetStr(10)).Trim
+        Qso.Name = Fields.GetStr(11) : Qso.QTH = Fields.GetStr(12) : Qso.Locator = Fields.GetStr(13) : Qso.Comment = Fields.GetStr(14)
+        Qso.Freq = If(IsNumeric(Fields.GetStr(15)), Fields.GetStr(15), "0")
+        Qso.Mode = Fields.GetStr(16) : Qso.DOK = Fields.GetStr(17) : Qso.Power = Fields.GetStr(18) : Qso.Ant = Fields.GetStr(19)
+        Qso.Direction = If(IsNumeric(Fields.GetStr(20)), Fields.GetStr(20), "-1")
+        Qso.My = Flag(Fields.GetStr(21)) : Qso.ClubQsl = Flag(Fields.GetStr(22)) : Qso.OpQsl = Flag(Fields.GetStr(23))
+        Qsos.Add(Qso)
     End Sub
 
     ''' <summary>
     ''' The client's current list: 1 all, 2 own, 3 made with the club call (My not set), 4 with the
     ''' call last sent by WrkdCall.
     ''' </summary>
-    Friend Function View(ByVal c As clsSrvClient) As List(Of clsSrvQso)
-        Dim UserCall As String = If(c.User Is Nothing, "", c.User.UserCall)
-        Dim r = Qsos.Where(Function(q) q.Book = c.LogBook)
-        Select Case c.LogType
-            Case 2 : r = r.Where(Function(q) q.Op = UserCall)
-            Case 3 : r = r.Where(Function(q) Not q.My)
-            Case 4 : r = r.Where(Function(q) c.LogCallFilter <> "" AndAlso (q.WorkedCall = c.LogCallFilter OrElse q.Prefix = c.LogCallFilter))
+    Friend Function View(ByVal Client As clsSrvClient) As List(Of clsSrvQso)
+        Dim UserCall As String = If(Client.User Is Nothing, "", Client.User.UserCall)
+        Dim Found = Qsos.Where(Function(Qso) Qso.Book = Client.LogBook)
+        Select Case Client.LogType
+            Case 2 : Found = Found.Where(Function(Qso) Qso.Op = UserCall)
+            Case 3 : Found = Found.Where(Function(Qso) Not Qso.My)
+            Case 4 : Found = Found.Where(Function(Qso) Client.LogCallFilter <> "" AndAlso
+                    (Qso.WorkedCall = Client.LogCallFilter OrElse Qso.Prefix = Client.LogCallFilter))
         End Select
-        Return r.OrderByDescending(Function(q) q.Time).ThenByDescending(Function(q) q.ID).ToList
+        Return Found.OrderByDescending(Function(Qso) Qso.Time).ThenByDescending(Function(Qso) Qso.ID).ToList
     End Function
 
-    Friend Sub SendPage(ByVal c As clsSrvClient, ByVal WithCount As Boolean)
-        If c.LogType <= 0 Then Exit Sub
-        Dim v As List(Of clsSrvQso) = View(c)
-        Dim Lines As Integer = If(c.LogLines <= 0, 20, c.LogLines)
-        If WithCount Then c.Send(eTeleDef.NumberOfViewRecords, v.Count.ToString)
-        Dim Page As List(Of clsSrvQso) = v.Skip(c.LogFirst - 1).Take(Lines).ToList
+    Friend Sub SendPage(ByVal Client As clsSrvClient, ByVal WithCount As Boolean)
+        If Client.LogType <= 0 Then Exit Sub
+        Dim Records As List(Of clsSrvQso) = View(Client)
+        Dim Lines As Integer = If(Client.LogLines <= 0, 20, Client.LogLines)
+        If WithCount Then Client.Send(eTeleDef.NumberOfViewRecords, Records.Count.ToString)
+        Dim Page As List(Of clsSrvQso) = Records.Skip(Client.LogFirst - 1).Take(Lines).ToList
         For i As Integer = 0 To Page.Count - 1
-            c.Send(eTeleDef.LogData, (i + 1).ToString & ";" & Page.Count.ToString & ";" & LogLine(Page(i)))
+            Client.Send(eTeleDef.LogData, (i + 1).ToString & ";" & Page.Count.ToString & ";" & LogLine(Page(i)))
         Next
     End Sub
 
     Friend Sub RefreshViewers(ByVal Book As String)
-        For Each o As clsSrvClient In Clients
-            If o.LogType > 0 AndAlso o.LogBook = Book Then SendPage(o, True)
+        For Each Client As clsSrvClient In Clients
+            If Client.LogType > 0 AndAlso Client.LogBook = Book Then SendPage(Client, True)
         Next
     End Sub
 
     ''' <summary>
     ''' LogData fields 2-24.
     ''' </summary>
-    Private Function LogLine(ByVal q As clsSrvQso) As String
-        Return String.Join(";", {q.ID.ToString, DoubleToHex(q.Time.ToOADate), q.Prefix, q.WorkedCall, q.Suffix, q.Op,
-                                 Clean(q.RstTx), Clean(q.RstRx), Clean(q.Name), Clean(q.QTH), Clean(q.DOK), Clean(q.Locator), Clean(q.Comment),
-                                 q.Freq, Clean(q.Mode), Clean(q.Power), Clean(q.Ant), q.Direction,
-                                 q.My.ToString, q.ClubQsl.ToString, q.OpQsl.ToString,
-                                 If(q.QslSent.HasValue, DoubleToHex(q.QslSent.Value.ToOADate), ""),
-                                 If(q.QslRcvd.HasValue, DoubleToHex(q.QslRcvd.Value.ToOADate), "")})
+    Private Function LogLine(ByVal Qso As clsSrvQso) As String
+        Return String.Join(";", {Qso.ID.ToString, DoubleToHex(Qso.Time.ToOADate), Qso.Prefix, Qso.WorkedCall, Qso.Suffix, Qso.Op,
+                                 Clean(Qso.RstTx), Clean(Qso.RstRx), Clean(Qso.Name), Clean(Qso.QTH),
+                                 Clean(Qso.DOK), Clean(Qso.Locator), Clean(Qso.Comment),
+                                 Qso.Freq, Clean(Qso.Mode), Clean(Qso.Power), Clean(Qso.Ant), Qso.Direction,
+                                 Qso.My.ToString, Qso.ClubQsl.ToString, Qso.OpQsl.ToString,
+                                 If(Qso.QslSent.HasValue, DoubleToHex(Qso.QslSent.Value.ToOADate), ""),
+                                 If(Qso.QslRcvd.HasValue, DoubleToHex(Qso.QslRcvd.Value.ToOADate), "")})
     End Function
 
     Private Function FindQso(ByVal ID As Integer) As clsSrvQso
-        Return Qsos.FirstOrDefault(Function(q) q.ID = ID)
+        Return Qsos.FirstOrDefault(Function(Qso) Qso.ID = ID)
     End Function
 
-    Private Shared Function MayEdit(ByVal c As clsSrvClient, ByVal q As clsSrvQso) As Boolean
-        Return c.User IsNot Nothing AndAlso (q.Op = c.User.UserCall OrElse c.User.Admin)
+    Private Shared Function MayEdit(ByVal Client As clsSrvClient, ByVal Qso As clsSrvQso) As Boolean
+        Return Client.User IsNot Nothing AndAlso (Qso.Op = Client.User.UserCall OrElse Client.User.Admin)
     End Function
 
-    Friend Sub ChangeField(ByVal c As clsSrvClient, ByVal ID As Integer, ByVal FieldName As String, ByVal Value As String)
-        Dim q As clsSrvQso = FindQso(ID)
-        If q Is Nothing OrElse c.User Is Nothing Then Exit Sub
+    Friend Sub ChangeField(ByVal Client As clsSrvClient, ByVal ID As Integer, ByVal FieldName As String, ByVal Value As String)
+        Dim Qso As clsSrvQso = FindQso(ID)
+        If Qso Is Nothing OrElse Client.User Is Nothing Then Exit Sub
         Dim QslField As Boolean = (FieldName = "QSL_Tx" OrElse FieldName = "QSL_Rec")
-        If Not (MayEdit(c, q) OrElse (QslField AndAlso c.User.QslManager)) Then Exit Sub
+        If Not (MayEdit(Client, Qso) OrElse (QslField AndAlso Client.User.QslManager)) Then Exit Sub
         Select Case FieldName
-            Case "RstTx" : q.RstTx = Value
-            Case "RstRx" : q.RstRx = Value
-            Case "Name" : q.Name = Value
-            Case "QTH" : q.QTH = Value
-            Case "Locator" : q.Locator = Value
-            Case "DOK" : q.DOK = Value
-            Case "Comment" : q.Comment = Value
-            Case "My" : q.My = Flag(Value)
-            Case "C_QSL" : q.ClubQsl = Flag(Value)
-            Case "OP_QSL" : q.OpQsl = Flag(Value)
+            Case "RstTx" : Qso.RstTx = Value
+            Case "RstRx" : Qso.RstRx = Value
+            Case "Name" : Qso.Name = Value
+            Case "QTH" : Qso.QTH = Value
+            Case "Locator" : Qso.Locator = Value
+            Case "DOK" : Qso.DOK = Value
+            Case "Comment" : Qso.Comment = Value
+            Case "My" : Qso.My = Flag(Value)
+            Case "C_QSL" : Qso.ClubQsl = Flag(Value)
+            Case "OP_QSL" : Qso.OpQsl = Flag(Value)
             Case "QSL_Tx", "QSL_Rec"
-                Dim d As Date? = Nothing
-                If Value <> "DELETE" AndAlso Value.Length = 16 Then d = Date.FromOADate(HexToDouble(Value))
-                If FieldName = "QSL_Tx" Then q.QslSent = d Else q.QslRcvd = d
+                Dim QslDate As Date? = Nothing
+                If Value <> "DELETE" AndAlso Value.Length = 16 Then QslDate = Date.FromOADate(HexToDouble(Value))
+                If FieldName = "QSL_Tx" Then Qso.QslSent = QslDate Else Qso.QslRcvd = QslDate
             Case "Datum", "Zeit"
-                If Value.Length = 16 Then q.Time = Date.FromOADate(HexToDouble(Value))
+                If Value.Length = 16 Then Qso.Time = Date.FromOADate(HexToDouble(Value))
         End Select
     End Sub
 
-    Friend Sub ChangeCall(ByVal c As clsSrvClient, ByVal ID As Integer, ByVal WorkedCall As String, ByVal Prefix As String, ByVal Suffix As String)
-        Dim q As clsSrvQso = FindQso(ID)
-        If q Is Nothing OrElse Not MayEdit(c, q) Then Exit Sub
-        q.WorkedCall = WorkedCall.ToUpper : q.Prefix = Prefix.ToUpper : q.Suffix = Suffix.ToUpper
+    Friend Sub ChangeCall(ByVal Client As clsSrvClient, ByVal ID As Integer, ByVal WorkedCall As String, ByVal Prefix As String, ByVal Suffix As String)
+        Dim Qso As clsSrvQso = FindQso(ID)
+        If Qso Is Nothing OrElse Not MayEdit(Client, Qso) Then Exit Sub
+        Qso.WorkedCall = WorkedCall.ToUpper : Qso.Prefix = Prefix.ToUpper : Qso.Suffix = Suffix.ToUpper
     End Sub
 
-    Friend Sub Delete(ByVal c As clsSrvClient, ByVal ID As Integer)
-        Dim q As clsSrvQso = FindQso(ID)
-        If q IsNot Nothing AndAlso c.User IsNot Nothing AndAlso (q.Op = c.User.UserCall OrElse c.User.Admin) Then Qsos.Remove(q)
+    Friend Sub Delete(ByVal Client As clsSrvClient, ByVal ID As Integer)
+        Dim Qso As clsSrvQso = FindQso(ID)
+        If Qso IsNot Nothing AndAlso Client.User IsNot Nothing AndAlso (Qso.Op = Client.User.UserCall OrElse Client.User.Admin) Then Qsos.Remove(Qso)
     End Sub
 
     ' ----- ADIF export ----------------------------------------------------------------------------
-    Private Function ExportSet(ByVal c As clsSrvClient, ByVal NoQslSent As Boolean) As IEnumerable(Of clsSrvQso)
-        Dim UserCall As String = If(c.User Is Nothing, "", c.User.UserCall)
-        Dim All As Boolean = c.User IsNot Nothing AndAlso (c.User.Admin OrElse c.User.QslManager)
-        Return Qsos.Where(Function(q) q.Book = c.LogBook AndAlso (All OrElse q.Op = UserCall) AndAlso (Not NoQslSent OrElse Not q.QslSent.HasValue))
+    Private Function ExportSet(ByVal Client As clsSrvClient, ByVal NoQslSent As Boolean) As IEnumerable(Of clsSrvQso)
+        Dim UserCall As String = If(Client.User Is Nothing, "", Client.User.UserCall)
+        Dim All As Boolean = Client.User IsNot Nothing AndAlso (Client.User.Admin OrElse Client.User.QslManager)
+        Return Qsos.Where(Function(Qso) Qso.Book = Client.LogBook AndAlso (All OrElse Qso.Op = UserCall) AndAlso
+            (Not NoQslSent OrElse Not Qso.QslSent.HasValue))
     End Function
 
     ''' <summary>
     ''' RequLogExportInfo "noQslSent[;begin;end]" -> "flag;begin;end;count".
     ''' </summary>
-    Friend Function ExportInfo(ByVal c As clsSrvClient, ByVal s As clsStringSplit) As String
-        Dim NoQsl As Boolean = Flag(s.GetStr(0))
-        Dim r = ExportSet(c, NoQsl)
-        If s.GetStr(1).Length = 16 AndAlso s.GetStr(2).Length = 16 Then
-            Dim b As Date = Date.FromOADate(HexToDouble(s.GetStr(1)))
-            Dim e As Date = Date.FromOADate(HexToDouble(s.GetStr(2)))
-            Return "True;" & s.GetStr(1) & ";" & s.GetStr(2) & ";" & r.Count(Function(q) q.Time >= b AndAlso q.Time < e).ToString
+    Friend Function ExportInfo(ByVal Client As clsSrvClient, ByVal Fields As clsStringSplit) As String
+        Dim NoQsl As Boolean = Flag(Fields.GetStr(0))
+        Dim Found = ExportSet(Client, NoQsl)
+        If Fields.GetStr(1).Length = 16 AndAlso Fields.GetStr(2).Length = 16 Then
+            Dim FromDate As Date = Date.FromOADate(HexToDouble(Fields.GetStr(1)))
+            Dim ToDate As Date = Date.FromOADate(HexToDouble(Fields.GetStr(2)))
+            Return "True;" & Fields.GetStr(1) & ";" & Fields.GetStr(2) & ";" &
+                Found.Count(Function(Qso) Qso.Time >= FromDate AndAlso Qso.Time < ToDate).ToString
         End If
-        If Not r.Any Then Return "False;;;0"
-        Dim First As Date = r.Min(Function(q) q.Time).Date
-        Dim Last As Date = r.Max(Function(q) q.Time)
-        Return "False;" & DoubleToHex(First.ToOADate) & ";" & DoubleToHex(Last.ToOADate) & ";" & r.Count.ToString
+        If Not Found.Any Then Return "False;;;0"
+        Dim First As Date = Found.Min(Function(Qso) Qso.Time).Date
+        Dim Last As Date = Found.Max(Function(Qso) Qso.Time)
+        Return "False;" & DoubleToHex(First.ToOADate) & ";" & DoubleToHex(Last.ToOADate) & ";" & Found.Count.ToString
     End Function
 
     ''' <summary>
     ''' CreateLogExportData "noQslSent;markSent;begin;end": the list for RequLogExportData, oldest first.
     ''' </summary>
-    Friend Function CreateExport(ByVal c As clsSrvClient, ByVal s As clsStringSplit) As Integer
-        Dim b As Date = Date.FromOADate(HexToDouble(s.GetStr(2)))
-        Dim e As Date = Date.FromOADate(HexToDouble(s.GetStr(3)))
-        Dim r = ExportSet(c, Flag(s.GetStr(0))).Where(Function(q) q.Time >= b AndAlso q.Time < e).OrderBy(Function(q) q.Time).ToList
-        If Flag(s.GetStr(1)) Then
-            For Each q As clsSrvQso In r
-                q.QslSent = Date.UtcNow.Date
+    Friend Function CreateExport(ByVal Client As clsSrvClient, ByVal Fields As clsStringSplit) As Integer
+        Dim FromDate As Date = Date.FromOADate(HexToDouble(Fields.GetStr(2)))
+        Dim ToDate As Date = Date.FromOADate(HexToDouble(Fields.GetStr(3)))
+        Dim Found = ExportSet(Client, Flag(Fields.GetStr(0))).Where(Function(Qso) Qso.Time >= FromDate AndAlso
+            Qso.Time < ToDate).OrderBy(Function(Qso) Qso.Time).ToList
+        If Flag(Fields.GetStr(1)) Then
+            For Each Qso As clsSrvQso In Found
+                Qso.QslSent = Date.UtcNow.Date
             Next
         End If
-        c.ExportList = r
-        Return r.Count
+        Client.ExportList = Found
+        Return Found.Count
     End Function
 
     ''' <summary>
     ''' The 23 ADIF-ready fields frmLogExport writes.
     ''' </summary>
-    Friend Function ExportLine(ByVal q As clsSrvQso) As String
-        Dim MHz As String = (Val(q.Freq) / 100000.0).ToString("0.00000", CultureInfo.InvariantCulture)
-        Return String.Join(";", {q.Time.ToString("yyyyMMdd"), q.Time.ToString("HHmmss"), q.Prefix, q.WorkedCall, q.Suffix, q.Op,
-                                 Clean(q.RstTx), Clean(q.RstRx), Clean(q.Name), Clean(q.QTH), Clean(q.DOK), Clean(q.Locator), Clean(q.Comment),
-                                 MHz, Clean(q.Mode), Clean(q.Power), Clean(q.Ant), q.Direction,
-                                 If(q.My, "Y", ""), If(q.ClubQsl, "Y", ""), If(q.OpQsl, "Y", ""),
-                                 If(q.QslSent.HasValue, q.QslSent.Value.ToString("yyyyMMdd"), ""),
-                                 If(q.QslRcvd.HasValue, q.QslRcvd.Value.ToString("yyyyMMdd"), "")})
+    Friend Function ExportLine(ByVal Qso As clsSrvQso) As String
+        Dim MHz As String = (Val(Qso.Freq) / 100000.0).ToString("0.00000", CultureInfo.InvariantCulture)
+        Return String.Join(";", {Qso.Time.ToString("yyyyMMdd"), Qso.Time.ToString("HHmmss"), Qso.Prefix, Qso.WorkedCall, Qso.Suffix, Qso.Op,
+                                 Clean(Qso.RstTx), Clean(Qso.RstRx), Clean(Qso.Name), Clean(Qso.QTH),
+                                 Clean(Qso.DOK), Clean(Qso.Locator), Clean(Qso.Comment),
+                                 MHz, Clean(Qso.Mode), Clean(Qso.Power), Clean(Qso.Ant), Qso.Direction,
+                                 If(Qso.My, "Y", ""), If(Qso.ClubQsl, "Y", ""), If(Qso.OpQsl, "Y", ""),
+                                 If(Qso.QslSent.HasValue, Qso.QslSent.Value.ToString("yyyyMMdd"), ""),
+                                 If(Qso.QslRcvd.HasValue, Qso.QslRcvd.Value.ToString("yyyyMMdd"), "")})
     End Function
 
 End Class

@@ -62,15 +62,15 @@ Friend Class clsSrvStation
     Private ReadOnly TxWavFile As String
 
     Friend Sub New(ByVal RxWav As String, ByVal TxWav As String)
-        For b As Integer = 0 To 11
-            BandFreq(b) = BandLow(b) + CUInt((BandHigh(b) - BandLow(b)) \ 10)
-            BandMode(b) = If(b < 4, eMode.LSB, eMode.USB)
-            If b = 11 Then BandMode(b) = eMode.FM
-            Dim LowK As Integer = CInt(BandLow(b) \ 100), HighK As Integer = CInt(BandHigh(b) \ 100)
+        For BandIndex As Integer = 0 To 11
+            BandFreq(BandIndex) = BandLow(BandIndex) + CUInt((BandHigh(BandIndex) - BandLow(BandIndex)) \ 10)
+            BandMode(BandIndex) = If(BandIndex < 4, eMode.LSB, eMode.USB)
+            If BandIndex = 11 Then BandMode(BandIndex) = eMode.FM
+            Dim LowK As Integer = CInt(BandLow(BandIndex) \ 100), HighK As Integer = CInt(BandHigh(BandIndex) \ 100)
             Dim StepK As Integer = Math.Max(1, (HighK - LowK) \ 4)
-            For r As Integer = 0 To 3
-                Edges(b, r, 0) = LowK + r * StepK
-                Edges(b, r, 1) = If(r = 3, HighK, LowK + (r + 1) * StepK)
+            For Row As Integer = 0 To 3
+                Edges(BandIndex, Row, 0) = LowK + Row * StepK
+                Edges(BandIndex, Row, 1) = If(Row = 3, HighK, LowK + (Row + 1) * StepK)
             Next
         Next
         For i As Integer = 0 To 11
@@ -78,8 +78,8 @@ Friend Class clsSrvStation
         Next
         MemRelease(0) = True : MemName(0) = "Relais" : MemVFO(0) = 14560000 : MemDfTx(0) = -60000 : MemMode(0) = eMode.FM : MemCTCSS(0) = 885
         MemRelease(1) = True : MemName(1) = "20m SSB" : MemVFO(1) = 1420000 : MemMode(1) = eMode.USB
-        For r As Integer = 0 To 5
-            RotorTarget(r) = -1
+        For Rotor As Integer = 0 To 5
+            RotorTarget(Rotor) = -1
         Next
         LoadRxWav(RxWav)
         TxWavFile = TxWav
@@ -103,35 +103,38 @@ Friend Class clsSrvStation
         Return ConnType(Math.Min(ConnType.Length - 1, (AntSelect And &H30) >> 4)) = 2
     End Function
 
-    Friend Function BuildRxData(ByVal c As clsSrvClient) As String
-        Dim f As New List(Of String)
+    Friend Function BuildRxData(ByVal Client As clsSrvClient) As String
+        Dim Fields As New List(Of String)
         Dim Props As ULong = eTrxProperties.RoofingFilter Or eTrxProperties.AntennaSwitch Or eTrxProperties.PowerSet Or eTrxProperties.RF_GainSet Or
                              eTrxProperties.NB_Set Or eTrxProperties.NotchSet Or eTrxProperties.ATT Or eTrxProperties.AMP Or eTrxProperties.DNF Or
                              eTrxProperties.Tuner Or eTrxProperties.Scope Or eTrxProperties.SpecialPttPort
-        f.Add("True") : f.Add("True") : f.Add("TrxServer") : f.Add("Stand-in TRX") : f.Add(Props.ToString)
-        f.Add(String.Join("|", BandName)) : f.Add("OFF|AMP1|AMP2") : f.Add("False")
-        f.Add(FrequenzA.ToString) : f.Add(FrequenzB.ToString) : f.Add(CInt(Mode).ToString)
-        f.Add(SMeter.ToString) : f.Add(SWR.ToString) : f.Add(TrxState.ToString)
-        f.Add(Power.ToString) : f.Add(If(PaEnabled() AndAlso PaWorkState = 3, 1, 0).ToString)
-        f.Add(GainRF.ToString) : f.Add(Squelch.ToString)
-        f.Add(NoiseBlanker.ToString) : f.Add(NoiseBlankerLevel.ToString)
-        f.Add(NoiseReduction.ToString) : f.Add(NoiseReductionLevel.ToString)
-        f.Add(NotchZF.ToString) : f.Add(NotchDigital.ToString) : f.Add(NotchLevel.ToString)
-        f.Add(Clarifier.ToString) : f.Add(ClarOffset.ToString)
-        f.Add(ATT.ToString) : f.Add(IPO.ToString) : f.Add(Split.ToString) : f.Add(Tuner.ToString)
-        f.Add(HiSWR.ToString) : f.Add(OVF.ToString) : f.Add(RoofingFilter.ToString) : f.Add(WithDSP.ToString)
-        f.Add((WithDSP <= 1000).ToString)
-        f.Add((c.User IsNot Nothing AndAlso c.State = eClientState.OP).ToString)
-        f.Add(CTCSS.ToString)
-        f.Add(AntRotFields())
-        f.Add(CInt(ScopeType).ToString) : f.Add(ScopeHold.ToString) : f.Add(ScopeEdge.ToString) : f.Add("0") : f.Add(ScopeRefLevel.ToString)
+        Fields.Add("True") : Fields.Add("True") : Fields.Add("TrxServer") : Fields.Add("Stand-in TRX") : Fields.Add(Props.ToString)
+        Fields.Add(String.Join("|", BandName)) : Fields.Add("OFF|AMP1|AMP2") : Fields.Add("False")
+        Fields.Add(FrequenzA.ToString) : Fields.Add(FrequenzB.ToString) : Fields.Add(CInt(Mode).ToString)
+        Fields.Add(SMeter.ToString) : Fields.Add(SWR.ToString) : Fields.Add(TrxState.ToString)
+        Fields.Add(Power.ToString) : Fields.Add(If(PaEnabled() AndAlso PaWorkState = 3, 1, 0).ToString)
+        Fields.Add(GainRF.ToString) : Fields.Add(Squelch.ToString)
+        Fields.Add(NoiseBlanker.ToString) : Fields.Add(NoiseBlankerLevel.ToString)
+        Fields.Add(NoiseReduction.ToString) : Fields.Add(NoiseReductionLevel.ToString)
+        Fields.Add(NotchZF.ToString) : Fields.Add(NotchDigital.ToString) : Fields.Add(NotchLevel.ToString)
+        Fields.Add(Clarifier.ToString) : Fields.Add(ClarOffset.ToString)
+        Fields.Add(ATT.ToString) : Fields.Add(IPO.ToString) : Fields.Add(Split.ToString) : Fields.Add(Tuner.ToString)
+        Fields.Add(HiSWR.ToString) : Fields.Add(OVF.ToString) : Fields.Add(RoofingFilter.ToString) : Fields.Add(WithDSP.ToString)
+        Fields.Add((WithDSP <= 1000).ToString)
+        Fields.Add((Client.User IsNot Nothing AndAlso Client.State = eClientState.OP).ToString)
+        Fields.Add(CTCSS.ToString)
+        Fields.Add(AntRotFields())
+        Fields.Add(CInt(ScopeType).ToString) : Fields.Add(ScopeHold.ToString) : Fields.Add(ScopeEdge.ToString)
+        Fields.Add("0") : Fields.Add(ScopeRefLevel.ToString)
         Dim PaOn As Boolean = PaEnabled()
         Dim PaOut As Integer = If(PaOn AndAlso PaWorkState = 3 AndAlso TrxState = 2, {227, 682, 2048}(Math.Min(2, PaPowerState)) * Power \ 100, 0)
-        f.Add(PaOn.ToString) : f.Add((PaOn AndAlso c.User IsNot Nothing AndAlso c.User.PA AndAlso c.State = eClientState.OP).ToString)
-        f.Add(PaWorkState.ToString) : f.Add(PaPowerState.ToString) : f.Add((Tuner = 2).ToString) : f.Add("35")
-        f.Add((PaOn AndAlso (PaWorkState = 1 OrElse PaWorkState = 3)).ToString) : f.Add("False") : f.Add(PaOut.ToString) : f.Add((PaOut \ 40).ToString)
-        f.Add(If(TrxState = 2, 120, 0).ToString) : f.Add("227") : f.Add("682") : f.Add("2048")
-        Return String.Join(";", f)
+        Fields.Add(PaOn.ToString)
+        Fields.Add((PaOn AndAlso Client.User IsNot Nothing AndAlso Client.User.PA AndAlso Client.State = eClientState.OP).ToString)
+        Fields.Add(PaWorkState.ToString) : Fields.Add(PaPowerState.ToString) : Fields.Add((Tuner = 2).ToString) : Fields.Add("35")
+        Fields.Add((PaOn AndAlso (PaWorkState = 1 OrElse PaWorkState = 3)).ToString) : Fields.Add("False")
+        Fields.Add(PaOut.ToString) : Fields.Add((PaOut \ 40).ToString)
+        Fields.Add(If(TrxState = 2, 120, 0).ToString) : Fields.Add("227") : Fields.Add("682") : Fields.Add("2048")
+        Return String.Join(";", Fields)
     End Function
 
     ''' <summary>
@@ -139,59 +142,60 @@ Friend Class clsSrvStation
     ''' AntRotStatus when nothing else changed, else the whole RxDataTele.
     ''' </summary>
     Friend Sub SendState()
-        For Each c As clsSrvClient In Clients
-            Dim Now_ As String = BuildRxData(c)
-            If Now_ = c.LastRxData Then Continue For
-            Dim a() As String = Now_.Split(";"c), b() As String = c.LastRxData.Split(";"c)
-            Dim OnlyAntRot As Boolean = (a.Length = b.Length)
+        For Each Client As clsSrvClient In Clients
+            Dim Now_ As String = BuildRxData(Client)
+            If Now_ = Client.LastRxData Then Continue For
+            Dim NewFields() As String = Now_.Split(";"c), OldFields() As String = Client.LastRxData.Split(";"c)
+            Dim OnlyAntRot As Boolean = (NewFields.Length = OldFields.Length)
             If OnlyAntRot Then
-                For i As Integer = 0 To a.Length - 1
-                    If (i < 38 OrElse i > 46) AndAlso a(i) <> b(i) Then OnlyAntRot = False : Exit For
+                For i As Integer = 0 To NewFields.Length - 1
+                    If (i < 38 OrElse i > 46) AndAlso NewFields(i) <> OldFields(i) Then OnlyAntRot = False : Exit For
                 Next
             End If
             If OnlyAntRot Then
-                c.Send(eTeleDef.AntRotStatus, String.Join(";", a, 38, 9))
+                Client.Send(eTeleDef.AntRotStatus, String.Join(";", NewFields, 38, 9))
             Else
-                c.Send(eTeleDef.RxDataTele, Now_)
+                Client.Send(eTeleDef.RxDataTele, Now_)
             End If
-            c.LastRxData = Now_
+            Client.LastRxData = Now_
         Next
     End Sub
 
-    Friend Sub SendConfig(ByVal c As clsSrvClient)
-        c.Send(eTeleDef.PowerScale2Client, "5,100,##0|0,180,##0")
+    Friend Sub SendConfig(ByVal Client As clsSrvClient)
+        Client.Send(eTeleDef.PowerScale2Client, "5,100,##0|0,180,##0")
         Dim Conns As New List(Of String)
         For i As Integer = 0 To ConnType.Length - 1
             Conns.Add(ConnType(i).ToString & ":" & String.Join(";", ConnAnts(i)))
         Next
-        c.Send(eTeleDef.AntConfig2Client, String.Join("|", Conns))
-        c.Send(eTeleDef.RotorData2Client, String.Join("|", RotorDef))
-        SendMemory(c)
+        Client.Send(eTeleDef.AntConfig2Client, String.Join("|", Conns))
+        Client.Send(eTeleDef.RotorData2Client, String.Join("|", RotorDef))
+        SendMemory(Client)
     End Sub
 
-    Private Sub SendMemory(ByVal c As clsSrvClient)
-        Dim e As New List(Of String)
+    Private Sub SendMemory(ByVal Client As clsSrvClient)
+        Dim Entries As New List(Of String)
         For i As Integer = 0 To 11
-            e.Add(String.Join(":", {MemRelease(i).ToString, Clean(MemName(i)).Replace(":", " "), MemVFO(i).ToString, MemDfTx(i).ToString, CInt(MemMode(i)).ToString, MemCTCSS(i).ToString}))
+            Entries.Add(String.Join(":", {MemRelease(i).ToString, Clean(MemName(i)).Replace(":", " "), MemVFO(i).ToString, MemDfTx(i).ToString,
+                    CInt(MemMode(i)).ToString, MemCTCSS(i).ToString}))
         Next
-        c.Send(eTeleDef.Memory2Client, String.Join("|", e))
+        Client.Send(eTeleDef.Memory2Client, String.Join("|", Entries))
     End Sub
 
     Friend Function FixedEdgesBands() As String
-        Dim l As New List(Of String)
-        For b As Integer = 0 To 11
-            l.Add((BandLow(b) / 100000.0).ToString("0.000") & "_" & (BandHigh(b) / 100000.0).ToString("0.000"))
+        Dim Parts As New List(Of String)
+        For BandIndex As Integer = 0 To 11
+            Parts.Add((BandLow(BandIndex) / 100000.0).ToString("0.000") & "_" & (BandHigh(BandIndex) / 100000.0).ToString("0.000"))
         Next
-        Return String.Join(",", l)
+        Return String.Join(",", Parts)
     End Function
 
     Friend Function FixedEdgesOfBand(ByVal Band As Integer) As String
         If Band < 0 OrElse Band > 11 Then Return ""
-        Dim l As New List(Of String)
-        For r As Integer = 0 To 3
-            l.Add(Edges(Band, r, 0).ToString) : l.Add(Edges(Band, r, 1).ToString)
+        Dim Parts As New List(Of String)
+        For Row As Integer = 0 To 3
+            Parts.Add(Edges(Band, Row, 0).ToString) : Parts.Add(Edges(Band, Row, 1).ToString)
         Next
-        Return String.Join(";", l)
+        Return String.Join(";", Parts)
     End Function
 
     Friend Sub SetFixedEdge(ByVal Band As Integer, ByVal Row As Integer, ByVal LowK As Integer, ByVal HighK As Integer)
@@ -200,57 +204,57 @@ Friend Class clsSrvStation
     End Sub
 
     ' ----- commands -------------------------------------------------------------------------------
-    Private Function Band(ByVal f As UInteger) As Integer
-        For b As Integer = 0 To 11
-            If f >= BandLow(b) AndAlso f <= BandHigh(b) Then Return b
+    Private Function Band(ByVal Freq As UInteger) As Integer
+        For BandIndex As Integer = 0 To 11
+            If Freq >= BandLow(BandIndex) AndAlso Freq <= BandHigh(BandIndex) Then Return BandIndex
         Next
         Return -1
     End Function
 
-    Private Sub SetFreqA(ByVal f As Long)
-        FrequenzA = CUInt(Math.Max(1000L, Math.Min(50000000L, f)))
+    Private Sub SetFreqA(ByVal Freq As Long)
+        FrequenzA = CUInt(Math.Max(1000L, Math.Min(50000000L, Freq)))
     End Sub
 
-    Private Shared Function ClampByte(ByVal v As Integer) As Byte
-        Return CByte(Math.Max(0, Math.Min(255, v)))
+    Private Shared Function ClampByte(ByVal Value As Integer) As Byte
+        Return CByte(Math.Max(0, Math.Min(255, Value)))
     End Function
 
-    Private Sub SelectBand(ByVal b As Integer)
-        If b < 0 OrElse b > 11 Then Exit Sub
+    Private Sub SelectBand(ByVal BandIndex As Integer)
+        If BandIndex < 0 OrElse BandIndex > 11 Then Exit Sub
         Dim Cur As Integer = Band(FrequenzA)
         If Cur >= 0 Then BandFreq(Cur) = FrequenzA : BandMode(Cur) = Mode
-        FrequenzA = BandFreq(b) : Mode = BandMode(b)
+        FrequenzA = BandFreq(BandIndex) : Mode = BandMode(BandIndex)
     End Sub
 
-    Friend Sub Command(ByVal c As clsSrvClient, ByVal Cmd As eTeleDef, ByVal s As clsStringSplit)
-        Dim v As Integer = s.GetInt(0)
+    Friend Sub Command(ByVal Client As clsSrvClient, ByVal Cmd As eTeleDef, ByVal Fields As clsStringSplit)
+        Dim Value As Integer = Fields.GetInt(0)
         Select Case Cmd
-            Case eTeleDef.KeyPressed : KeyPressed(CType(v, eKey))
-            Case eTeleDef.VFO_A_Increment, eTeleDef.VFO_Wheel_Increment : SetFreqA(CLng(FrequenzA) + v)
-            Case eTeleDef.PwrValue : Power = CByte(Math.Max(0, Math.Min(100, v)))
-            Case eTeleDef.NoiseBlanker_Value : NoiseBlankerLevel = ClampByte(v)
-            Case eTeleDef.GainRF_Value : GainRF = ClampByte(v)
-            Case eTeleDef.ClarOffset_Value : ClarOffset = CShort(Math.Max(-1000, Math.Min(1000, v)))
-            Case eTeleDef.Notch_Value : NotchLevel = CUShort(Math.Max(0, Math.Min(65535, v)))
-            Case eTeleDef.NoiseReduction_Value : NoiseReductionLevel = ClampByte(v)
-            Case eTeleDef.Squelch_Value : Squelch = ClampByte(v)
+            Case eTeleDef.KeyPressed : KeyPressed(CType(Value, eKey))
+            Case eTeleDef.VFO_A_Increment, eTeleDef.VFO_Wheel_Increment : SetFreqA(CLng(FrequenzA) + Value)
+            Case eTeleDef.PwrValue : Power = CByte(Math.Max(0, Math.Min(100, Value)))
+            Case eTeleDef.NoiseBlanker_Value : NoiseBlankerLevel = ClampByte(Value)
+            Case eTeleDef.GainRF_Value : GainRF = ClampByte(Value)
+            Case eTeleDef.ClarOffset_Value : ClarOffset = CShort(Math.Max(-1000, Math.Min(1000, Value)))
+            Case eTeleDef.Notch_Value : NotchLevel = CUShort(Math.Max(0, Math.Min(65535, Value)))
+            Case eTeleDef.NoiseReduction_Value : NoiseReductionLevel = ClampByte(Value)
+            Case eTeleDef.Squelch_Value : Squelch = ClampByte(Value)
             Case eTeleDef.SetAntRequest
-                Dim Conn As Integer = (v And &H30) >> 4, Ant As Integer = v And 7
+                Dim Conn As Integer = (Value And &H30) >> 4, Ant As Integer = Value And 7
                 If Conn < ConnAnts.Length AndAlso Ant < ConnAnts(Conn).Length AndAlso ConnAnts(Conn)(Ant).StartsWith("True") Then AntSelect = CByte((Conn << 4) Or 8 Or Ant)
             Case eTeleDef.SetAnschlussRequest
-                If v >= 0 AndAlso v < ConnAnts.Length Then
-                    For a As Integer = 0 To ConnAnts(v).Length - 1
-                        If ConnAnts(v)(a).StartsWith("True") Then AntSelect = CByte((v << 4) Or 8 Or a) : Exit For
+                If Value >= 0 AndAlso Value < ConnAnts.Length Then
+                    For Antenna As Integer = 0 To ConnAnts(Value).Length - 1
+                        If ConnAnts(Value)(Antenna).StartsWith("True") Then AntSelect = CByte((Value << 4) Or 8 Or Antenna) : Exit For
                     Next
                 End If
             Case eTeleDef.RotorCommand
-                Dim r As Integer = v - 1
-                If r >= 0 AndAlso r < RotorDef.Length Then
-                    Select Case CType(s.GetInt(1), eRotorCommand)
-                        Case eRotorCommand.RotorLeft : RotorDir(r) = -1 : RotorTarget(r) = -1
-                        Case eRotorCommand.RotorRight : RotorDir(r) = 1 : RotorTarget(r) = -1
-                        Case eRotorCommand.RotorStop : RotorDir(r) = 0 : RotorTarget(r) = -1
-                        Case eRotorCommand.RotorPosition : RotorDir(r) = 0 : RotorTarget(r) = Math.Max(0, Math.Min(RotorMax(r), s.GetInt(2)))
+                Dim Rotor As Integer = Value - 1
+                If Rotor >= 0 AndAlso Rotor < RotorDef.Length Then
+                    Select Case CType(Fields.GetInt(1), eRotorCommand)
+                        Case eRotorCommand.RotorLeft : RotorDir(Rotor) = -1 : RotorTarget(Rotor) = -1
+                        Case eRotorCommand.RotorRight : RotorDir(Rotor) = 1 : RotorTarget(Rotor) = -1
+                        Case eRotorCommand.RotorStop : RotorDir(Rotor) = 0 : RotorTarget(Rotor) = -1
+                        Case eRotorCommand.RotorPosition : RotorDir(Rotor) = 0 : RotorTarget(Rotor) = Math.Max(0, Math.Min(RotorMax(Rotor), Fields.GetInt(2)))
                     End Select
                 End If
             Case eTeleDef.KeyPaOperate
@@ -264,27 +268,27 @@ Friend Class clsSrvStation
                 End If
             Case eTeleDef.CTCSS_Clear : CTCSS = 0
             Case eTeleDef.MemoryActivated
-                Dim m As Integer = v - 1
-                If m >= 0 AndAlso m <= 11 AndAlso MemRelease(m) Then
-                    FrequenzA = MemVFO(m) : Mode = MemMode(m) : CTCSS = MemCTCSS(m)
-                    Split = MemDfTx(m) <> 0
-                    If Split Then FrequenzB = CUInt(Math.Max(0L, CLng(MemVFO(m)) + MemDfTx(m)))
+                Dim Channel As Integer = Value - 1
+                If Channel >= 0 AndAlso Channel <= 11 AndAlso MemRelease(Channel) Then
+                    FrequenzA = MemVFO(Channel) : Mode = MemMode(Channel) : CTCSS = MemCTCSS(Channel)
+                    Split = MemDfTx(Channel) <> 0
+                    If Split Then FrequenzB = CUInt(Math.Max(0L, CLng(MemVFO(Channel)) + MemDfTx(Channel)))
                 End If
             Case eTeleDef.MemoryChange
-                If v >= 0 AndAlso v <= 11 Then
-                    Dim m As New clsStringSplit(s.GetStr(1), ":"c)
-                    MemRelease(v) = m.GetBool(0) : MemName(v) = m.GetStr(1)
-                    MemVFO(v) = CUInt(Math.Max(0, m.GetInt(2))) : MemDfTx(v) = m.GetInt(3)
-                    MemMode(v) = CType(m.GetInt(4), eMode) : MemCTCSS(v) = CUShort(Math.Max(0, m.GetInt(5)))
-                    For Each o As clsSrvClient In Clients
-                        SendMemory(o)
+                If Value >= 0 AndAlso Value <= 11 Then
+                    Dim Entry As New clsStringSplit(Fields.GetStr(1), ":"c)
+                    MemRelease(Value) = Entry.GetBool(0) : MemName(Value) = Entry.GetStr(1)
+                    MemVFO(Value) = CUInt(Math.Max(0, Entry.GetInt(2))) : MemDfTx(Value) = Entry.GetInt(3)
+                    MemMode(Value) = CType(Entry.GetInt(4), eMode) : MemCTCSS(Value) = CUShort(Math.Max(0, Entry.GetInt(5)))
+                    For Each Other As clsSrvClient In Clients
+                        SendMemory(Other)
                     Next
                 End If
             Case eTeleDef.MemoryRemove
-                If v >= 0 AndAlso v <= 11 Then
-                    MemRelease(v) = False : MemName(v) = "" : MemVFO(v) = 0 : MemDfTx(v) = 0 : MemMode(v) = eMode.LSB : MemCTCSS(v) = 0
-                    For Each o As clsSrvClient In Clients
-                        SendMemory(o)
+                If Value >= 0 AndAlso Value <= 11 Then
+                    MemRelease(Value) = False : MemName(Value) = "" : MemVFO(Value) = 0 : MemDfTx(Value) = 0 : MemMode(Value) = eMode.LSB : MemCTCSS(Value) = 0
+                    For Each Other As clsSrvClient In Clients
+                        SendMemory(Other)
                     Next
                 End If
             Case eTeleDef.ScopeSpanChange : ScopeSpan = (ScopeSpan + 1) Mod SpanHalf.Length
@@ -292,12 +296,12 @@ Friend Class clsSrvStation
             Case eTeleDef.ScopeHoldChange
                 ScopeHold = Not ScopeHold
                 ScopeHoldCenter = FrequenzA
-            Case eTeleDef.ScopeRefLevel : ScopeRefLevel = CShort(Math.Max(-200, Math.Min(200, v)))
+            Case eTeleDef.ScopeRefLevel : ScopeRefLevel = CShort(Math.Max(-200, Math.Min(200, Value)))
         End Select
     End Sub
 
-    Private Function RotorMax(ByVal r As Integer) As Integer
-        Return If(RotorDef(r).Split(","c)(1) = "1", 450, 360)
+    Private Function RotorMax(ByVal Rotor As Integer) As Integer
+        Return If(RotorDef(Rotor).Split(","c)(1) = "1", 450, 360)
     End Function
 
     Private Sub KeyPressed(ByVal Key As eKey)
@@ -318,15 +322,15 @@ Friend Class clsSrvStation
             Case eKey.AM : Mode = eMode.AM
             Case eKey.VFO_Change
                 If FrequenzB = 0 Then FrequenzB = FrequenzA
-                Dim t As UInteger = FrequenzA : FrequenzA = FrequenzB : FrequenzB = t
+                Dim Temp As UInteger = FrequenzA : FrequenzA = FrequenzB : FrequenzB = Temp
             Case eKey.VFO_Copy : FrequenzB = FrequenzA
             Case eKey.Band_UP : SelectBand((Math.Max(0, Band(FrequenzA)) + 1) Mod 12)
             Case eKey.Band_DOWN : SelectBand((Math.Max(0, Band(FrequenzA)) + 11) Mod 12)
             Case eKey.ZF_UP, eKey.ZF_DOWN
-                Dim i As Integer = Array.IndexOf(Widths, CInt(WithDSP))
-                If i < 0 Then i = 5
-                i = Math.Max(0, Math.Min(Widths.Length - 1, i + If(Key = eKey.ZF_UP, 1, -1)))
-                WithDSP = CUShort(Widths(i))
+                Dim Index As Integer = Array.IndexOf(Widths, CInt(WithDSP))
+                If Index < 0 Then Index = 5
+                Index = Math.Max(0, Math.Min(Widths.Length - 1, Index + If(Key = eKey.ZF_UP, 1, -1)))
+                WithDSP = CUShort(Widths(Index))
             Case eKey.RX_Clarifier : Clarifier = Not Clarifier
             Case eKey.RoofingFilter : RoofingFilter = CByte(RoofingFilter Mod 3 + 1)
             Case eKey.DNF : NotchDigital = Not NotchDigital
@@ -339,33 +343,33 @@ Friend Class clsSrvStation
     ''' <summary>
     ''' A client leaving control (logout, listener mode, disconnect) drops its PTT.
     ''' </summary>
-    Friend Sub ReleaseClient(ByVal c As clsSrvClient)
-        If PttClientID = c.ID Then PttClientID = 0
-        c.WantScope = c.WantScope AndAlso Clients.Contains(c)
+    Friend Sub ReleaseClient(ByVal Client As clsSrvClient)
+        If PttClientID = Client.ID Then PttClientID = 0
+        Client.WantScope = Client.WantScope AndAlso Clients.Contains(Client)
     End Sub
 
     ' ----- signal model: a few carriers per band; S-meter and scope read the same model ----------
-    Private Function Level(ByVal f As Double) As Double
-        Dim L As Double = 20
-        Dim b As Integer = Band(CUInt(Math.Max(0, f)))
-        If b >= 0 Then
-            Dim k As Integer = 1
-            Dim c As Double = BandLow(b) + 1500
-            Do While c < BandHigh(b)
-                Dim Strength As Double = 40 + (k * 37) Mod 150
-                Dim d As Double = (f - c) / 120.0
-                If Math.Abs(d) < 5 Then L += Strength * Math.Exp(-d * d) * Fading
-                k += 1
-                c = BandLow(b) + k * 1500 + (k * 370) Mod 700
+    Private Function Level(ByVal Freq As Double) As Double
+        Dim Total As Double = 20
+        Dim BandIndex As Integer = Band(CUInt(Math.Max(0, Freq)))
+        If BandIndex >= 0 Then
+            Dim Number As Integer = 1
+            Dim Carrier As Double = BandLow(BandIndex) + 1500
+            Do While Carrier < BandHigh(BandIndex)
+                Dim Strength As Double = 40 + (Number * 37) Mod 150
+                Dim Distance As Double = (Freq - Carrier) / 120.0
+                If Math.Abs(Distance) < 5 Then Total += Strength * Math.Exp(-Distance * Distance) * Fading
+                Number += 1
+                Carrier = BandLow(BandIndex) + Number * 1500 + (Number * 370) Mod 700
             Loop
         End If
-        Return L
+        Return Total
     End Function
 
-    Private Function Received(ByVal L As Double) As Double
-        Dim v As Double = L * GainRF / 100.0 - ATT * 3 + IPO * 12
-        If NoiseBlanker Then v -= 2
-        Return Math.Max(0, v)
+    Private Function Received(ByVal Signal As Double) As Double
+        Dim Value As Double = Signal * GainRF / 100.0 - ATT * 3 + IPO * 12
+        If NoiseBlanker Then Value -= 2
+        Return Math.Max(0, Value)
     End Function
 
     Private Sub Meter()
@@ -377,9 +381,9 @@ Friend Class clsSrvStation
             HiSWR = SWR > 60
             OVF = False
         Else
-            Dim v As Double = Received(Level(FrequenzA + If(Clarifier, ClarOffset / 10.0, 0)))
-            SMeter = ClampByte(CInt(v))
-            OVF = v >= 250
+            Dim Value As Double = Received(Level(FrequenzA + If(Clarifier, ClarOffset / 10.0, 0)))
+            SMeter = ClampByte(CInt(Value))
+            OVF = Value >= 250
             SWR = 0
             HiSWR = False
             TrxState = If(SMeter > Math.Max(CInt(Squelch), 60), CByte(1), CByte(0))
@@ -388,31 +392,31 @@ Friend Class clsSrvStation
 
     ' ----- 200 ms tick: transitions, rotor, PTT timeout, meters, scope ------------------------------
     Friend Sub TickLoop()
-        Dim n As Integer = 0
+        Dim Ticks As Integer = 0
         Do
             Thread.Sleep(200)
-            n += 1
+            Ticks += 1
             SyncLock Sync
                 Dim Now_ As Date = Date.UtcNow
                 If Tuner = 2 AndAlso Now_ >= TuneUntil Then Tuner = 1
                 If (PaWorkState = 2 OrElse PaWorkState = 4) AndAlso Now_ >= PaUntil Then PaWorkState = If(PaWorkState = 2, 3, 1)
                 If PaPowerState >= 3 AndAlso Now_ >= PaUntil Then PaPowerState = {0, 0, 0, 1, 2, 2, 0}(PaPowerState)
-                For r As Integer = 0 To RotorDef.Length - 1
-                    If RotorDir(r) <> 0 Then
-                        RotorBearing(r) = Math.Max(0, Math.Min(RotorMax(r), RotorBearing(r) + 6 * RotorDir(r)))
-                        If RotorBearing(r) = 0 OrElse RotorBearing(r) = RotorMax(r) Then RotorDir(r) = 0
-                    ElseIf RotorTarget(r) >= 0 Then
-                        Dim d As Integer = RotorTarget(r) - RotorBearing(r)
-                        RotorBearing(r) += Math.Sign(d) * Math.Min(6, Math.Abs(d))
-                        If RotorBearing(r) = RotorTarget(r) Then RotorTarget(r) = -1
+                For Rotor As Integer = 0 To RotorDef.Length - 1
+                    If RotorDir(Rotor) <> 0 Then
+                        RotorBearing(Rotor) = Math.Max(0, Math.Min(RotorMax(Rotor), RotorBearing(Rotor) + 6 * RotorDir(Rotor)))
+                        If RotorBearing(Rotor) = 0 OrElse RotorBearing(Rotor) = RotorMax(Rotor) Then RotorDir(Rotor) = 0
+                    ElseIf RotorTarget(Rotor) >= 0 Then
+                        Dim Distance As Integer = RotorTarget(Rotor) - RotorBearing(Rotor)
+                        RotorBearing(Rotor) += Math.Sign(Distance) * Math.Min(6, Math.Abs(Distance))
+                        If RotorBearing(Rotor) = RotorTarget(Rotor) Then RotorTarget(Rotor) = -1
                     End If
                 Next
                 If PttClientID <> 0 AndAlso (Now_ - PttLast).TotalMilliseconds > 500 Then PttClientID = 0
-                If n Mod 5 = 0 Then Fading = 0.85 + 0.15 * Math.Sin(Now_.TimeOfDay.TotalSeconds * 2 * Math.PI / 10)
+                If Ticks Mod 5 = 0 Then Fading = 0.85 + 0.15 * Math.Sin(Now_.TimeOfDay.TotalSeconds * 2 * Math.PI / 10)
                 Meter()
                 SendState()
-                For Each c As clsSrvClient In Clients
-                    If c.WantScope AndAlso c.UdpEP IsNot Nothing AndAlso c.IsLoggedIn Then SendUdp(c, ScopeDatagram())
+                For Each Client As clsSrvClient In Clients
+                    If Client.WantScope AndAlso Client.UdpEP IsNot Nothing AndAlso Client.IsLoggedIn Then SendUdp(Client, ScopeDatagram())
                 Next
             End SyncLock
         Loop
@@ -420,15 +424,15 @@ Friend Class clsSrvStation
 
     Private Function ScopeDatagram() As Byte()
         Const Columns As Integer = 475
-        Dim d(10 + Columns) As Byte
+        Dim Datagram(10 + Columns) As Byte
         Dim Low As Double, High As Double, P1 As UInteger, P2 As UInteger, Out As Boolean = False
         If ScopeType = eScopeType.Fix Then
-            Dim b As Integer = Band(FrequenzA)
-            If b < 0 Then
+            Dim BandIndex As Integer = Band(FrequenzA)
+            If BandIndex < 0 Then
                 Out = True
                 P1 = FrequenzA : P2 = FrequenzA + 10000UI
             Else
-                P1 = CUInt(Edges(b, ScopeEdge - 1, 0) * 100) : P2 = CUInt(Edges(b, ScopeEdge - 1, 1) * 100)
+                P1 = CUInt(Edges(BandIndex, ScopeEdge - 1, 0) * 100) : P2 = CUInt(Edges(BandIndex, ScopeEdge - 1, 1) * 100)
             End If
             Low = P1 : High = P2
         Else
@@ -436,17 +440,17 @@ Friend Class clsSrvStation
             P1 = Center : P2 = CUInt(SpanHalf(ScopeSpan))
             Low = CDbl(Center) - P2 * 10.0 : High = CDbl(Center) + P2 * 10.0
         End If
-        d(0) = CByte(eTeletypeUDP.WaveScope)
-        d(1) = CByte(ScopeType)
-        d(2) = If(Out, CByte(1), CByte(0))
-        Array.Copy(BitConverter.GetBytes(P1), 0, d, 3, 4)
-        Array.Copy(BitConverter.GetBytes(P2), 0, d, 7, 4)
+        Datagram(0) = CByte(eTeletypeUDP.WaveScope)
+        Datagram(1) = CByte(ScopeType)
+        Datagram(2) = If(Out, CByte(1), CByte(0))
+        Array.Copy(BitConverter.GetBytes(P1), 0, Datagram, 3, 4)
+        Array.Copy(BitConverter.GetBytes(P2), 0, Datagram, 7, 4)
         For i As Integer = 0 To Columns - 1
-            Dim f As Double = Low + (High - Low) * i / Columns
-            Dim v As Double = If(Out, 0, Received(Level(f)) * 160 / 255 + ScopeRefLevel / 5.0)
-            d(11 + i) = CByte(Math.Max(0, Math.Min(160, CInt(v))))
+            Dim Freq As Double = Low + (High - Low) * i / Columns
+            Dim Value As Double = If(Out, 0, Received(Level(Freq)) * 160 / 255 + ScopeRefLevel / 5.0)
+            Datagram(11 + i) = CByte(Math.Max(0, Math.Min(160, CInt(Value))))
         Next
-        Return d
+        Return Datagram
     End Function
 
     ' ----- audio ----------------------------------------------------------------------------------
@@ -479,15 +483,15 @@ Friend Class clsSrvStation
                     Next
                 End If
                 Dim Header(conHeaderBufferLength - 1) As Byte
-                For Each c As clsSrvClient In Clients
-                    If Not c.IsLoggedIn Then Continue For
-                    c.RxTeleNumber += 1UL
-                    Dim d(9 + Header.Length + Audio.Length - 1) As Byte
-                    clsAudioFunctions.ScrambleIn(CByte(eTeletypeUDP.Audio), c.RxTeleNumber, Header, Audio, c.RandomBuffer, d)
-                    If c.UdpEP IsNot Nothing AndAlso Not c.AudioViaTCP Then
-                        SendUdp(c, d)
+                For Each Client As clsSrvClient In Clients
+                    If Not Client.IsLoggedIn Then Continue For
+                    Client.RxTeleNumber += 1UL
+                    Dim Datagram(9 + Header.Length + Audio.Length - 1) As Byte
+                    clsAudioFunctions.ScrambleIn(CByte(eTeletypeUDP.Audio), Client.RxTeleNumber, Header, Audio, Client.RandomBuffer, Datagram)
+                    If Client.UdpEP IsNot Nothing AndAlso Not Client.AudioViaTCP Then
+                        SendUdp(Client, Datagram)
                     Else
-                        c.SendBytes(eTeleDef.AudioData, d)
+                        Client.SendBytes(eTeleDef.AudioData, Datagram)
                     End If
                 Next
             End SyncLock
@@ -498,19 +502,19 @@ Friend Class clsSrvStation
     ''' Transmit audio block of a client (UDP or TCP AudioData): PTT in header byte 8. The audio
     ''' goes to the TX WAV file as 16 bit (ScrambleOut widens 8-bit blocks).
     ''' </summary>
-    Friend Sub TxAudio(ByVal c As clsSrvClient, ByVal d() As Byte)
+    Friend Sub TxAudio(ByVal Client As clsSrvClient, ByVal Datagram() As Byte)
         Dim HeaderEnd As Integer = 9 + conHeaderBufferLength
-        If d.Length < HeaderEnd OrElse d(0) <> eTeletypeUDP.Audio OrElse d.Length > c.RandomBuffer.Length Then Exit Sub
-        Dim Ptt As Boolean = (d(9 + 8) Xor c.RandomBuffer(9 + 8)) = 1
-        If Ptt AndAlso c.State = eClientState.OP AndAlso (PttClientID = 0 OrElse PttClientID = c.ID) Then
-            PttClientID = c.ID
+        If Datagram.Length < HeaderEnd OrElse Datagram(0) <> eTeletypeUDP.Audio OrElse Datagram.Length > Client.RandomBuffer.Length Then Exit Sub
+        Dim Ptt As Boolean = (Datagram(9 + 8) Xor Client.RandomBuffer(9 + 8)) = 1
+        If Ptt AndAlso Client.State = eClientState.OP AndAlso (PttClientID = 0 OrElse PttClientID = Client.ID) Then
+            PttClientID = Client.ID
             PttLast = Date.UtcNow
-        ElseIf Not Ptt AndAlso PttClientID = c.ID Then
+        ElseIf Not Ptt AndAlso PttClientID = Client.ID Then
             PttClientID = 0
         End If
-        If PttClientID = c.ID AndAlso d.Length > HeaderEnd AndAlso Not String.IsNullOrEmpty(TxWavFile) Then
+        If PttClientID = Client.ID AndAlso Datagram.Length > HeaderEnd AndAlso Not String.IsNullOrEmpty(TxWavFile) Then
             Dim Header(conHeaderBufferLength - 1) As Byte, Audio(1023) As Byte
-            clsAudioFunctions.ScrambleOut(d, Header, c.RandomBuffer, Audio)
+            clsAudioFunctions.ScrambleOut(Datagram, Header, Client.RandomBuffer, Audio)
             WavOutput.Append(TxWavFile, 1, 8000, Audio)
         End If
         Meter()

@@ -284,7 +284,7 @@ Friend Module modTrxServer
         StartThread(AddressOf UdpReader)
         StartThread(AddressOf Station.TickLoop)
         StartThread(AddressOf Station.AudioLoop)
-        AddHandler Console.CancelKeyPress, Sub(s, e) GoOffline("Station server stopped.")
+        AddHandler Console.CancelKeyPress, Sub(Sender, CancelArgs) GoOffline("Station server stopped.")
         StartThread(Sub()
                         Do
                             Dim Line As String = Console.ReadLine()
@@ -316,10 +316,10 @@ Friend Module modTrxServer
     Private Sub ReadIni(ByVal FileName As String)
         If Not File.Exists(FileName) Then Exit Sub
         For Each Line As String In File.ReadAllLines(FileName)
-            Dim t As String = Line.Trim
-            If t = "" OrElse t.StartsWith(";") OrElse t.StartsWith("[") Then Continue For
-            Dim p As Integer = t.IndexOf("="c)
-            If p > 0 Then Settings(t.Substring(0, p).Trim) = t.Substring(p + 1).Trim
+            Dim Entry As String = Line.Trim
+            If Entry = "" OrElse Entry.StartsWith(";") OrElse Entry.StartsWith("[") Then Continue For
+            Dim Position As Integer = Entry.IndexOf("="c)
+            If Position > 0 Then Settings(Entry.Substring(0, Position).Trim) = Entry.Substring(Position + 1).Trim
         Next
     End Sub
 
@@ -342,12 +342,12 @@ Friend Module modTrxServer
     Friend Function UpdateVersionNumber() As UInteger
         If UpdateData Is Nothing Then Return 0
         Dim Parts() As String = UpdateVersionText.Split("."c)
-        Dim n As UInteger = 0
+        Dim Number As UInteger = 0
         Dim Factor() As UInteger = {1000000UI, 1000UI, 1UI}
         For i As Integer = 0 To Math.Min(2, Parts.Length - 1)
-            n += CUInt(Val(Parts(i))) * Factor(i)
+            Number += CUInt(Val(Parts(i))) * Factor(i)
         Next
-        Return n
+        Return Number
     End Function
 
     ''' <summary>
@@ -359,12 +359,12 @@ Friend Module modTrxServer
         Try
             If Not File.Exists(FileName) Then
                 Using bmp As New Bitmap(160, 100)
-                    Using g As Graphics = Graphics.FromImage(bmp)
-                        g.Clear(Color.SteelBlue)
-                        g.FillRectangle(Brushes.White, 10, 60, 140, 30)
-                        g.DrawLine(New Pen(Color.White, 3), 80, 10, 80, 60)
-                        g.DrawLine(New Pen(Color.White, 3), 50, 20, 110, 20)
-                        g.DrawString(StationCall.Split(","c)(0), SystemFonts.DefaultFont, Brushes.Black, 14, 68)
+                    Using Canvas As Graphics = Graphics.FromImage(bmp)
+                        Canvas.Clear(Color.SteelBlue)
+                        Canvas.FillRectangle(Brushes.White, 10, 60, 140, 30)
+                        Canvas.DrawLine(New Pen(Color.White, 3), 80, 10, 80, 60)
+                        Canvas.DrawLine(New Pen(Color.White, 3), 50, 20, 110, 20)
+                        Canvas.DrawString(StationCall.Split(","c)(0), SystemFonts.DefaultFont, Brushes.Black, 14, 68)
                     End Using
                     bmp.Save(FileName, Imaging.ImageFormat.Png)
                 End Using
@@ -381,16 +381,16 @@ Friend Module modTrxServer
     ''' </summary>
     Friend Sub GoOffline(ByVal Text As String)
         SyncLock Sync
-            For Each c As clsSrvClient In Clients
-                c.Send(eTeleDef.OfflineMessage, Text.Replace(";", ","))
+            For Each Client As clsSrvClient In Clients
+                Client.Send(eTeleDef.OfflineMessage, Text.Replace(";", ","))
             Next
         End SyncLock
         Thread.Sleep(300)
     End Sub
 
     Friend Function FindClient(ByVal ID As Integer) As clsSrvClient
-        For Each c As clsSrvClient In Clients
-            If c.ID = ID Then Return c
+        For Each Client As clsSrvClient In Clients
+            If Client.ID = ID Then Return Client
         Next
         Return Nothing
     End Function
@@ -404,49 +404,49 @@ Friend Module modTrxServer
     ''' </summary>
     Friend Function BuildClientInfo(ByVal Subject As clsSrvClient, ByVal Receiver As clsSrvClient) As String
         Dim Own As Boolean = Subject Is Receiver
-        Dim u As clsSrvUser = Subject.User
-        Dim f As New List(Of String)
-        f.Add(Subject.ID.ToString)
-        f.Add(CInt(Subject.State).ToString)
-        f.Add(DoubleToHex(Subject.ConnectTime.ToOADate))
-        f.Add(If(Own, Subject.IP, ""))
-        f.Add(If(Own, Subject.Computer, ""))
-        f.Add(If(Own, Subject.ComputerUser, ""))
-        f.Add(If(Own, Subject.Domain, ""))
-        f.Add(If(Own, Subject.MAC, ""))
-        f.Add(If(Own, Subject.RandomKey, 0).ToString)
-        f.Add(Subject.AudioViaTCP.ToString)
-        f.Add(If(Own, Subject.OS_Version, ""))
-        If u Is Nothing Then
-            f.Add("") : f.Add(CInt(eClientState.Logout).ToString)
-            f.Add("False") : f.Add("False") : f.Add("False") : f.Add("False") : f.Add("0") : f.Add("")
+        Dim User As clsSrvUser = Subject.User
+        Dim Fields As New List(Of String)
+        Fields.Add(Subject.ID.ToString)
+        Fields.Add(CInt(Subject.State).ToString)
+        Fields.Add(DoubleToHex(Subject.ConnectTime.ToOADate))
+        Fields.Add(If(Own, Subject.IP, ""))
+        Fields.Add(If(Own, Subject.Computer, ""))
+        Fields.Add(If(Own, Subject.ComputerUser, ""))
+        Fields.Add(If(Own, Subject.Domain, ""))
+        Fields.Add(If(Own, Subject.MAC, ""))
+        Fields.Add(If(Own, Subject.RandomKey, 0).ToString)
+        Fields.Add(Subject.AudioViaTCP.ToString)
+        Fields.Add(If(Own, Subject.OS_Version, ""))
+        If User Is Nothing Then
+            Fields.Add("") : Fields.Add(CInt(eClientState.Logout).ToString)
+            Fields.Add("False") : Fields.Add("False") : Fields.Add("False") : Fields.Add("False") : Fields.Add("0") : Fields.Add("")
             For i As Integer = 0 To 4
-                f.Add("False") : f.Add("")
+                Fields.Add("False") : Fields.Add("")
             Next
         Else
-            f.Add(u.UserCall)
-            f.Add(u.MaxState.ToString)
-            f.Add(u.Admin.ToString)
-            f.Add(u.QslManager.ToString)
-            f.Add(u.PA.ToString)
-            f.Add(u.PlusMember.ToString)
-            f.Add(u.OpTime.ToString)
-            f.Add(If(u.PlusMember AndAlso u.PlusTime.HasValue, DoubleToHex(u.PlusTime.Value.ToOADate), ""))
-            Dim Values() As String = {u.FirstName, u.LastName, u.Phone, u.DOK, u.Mail}
+            Fields.Add(User.UserCall)
+            Fields.Add(User.MaxState.ToString)
+            Fields.Add(User.Admin.ToString)
+            Fields.Add(User.QslManager.ToString)
+            Fields.Add(User.PA.ToString)
+            Fields.Add(User.PlusMember.ToString)
+            Fields.Add(User.OpTime.ToString)
+            Fields.Add(If(User.PlusMember AndAlso User.PlusTime.HasValue, DoubleToHex(User.PlusTime.Value.ToOADate), ""))
+            Dim Values() As String = {User.FirstName, User.LastName, User.Phone, User.DOK, User.Mail}
             For i As Integer = 0 To 4
-                f.Add(u.Pub(i).ToString)
-                f.Add(If(Own OrElse u.Pub(i), Clean(Values(i)), ""))
+                Fields.Add(User.Pub(i).ToString)
+                Fields.Add(If(Own OrElse User.Pub(i), Clean(Values(i)), ""))
             Next
         End If
-        Return String.Join(";", f)
+        Return String.Join(";", Fields)
     End Function
 
     ''' <summary>
     ''' Sends Subject's record to every client (each gets its own view of it).
     ''' </summary>
     Friend Sub BroadcastClientInfo(ByVal Subject As clsSrvClient)
-        For Each c As clsSrvClient In Clients
-            c.Send(eTeleDef.ClientInfo2Client, BuildClientInfo(Subject, c))
+        For Each Client As clsSrvClient In Clients
+            Client.Send(eTeleDef.ClientInfo2Client, BuildClientInfo(Subject, Client))
         Next
     End Sub
 
@@ -456,22 +456,22 @@ Friend Module modTrxServer
     End Function
 
     Friend Function DoubleToHex(ByVal Value As Double) As String
-        Dim b() As Byte = BitConverter.GetBytes(Value)
-        Dim s As New StringBuilder
-        For Each x As Byte In b
-            s.Append(x.ToString("X2"))
+        Dim Bytes() As Byte = BitConverter.GetBytes(Value)
+        Dim Result As New StringBuilder
+        For Each Part As Byte In Bytes
+            Result.Append(Part.ToString("X2"))
         Next
-        Return s.ToString
+        Return Result.ToString
     End Function
 
     Friend Function HexToDouble(ByVal Text As String) As Double
-        Dim b(7) As Byte
+        Dim Bytes(7) As Byte
         If Text IsNot Nothing AndAlso Text.Length = 16 Then
             For i As Integer = 0 To 7
-                b(i) = Byte.Parse(Text.Substring(i * 2, 2), NumberStyles.HexNumber)
+                Bytes(i) = Byte.Parse(Text.Substring(i * 2, 2), NumberStyles.HexNumber)
             Next
         End If
-        Return BitConverter.ToDouble(b, 0)
+        Return BitConverter.ToDouble(Bytes, 0)
     End Function
 
     ' ---------------------------------------------------------------------------------------------
@@ -489,15 +489,15 @@ Friend Module modTrxServer
             If Data Is Nothing OrElse Data.Length = 0 Then Continue Do
             SyncLock Sync
                 If Data.Length = 16 AndAlso Data(0) = eTeletypeUDP.PortCheck Then
-                    Dim c As clsSrvClient = FindClient(BitConverter.ToInt32(Data, 1))
-                    If c IsNot Nothing Then
-                        c.UdpEP = ep
-                        SendUdp(c, Data)
+                    Dim Client As clsSrvClient = FindClient(BitConverter.ToInt32(Data, 1))
+                    If Client IsNot Nothing Then
+                        Client.UdpEP = ep
+                        SendUdp(Client, Data)
                     End If
                 ElseIf Data(0) = eTeletypeUDP.Audio Then
-                    For Each c As clsSrvClient In Clients
-                        If c.UdpEP IsNot Nothing AndAlso c.UdpEP.Equals(ep) Then
-                            Station.TxAudio(c, Data)
+                    For Each Client As clsSrvClient In Clients
+                        If Client.UdpEP IsNot Nothing AndAlso Client.UdpEP.Equals(ep) Then
+                            Station.TxAudio(Client, Data)
                             Exit For
                         End If
                     Next
@@ -506,10 +506,10 @@ Friend Module modTrxServer
         Loop
     End Sub
 
-    Friend Sub SendUdp(ByVal c As clsSrvClient, ByVal Data() As Byte)
-        If c.UdpEP Is Nothing OrElse Data Is Nothing OrElse Data.Length = 0 Then Exit Sub
+    Friend Sub SendUdp(ByVal Client As clsSrvClient, ByVal Data() As Byte)
+        If Client.UdpEP Is Nothing OrElse Data Is Nothing OrElse Data.Length = 0 Then Exit Sub
         Try
-            Udp.Send(Data, Data.Length, c.UdpEP)
+            Udp.Send(Data, Data.Length, Client.UdpEP)
         Catch
         End Try
     End Sub
@@ -588,8 +588,8 @@ Friend Class clsSrvClient
     Friend Sub Send(ByVal Command As eTeleDef, ByVal Data As String)
         If Data Is Nothing Then Data = ""
         Dim Buffer(Encoding.UTF8.GetByteCount(Data) * 2 + 16) As Byte
-        Dim n As Integer = Encoder.Coder(CByte(Command), Data, Buffer)
-        Enqueue(Buffer, n)
+        Dim Length As Integer = Encoder.Coder(CByte(Command), Data, Buffer)
+        Enqueue(Buffer, Length)
     End Sub
 
     Friend Sub Send(ByVal Command As eTeleDef)
@@ -599,8 +599,8 @@ Friend Class clsSrvClient
     Friend Sub SendBytes(ByVal Command As eTeleDef, ByVal Data() As Byte)
         Dim Copy() As Byte = CType(Data.Clone, Byte())        ' Coder encrypts in place
         Dim Buffer(Copy.Length * 2 + 16) As Byte
-        Dim n As Integer = Encoder.Coder(CByte(Command), Copy, Buffer)
-        Enqueue(Buffer, n)
+        Dim Length As Integer = Encoder.Coder(CByte(Command), Copy, Buffer)
+        Enqueue(Buffer, Length)
     End Sub
 
     Private Sub Enqueue(ByVal Buffer() As Byte, ByVal Length As Integer)
@@ -631,9 +631,9 @@ Friend Class clsSrvClient
         Dim Buffer(4095) As Byte
         Try
             Do
-                Dim n As Integer = Sock.Receive(Buffer)
-                If n <= 0 Then Exit Do
-                Decoder.Decoder(Buffer, n)
+                Dim Count As Integer = Sock.Receive(Buffer)
+                If Count <= 0 Then Exit Do
+                Decoder.Decoder(Buffer, Count)
             Loop
         Catch ex As Exception
         End Try
@@ -651,8 +651,8 @@ Friend Class clsSrvClient
     Private Sub OnCheckClient(ByVal CodecID As Integer, ByVal CheckID As ULong, ByVal Time As Integer)
         ' The client's keep-alive goes back unchanged.
         Dim Buffer(63) As Byte
-        Dim n As Integer = Encoder.TelConnectCheck(clsTeleCodec.eRecordType.ConnectCheck_Client, CheckID, Time, Buffer)
-        Enqueue(Buffer, n)
+        Dim Length As Integer = Encoder.TelConnectCheck(clsTeleCodec.eRecordType.ConnectCheck_Client, CheckID, Time, Buffer)
+        Enqueue(Buffer, Length)
     End Sub
 
     Private Sub OnCheckServer(ByVal CodecID As Integer, ByVal CheckID As ULong, ByVal Time As Integer)
@@ -684,8 +684,8 @@ Friend Class clsSrvClient
         Console.WriteLine("Client {0} connected from {1}", ID, IP)
         Send(eTeleDef.VersionInfo2Client, UpdateVersionNumber().ToString & ";" & UpdateVersionText)
         Send(eTeleDef.EnableDataTransfer)
-        For Each c As clsSrvClient In Clients
-            If c IsNot Me Then Send(eTeleDef.ClientInfo2Client, BuildClientInfo(c, Me))
+        For Each Other As clsSrvClient In Clients
+            If Other IsNot Me Then Send(eTeleDef.ClientInfo2Client, BuildClientInfo(Other, Me))
         Next
         BroadcastClientInfo(Me)
         Send(eTeleDef.ConnectInfo2Client, ID.ToString & ";" & StationCall & ";" & StationLocator)
@@ -695,9 +695,9 @@ Friend Class clsSrvClient
         Send(eTeleDef.AntRotStatus, Station.AntRotFields())
         If ImageData IsNot Nothing Then
             Send(eTeleDef.StartImage, ImageData.Length.ToString)
-            For p As Integer = 0 To ImageData.Length - 1 Step 1024
-                Dim Chunk(Math.Min(1024, ImageData.Length - p) - 1) As Byte
-                Array.Copy(ImageData, p, Chunk, 0, Chunk.Length)
+            For Position As Integer = 0 To ImageData.Length - 1 Step 1024
+                Dim Chunk(Math.Min(1024, ImageData.Length - Position) - 1) As Byte
+                Array.Copy(ImageData, Position, Chunk, 0, Chunk.Length)
                 SendBytes(eTeleDef.ImageData, Chunk)
             Next
             Send(eTeleDef.StopImage)
@@ -708,8 +708,8 @@ Friend Class clsSrvClient
         Console.WriteLine("Client {0} disconnected", ID)
         Clients.Remove(Me)
         Station.ReleaseClient(Me)
-        For Each c As clsSrvClient In Clients
-            c.Send(eTeleDef.ClientRemove2Client, ID.ToString)
+        For Each Other As clsSrvClient In Clients
+            Other.Send(eTeleDef.ClientRemove2Client, ID.ToString)
         Next
         Station.SendState()
     End Sub
