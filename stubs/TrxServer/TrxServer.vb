@@ -290,6 +290,8 @@ Friend Module modTrxServer
                             Dim Line As String = Console.ReadLine()
                             If Line Is Nothing Then Exit Do
                             If Line.Trim.ToLower = "q" Then
+                                ' No client may connect again while the process ends.
+                                Listener.Stop()
                                 GoOffline("Station server stopped.")
                                 Environment.Exit(0)
                             End If
