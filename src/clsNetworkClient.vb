@@ -498,14 +498,15 @@ Friend Class clsNetworkClient
         Do While True
             Dim errFlag As Boolean
             Try
-                ' Receive errors are swallowed and the loop keeps going. It ends only when Finish
-                ' or Close aborts the thread.
+                ' Receive errors are swallowed and the loop keeps going. It ends when the peer
+                ' closes the link (0 bytes) or when Finish or Close aborts the thread.
                 Size = TcpSocket.Receive(Buffer)
                 errFlag = True
             Catch ex As Exception
                 errFlag = False
             End Try
 
+            If errFlag = True And Size = 0 Then Exit Do
             If errFlag = True Then
                 oTeleCodec.Decoder(Buffer, Size)
             End If
@@ -822,8 +823,9 @@ Friend Class clsNetworkClient
                     If .Connected Then
                         ' Poll with SelectRead is true when data is waiting or when the peer has
                         ' closed. Readable with zero bytes available therefore means the link is
-                        ' gone, even though Connected is still true.
-                        IsConnected = Not (.Poll(1, SelectMode.SelectRead) And (.Available = 0))
+                        ' gone, even though Connected is still true; but a running TCP reader may
+                        ' have taken the data in between, so the link counts as gone once it ended.
+                        IsConnected = Not (.Poll(1, SelectMode.SelectRead) And (.Available = 0)) OrElse (thReadTcpData IsNot Nothing AndAlso thReadTcpData.IsAlive)
                     End If
                 End With
             End If
