@@ -450,7 +450,6 @@ Partial Friend Class frmTransceiver
     Dim info As String
     With RTBox
       '-- message schreiben -----------
-      If Len(.Text) > 0 Then .AppendText(vbCr)
       i = Len(.Text)
       .SelectionFont = New Font(.SelectionFont, FontStyle.Italic)
       info = "---- " & Time.ToLongTimeString & "  " & Source & " ---------------------------------------------"
@@ -461,7 +460,10 @@ Partial Friend Class frmTransceiver
       For t As Integer = 0 To ii
         info &= "-"
       Next t
-      .AppendText(info & vbCr)
+      ' The line break goes in after the font is read: Mono's RichTextBox cannot give the font at
+      ' the start of an empty last line. Mono breaks lines on vbLf only.
+      If Len(.Text) > 0 Then .AppendText(vbLf)
+      .AppendText(info & vbLf)
       .SelectionStart = i
       .SelectionLength = Len(.Text) - .SelectionStart
       If Direction Then
