@@ -165,6 +165,7 @@ Public Class frmPassword
         oTimer.Enabled = False
 
         MsgBox(oLanguage.GetString("Kennwort geändert") & " !", MsgBoxStyle.Exclamation)
+        oLanguage = Nothing
 
     End Sub
 
@@ -172,8 +173,6 @@ Public Class frmPassword
 
         oNetworkClient = Nothing
         oIniFile = Nothing
-
-        oLanguage = Nothing
 
     End Sub
 
