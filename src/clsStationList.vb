@@ -394,8 +394,8 @@ Friend Class clsStationList
                 End If
 
                 If changed Then
-                    arStation.Item(I) = Data
-                    WriteStationData(Data)
+                    arStation.Item(I) = StationEnt
+                    WriteStationData(StationEnt)
 
                     If SelectedStation = Data.ID Then
                         'Selektierte Station erfordert Refresh

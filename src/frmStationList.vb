@@ -134,6 +134,7 @@ Friend Class frmStationList
         ' evStationNew and evStationChange handlers.
         Pan_DataInput.Tag = oStationList.GetNewGUID
         TBox_IAddress.Text = String.Empty
+        StationName = String.Empty
         Rbt_IPv4.Checked = True
         CBox_Port.SelectedItem = NetPortPool(0).ToString
         Pan_DataInput.Visible = True

@@ -112,3 +112,34 @@ Public Class IniFileTests
     End Function
 
 End Class
+
+<Collection("UI")>
+Public Class StationListTests
+
+    ''' <summary>
+    ''' The station list's edit panel hands SetStation a record without the logbook name: the edited
+    ''' station keeps the logbook it had, in the list and in the settings read at the next start.
+    ''' </summary>
+    <Fact>
+    Public Sub SetStation_EditKeepsLogbook()
+        Dim Ini As New clsIniFile(clsIniFile.FileLocation.None) With {
+            .FileName = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString & ".ini")}
+        Dim List As New clsStationList(Ini)
+        Dim Station As New clsStationList.strucStationData
+        Station.ID = List.GetNewGUID
+        Station.Name = "Club"
+        Station.IP.Address = "127.0.0.1"
+        Station.IP.Port = modDefinitions.NetPortPool(0)
+        Station.IP.Type = clsNetworkClient.enIpType.IPv4
+        List.SetStation(Station)
+        Assert.True(List.SetLogbookForIpAddress("Contest", Station.IP))
+
+        Station.IP.Port = modDefinitions.NetPortPool(1)
+        List.SetStation(Station)
+
+        Assert.Equal("Contest", List.GetStationData(Station.ID).LogBook)
+        Assert.Equal(modDefinitions.NetPortPool(1), List.GetStationData(Station.ID).IP.Port)
+        Assert.Equal("Contest", New clsStationList(Ini).GetStationData(Station.ID).LogBook)
+    End Sub
+
+End Class
