@@ -24,6 +24,9 @@ Public Class frmListQSO
             .Columns.Add("Länge", 70, HorizontalAlignment.Right)
             .Columns.Add("Datum", 120, HorizontalAlignment.Left)
         End With
+        ' Mono's watcher gets no events for a path with Windows separators (the list keys and
+        ' the watcher's paths must also match).
+        WaveFilePath = WaveFilePath.Replace("\"c, IO.Path.DirectorySeparatorChar)
         ' If the folder is missing, the list stays empty and the watcher is not pointed at any
         ' path.
         If IO.Directory.Exists(WaveFilePath) Then
