@@ -14,7 +14,7 @@ Friend Class ctlRotor
         Dim Winkel As Int32
     End Structure
 
-    Private Declare Function SetWindowTheme Lib "uxtheme" (ByVal hWnd As Int32, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPWStr)> Optional ByVal pszSubAppName As String = Nothing, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPWStr)> Optional ByVal pszSubIdList As String = Nothing) As Int32
+    Private Declare Function SetWindowTheme Lib "uxtheme" (ByVal hWnd As Int32, Optional ByRef pszSubAppName As String = Nothing, Optional ByRef pszSubIdList As String = Nothing) As Int32
 
     ''' <summary>
     ''' Number is sent with every event so the host can tell which rotor control raised it.
