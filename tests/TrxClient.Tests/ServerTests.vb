@@ -77,7 +77,7 @@ Public Class ServerTests
 
     ''' <summary>
     ''' One click on a key of the panel, as the program shows it, sends one telegram: ATT steps
-    ''' once in the state sent back, and the mode follows in the logbook's current QSO data.
+    ''' once in the state sent back (a window that loaded twice sent two and stepped twice).
     ''' </summary>
     <Fact>
     Public Sub PanelKey_OneClick_StepsOnce()
