@@ -47,10 +47,9 @@ Public Class myListView
     End Function
 
     ''' <summary>
-    ''' The count depends on the client height, so it is recomputed on every resize and once the
-    ''' handle exists.
+    ''' The count depends on the client height, so it is recomputed on every resize.
     ''' </summary>
-    Private Sub myListView_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize, Me.HandleCreated
+    Private Sub myListView_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         lcVisibleLines = GetVisibleLines()
     End Sub
 End Class
