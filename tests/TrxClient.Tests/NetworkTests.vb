@@ -22,13 +22,6 @@ Public Class NetworkTests
         Assert.True(WaitFor(Function() Not Main.oNetworkClient.IsConnected AndAlso Not Main.oCatInterface.Connect), "frmMain is still connected to a station")
     End Sub
 
-    ''' <summary>The program's frmMain; only on the UI thread (My.Forms is per thread).</summary>
-    Private Shared ReadOnly Property Main As frmMain
-        Get
-            Return TrxClient.My.MyProject.Forms.frmMain
-        End Get
-    End Property
-
     ''' <summary>
     ''' Roster: the connect info gives the own ID, a record adds a client (its connect time from
     ''' the hex date), a later record changes it, ClientRemove2Client removes it.

@@ -20,13 +20,6 @@ Public Class ServerTests
         Ui(Sub() Main.Show())
     End Sub
 
-    ''' <summary>The program's frmMain; only on the UI thread (My.Forms is per thread).</summary>
-    Private Shared ReadOnly Property Main As frmMain
-        Get
-            Return TrxClient.My.MyProject.Forms.frmMain
-        End Get
-    End Property
-
     ''' <summary>
     ''' Login with a wrong password is refused (frmLogin shows why, the client stays logged out);
     ''' the right one logs in: the own record carries the call and the listener state.
@@ -255,9 +248,8 @@ Public Class ServerTestsStation
     Public Sub Dispose() Implements IDisposable.Dispose
         Server.Dispose()
         IO.File.Delete(TxWav)
-        WaitFor(Function() Not TrxClient.My.MyProject.Forms.frmMain.oCatInterface.Connect)
+        WaitFor(Function() Not Main.oCatInterface.Connect)
         Ui(Sub()
-               Dim Main As frmMain = TrxClient.My.MyProject.Forms.frmMain
                Main.oNetworkClient.StartConnect(New clsNetworkClient.strucIpAddress With {.Address = String.Empty})
                Main.oStationList.SelectedStation = String.Empty
            End Sub)
@@ -265,7 +257,7 @@ Public Class ServerTestsStation
         Dim Field As Reflection.FieldInfo = GetType(clsNetworkClient).GetField("thWaitAndCheckConnect", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Threading.Thread.Sleep(600)
         WaitFor(Function()
-                    Dim t As Threading.Thread = CType(Field.GetValue(TrxClient.My.MyProject.Forms.frmMain.oNetworkClient), Threading.Thread)
+                    Dim t As Threading.Thread = CType(Field.GetValue(Main.oNetworkClient), Threading.Thread)
                     Return t Is Nothing OrElse Not t.IsAlive
                 End Function)
     End Sub

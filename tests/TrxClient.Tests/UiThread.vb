@@ -9,6 +9,13 @@ Imports Xunit
 Friend Module UiThread
     Private Marshal As Form
 
+    ''' <summary>The program's frmMain; only on the UI thread (My.Forms is per thread).</summary>
+    Friend ReadOnly Property Main As frmMain
+        Get
+            Return TrxClient.My.MyProject.Forms.frmMain
+        End Get
+    End Property
+
     Friend Sub Ui(ByVal Action As Action)
         Start()
         Marshal.Invoke(Action)

@@ -7,7 +7,7 @@ Imports TrxClient
 Public Class WindowTests
 
     Private Shared Function Main() As frmMain
-        Dim f As frmMain = TrxClient.My.MyProject.Forms.frmMain
+        Dim f As frmMain = UiThread.Main
         If Not f.Visible Then f.Show()
         Return f
     End Function
