@@ -21,16 +21,44 @@ Namespace Microsoft.DirectX.DirectSound
         Public BufferBytes As Integer
     End Class
 
-    Public Class SecondaryBuffer
+    ''' <summary>What play and capture buffers share: the cursor that moves in real time.</summary>
+    Public MustInherit Class CursorBuffer
         Implements IDisposable
 
         Friend ReadOnly Cursor As BufferCursor
+
+        Protected Sub New(ByVal bytes As Integer, ByVal format As WaveFormat)
+            Cursor = New BufferCursor(bytes, format)
+        End Sub
+
+        Public Sub [Stop]()
+            SyncLock Sync
+                Cursor.Stop(ClockSeconds())
+            End SyncLock
+        End Sub
+
+        ''' <summary>Without hardware latency both cursors are the same position.</summary>
+        Public Sub GetCurrentPosition(ByRef position As Integer, ByRef otherPosition As Integer)
+            SyncLock Sync
+                position = Cursor.GetPosition(ClockSeconds())
+                otherPosition = position
+            End SyncLock
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            [Stop]()
+        End Sub
+    End Class
+
+    Public Class SecondaryBuffer
+        Inherits CursorBuffer
+
         Private ReadOnly Owner As Device
         Private lcVolume As Integer = 0
 
         Public Sub New(ByVal description As BufferDescription, ByVal parent As Device)
+            MyBase.New(description.BufferBytes, description.Format)
             SyncLock Sync
-                Cursor = New BufferCursor(description.BufferBytes, description.Format)
                 Owner = parent
                 Owner.AddBuffer(description.Format)
                 Cursor.Passed = AddressOf Played
@@ -75,23 +103,9 @@ Namespace Microsoft.DirectX.DirectSound
             End SyncLock
         End Sub
 
-        Public Sub [Stop]()
-            SyncLock Sync
-                Cursor.Stop(ClockSeconds())
-            End SyncLock
-        End Sub
-
         Public Sub SetCurrentPosition(ByVal newPosition As Integer)
             SyncLock Sync
                 Cursor.SetPosition(newPosition, ClockSeconds())
-            End SyncLock
-        End Sub
-
-        ''' <summary>Without hardware latency both cursors are the same position.</summary>
-        Public Sub GetCurrentPosition(ByRef currentPlayPosition As Integer, ByRef currentWritePosition As Integer)
-            SyncLock Sync
-                currentPlayPosition = Cursor.GetPosition(ClockSeconds())
-                currentWritePosition = currentPlayPosition
             End SyncLock
         End Sub
 
@@ -100,26 +114,19 @@ Namespace Microsoft.DirectX.DirectSound
             If lcVolume > -10000 Then gain = Math.Pow(10, Math.Min(lcVolume, 0) / 2000.0)
             Owner.MixIn(Cursor, offset, count, gain)
         End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            SyncLock Sync
-                Cursor.Stop(ClockSeconds())
-            End SyncLock
-        End Sub
     End Class
 
     Public Class CaptureBuffer
-        Implements IDisposable
+        Inherits CursorBuffer
 
-        Friend ReadOnly Cursor As BufferCursor
         ''' <summary>Samples of TRX_CAPTURE_WAV in the buffer's format; Nothing means silence.</summary>
         Private ReadOnly Source() As Byte
         Private SourcePos As Long
 
         Public Sub New(ByVal description As CaptureBufferDescription, ByVal parent As Capture)
+            MyBase.New(description.BufferBytes, description.Format)
             Source = CaptureSource.Load(Environment.GetEnvironmentVariable(CaptureSource.CaptureVariable), description.Format)
             SyncLock Sync
-                Cursor = New BufferCursor(description.BufferBytes, description.Format)
                 Cursor.Passed = AddressOf Captured
             End SyncLock
         End Sub
@@ -127,20 +134,6 @@ Namespace Microsoft.DirectX.DirectSound
         Public Sub Start(ByVal looping As Boolean)
             SyncLock Sync
                 Cursor.Start(ClockSeconds())
-            End SyncLock
-        End Sub
-
-        Public Sub [Stop]()
-            SyncLock Sync
-                Cursor.Stop(ClockSeconds())
-            End SyncLock
-        End Sub
-
-        ''' <summary>Without hardware latency both cursors are the same position.</summary>
-        Public Sub GetCurrentPosition(ByRef capturePosition As Integer, ByRef readPosition As Integer)
-            SyncLock Sync
-                capturePosition = Cursor.GetPosition(ClockSeconds())
-                readPosition = capturePosition
             End SyncLock
         End Sub
 
@@ -176,23 +169,13 @@ Namespace Microsoft.DirectX.DirectSound
             End If
             Cursor.WriteBytes(CInt(offset Mod Cursor.Data.Length), bytes)
         End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            SyncLock Sync
-                Cursor.Stop(ClockSeconds())
-            End SyncLock
-        End Sub
     End Class
 
     ''' <summary>Sets the positions at which a buffer's cursor signals the callers' events.</summary>
     Public Class Notify
         Private ReadOnly Target As BufferCursor
 
-        Public Sub New(ByVal buffer As SecondaryBuffer)
-            Target = buffer.Cursor
-        End Sub
-
-        Public Sub New(ByVal buffer As CaptureBuffer)
+        Public Sub New(ByVal buffer As CursorBuffer)
             Target = buffer.Cursor
         End Sub
 
