@@ -204,7 +204,7 @@ Partial Class ctlAntenneSelect
         'ctlAntenneSelect
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Inherit
         Me.Controls.Add(Me.Pan_D)
         Me.Controls.Add(Me.Pan_C)
         Me.Controls.Add(Me.Pan_B)

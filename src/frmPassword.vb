@@ -36,6 +36,7 @@ Public Class frmPassword
         oTimer = New System.Timers.Timer
         With oTimer
             .Interval = 1
+            .AutoReset = False
             .Enabled = False
         End With
 

@@ -163,6 +163,10 @@ Friend Class clsSrvStation
 
     Friend Sub SendConfig(ByVal Client As clsSrvClient)
         Client.Send(eTeleDef.PowerScale2Client, "5,100,##0|0,180,##0")
+        ' The state before the antenna list: the panel takes the internal switch flag from the state
+        ' when the list arrives.
+        SendState()
+        Client.Send(eTeleDef.AntRotStatus, AntRotFields())
         Dim Conns As New List(Of String)
         For i As Integer = 0 To ConnType.Length - 1
             Conns.Add(ConnType(i).ToString & ":" & String.Join(";", ConnAnts(i)))
