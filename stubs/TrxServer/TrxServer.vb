@@ -42,8 +42,8 @@
 ' - ChangeMaximalPossibleState &H2B  `"<eClientState number>"` -> oClientInfo.MyMaxState (after MyID).
 ' Order on connect: VersionInfo2Client, EnableDataTransfer, ClientInfo2Client of every other
 ' client, then (to all, incl. the new one) ClientInfo2Client of the new client, then to the new one:
-' ConnectInfo2Client, ChangeMaximalPossibleState, PowerScale2Client, AntConfig2Client,
-' RotorData2Client, Memory2Client, RxDataTele, AntRotStatus, StartImage/ImageData/StopImage.
+' ConnectInfo2Client, ChangeMaximalPossibleState, PowerScale2Client, RxDataTele, AntRotStatus,
+' AntConfig2Client, RotorData2Client, Memory2Client, StartImage/ImageData/StopImage.
 ' On disconnect: ClientRemove2Client to every remaining client.
 '
 ' ## Session (client -> server)
@@ -256,6 +256,7 @@ Friend Module modTrxServer
     Friend UpdateVersionText As String = String.Empty
     Friend ImageData() As Byte = Nothing
     Private NextID As Integer = 0
+    Private Listener As TcpListener
 
     Sub Main(ByVal args() As String)
         CultureInfo.DefaultThreadCurrentCulture = CultureInfo.InvariantCulture
@@ -276,7 +277,7 @@ Friend Module modTrxServer
         LoadUpdateFile()
         LoadImageFile()
 
-        Dim Listener As New TcpListener(Address, Port)
+        Listener = New TcpListener(Address, Port)
         Listener.Start()
         Udp = New UdpClient(New IPEndPoint(Address, Port))
         Console.WriteLine("TrxServer (stand-in) listening on {0}:{1} TCP+UDP, station {2}", Address, Port, StationCall)
@@ -290,8 +291,6 @@ Friend Module modTrxServer
                             Dim Line As String = Console.ReadLine()
                             If Line Is Nothing Then Exit Do
                             If Line.Trim.ToLower = "q" Then
-                                ' No client may connect again while the process ends.
-                                Listener.Stop()
                                 GoOffline("Station server stopped.")
                                 Environment.Exit(0)
                             End If
@@ -299,7 +298,13 @@ Friend Module modTrxServer
                     End Sub)
 
         Do
-            Dim Sock As Socket = Listener.AcceptSocket()
+            Dim Sock As Socket = Nothing
+            Try
+                Sock = Listener.AcceptSocket()
+            Catch ex As SocketException
+                ' Stopped by GoOffline: the process ends once the offline message is sent.
+                Thread.Sleep(Timeout.Infinite)
+            End Try
             Dim Client As clsSrvClient
             SyncLock Sync
                 NextID += 1
@@ -379,9 +384,10 @@ Friend Module modTrxServer
     End Sub
 
     ''' <summary>
-    ''' Sends the offline message to every client.
+    ''' Sends the offline message to every client; no client may connect again while the process ends.
     ''' </summary>
     Friend Sub GoOffline(ByVal Text As String)
+        Listener.Stop()
         SyncLock Sync
             For Each Client As clsSrvClient In Clients
                 Client.Send(eTeleDef.OfflineMessage, Text.Replace(";", ","))
@@ -693,8 +699,6 @@ Friend Class clsSrvClient
         Send(eTeleDef.ConnectInfo2Client, ID.ToString & ";" & StationCall & ";" & StationLocator)
         Send(eTeleDef.ChangeMaximalPossibleState, CInt(eClientState.Logout).ToString)
         Station.SendConfig(Me)
-        Station.SendState()
-        Send(eTeleDef.AntRotStatus, Station.AntRotFields())
         If ImageData IsNot Nothing Then
             Send(eTeleDef.StartImage, ImageData.Length.ToString)
             For Position As Integer = 0 To ImageData.Length - 1 Step 1024
