@@ -825,7 +825,8 @@ Friend Class clsNetworkClient
                         ' closed. Readable with zero bytes available therefore means the link is
                         ' gone, even though Connected is still true; but a running TCP reader may
                         ' have taken the data in between, so the link counts as gone once it ended.
-                        IsConnected = Not (.Poll(1, SelectMode.SelectRead) And (.Available = 0)) OrElse (thReadTcpData IsNot Nothing AndAlso thReadTcpData.IsAlive)
+                        IsConnected = Not (.Poll(1, SelectMode.SelectRead) And (.Available = 0)) OrElse
+                            (thReadTcpData IsNot Nothing AndAlso thReadTcpData.IsAlive)
                     End If
                 End With
             End If

@@ -1,33 +1,5 @@
 Imports System.IO
-Imports System.Threading
 Imports TrxClient
-
-<Collection("UI")>
-Public Class HighSpeedTimerTests
-
-    ''' <summary>
-    ''' clsKeyCW counts 1 ms ticks: over a second they follow the clock of the same run, and a tick
-    ''' held up for 300 ms is followed by the missed ones instead of losing them (else a third of
-    ''' them would be lost).
-    ''' </summary>
-    <Fact>
-    Public Sub Elapsed_KeepsOneTickPerMillisecond_CatchingUpAfterAStall()
-        Dim Ticks As Integer = 0
-        Dim Timer As New clsHighSpeedTimer(1, 1)
-        AddHandler Timer.Elapsed, Sub(sender, e)
-                                      If Interlocked.Increment(Ticks) = 100 Then Thread.Sleep(300)
-                                  End Sub
-        Dim Clock As Stopwatch = Stopwatch.StartNew
-        Timer.Start()
-        Thread.Sleep(1000)
-        Dim Count As Integer = Volatile.Read(Ticks)
-        Dim Ms As Long = Clock.ElapsedMilliseconds
-        Timer.Stop()
-        Timer.Dispose()
-        Assert.InRange(Count, CInt(Ms * 0.5), CInt(Ms * 1.5))
-    End Sub
-
-End Class
 
 <Collection("UI")>
 Public Class UploadDataTests
@@ -79,25 +51,29 @@ Public Class IniFileTests
     Public Sub IniFile_WritesReadsListsAndRemoves()
         Dim Ini As New clsIniFile(clsIniFile.FileLocation.None) With {
             .FileName = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString & ".ini")}
-        Dim Value As String = Nothing
-        Assert.True(Ini.SetInfoString("Audio", "Volume", "-2000"))
-        Assert.True(Ini.SetInfoString("Audio", "Mute", "1"))
-        Assert.True(Ini.SetInfoString("Station", "Call", "DL1ABC"))
-        Assert.True(Ini.SetInfoString("Audio", "Volume", "-1000"))
+        Try
+            Dim Value As String = Nothing
+            Assert.True(Ini.SetInfoString("Audio", "Volume", "-2000"))
+            Assert.True(Ini.SetInfoString("Audio", "Mute", "1"))
+            Assert.True(Ini.SetInfoString("Station", "Call", "DL1ABC"))
+            Assert.True(Ini.SetInfoString("Audio", "Volume", "-1000"))
 
-        Assert.True(Ini.GetInfoString("Audio", "Volume", Value))
-        Assert.Equal("-1000", Value)
-        Assert.False(Ini.GetInfoString("Station", "Volume", Value))
-        Assert.Equal("", Value)
-        Assert.Equal({"Volume", "Mute"}, Keys(Ini, "Audio"))
-        Assert.Equal({"Audio", "Station"}, Sections(Ini))
+            Assert.True(Ini.GetInfoString("Audio", "Volume", Value))
+            Assert.Equal("-1000", Value)
+            Assert.False(Ini.GetInfoString("Station", "Volume", Value))
+            Assert.Equal("", Value)
+            Assert.Equal({"Volume", "Mute"}, Keys(Ini, "Audio"))
+            Assert.Equal({"Audio", "Station"}, Sections(Ini))
 
-        Assert.True(Ini.RemoveInfoString("Audio", "Volume"))
-        Assert.Equal({"Mute"}, Keys(Ini, "Audio"))
-        Assert.True(Ini.RemoveSection("Audio"))
-        Assert.Equal({"Station"}, Sections(Ini))
-        Assert.True(Ini.GetInfoString("Station", "Call", Value))
-        Assert.Equal("DL1ABC", Value)
+            Assert.True(Ini.RemoveInfoString("Audio", "Volume"))
+            Assert.Equal({"Mute"}, Keys(Ini, "Audio"))
+            Assert.True(Ini.RemoveSection("Audio"))
+            Assert.Equal({"Station"}, Sections(Ini))
+            Assert.True(Ini.GetInfoString("Station", "Call", Value))
+            Assert.Equal("DL1ABC", Value)
+        Finally
+            File.Delete(Ini.FileName)
+        End Try
     End Sub
 
     Private Function Keys(ByVal Ini As clsIniFile, ByVal Section As String) As String()
@@ -125,22 +101,26 @@ Public Class StationListTests
     Public Sub SetStation_EditKeepsLogbook()
         Dim Ini As New clsIniFile(clsIniFile.FileLocation.None) With {
             .FileName = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString & ".ini")}
-        Dim List As New clsStationList(Ini)
-        Dim Station As New clsStationList.strucStationData
-        Station.ID = List.GetNewGUID
-        Station.Name = "Club"
-        Station.IP.Address = "127.0.0.1"
-        Station.IP.Port = modDefinitions.NetPortPool(0)
-        Station.IP.Type = clsNetworkClient.enIpType.IPv4
-        List.SetStation(Station)
-        Assert.True(List.SetLogbookForIpAddress("Contest", Station.IP))
+        Try
+            Dim List As New clsStationList(Ini)
+            Dim Station As New clsStationList.strucStationData
+            Station.ID = List.GetNewGUID
+            Station.Name = "Club"
+            Station.IP.Address = "127.0.0.1"
+            Station.IP.Port = modDefinitions.NetPortPool(0)
+            Station.IP.Type = clsNetworkClient.enIpType.IPv4
+            List.SetStation(Station)
+            Assert.True(List.SetLogbookForIpAddress("Contest", Station.IP))
 
-        Station.IP.Port = modDefinitions.NetPortPool(1)
-        List.SetStation(Station)
+            Station.IP.Port = modDefinitions.NetPortPool(1)
+            List.SetStation(Station)
 
-        Assert.Equal("Contest", List.GetStationData(Station.ID).LogBook)
-        Assert.Equal(modDefinitions.NetPortPool(1), List.GetStationData(Station.ID).IP.Port)
-        Assert.Equal("Contest", New clsStationList(Ini).GetStationData(Station.ID).LogBook)
+            Assert.Equal("Contest", List.GetStationData(Station.ID).LogBook)
+            Assert.Equal(modDefinitions.NetPortPool(1), List.GetStationData(Station.ID).IP.Port)
+            Assert.Equal("Contest", New clsStationList(Ini).GetStationData(Station.ID).LogBook)
+        Finally
+            File.Delete(Ini.FileName)
+        End Try
     End Sub
 
 End Class

@@ -5,8 +5,9 @@ Imports TrxClient
 
 ''' <summary>
 ''' frmMain's handlers of the station's telegrams and audio blocks, fed as frmMain.oNetworkClient
-''' raises them (its event raisers, on the UI thread), with payloads in the stand-in server's telegram formats; the asserts
-''' read the shared objects the handlers change. Each test ends as a disconnect does.
+''' raises them (its event raisers, on the UI thread), with payloads in the stand-in server's
+''' telegram formats; the asserts read the shared objects the handlers change. Each test ends as a
+''' disconnect does.
 ''' </summary>
 <Collection("UI")>
 Public Class NetworkTests

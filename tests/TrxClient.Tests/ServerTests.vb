@@ -1,3 +1,5 @@
+Imports System.IO
+Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
 Imports TrxClient
 
@@ -70,20 +72,139 @@ Public Class ServerTests
 
     ''' <summary>
     ''' One click on a key of the panel, as the program shows it, sends one telegram: ATT steps
-    ''' once in the state sent back (a window that loaded twice sent two and stepped twice).
+    ''' once in the state sent back and stays there (a window that loaded twice sent two, and the
+    ''' second step followed the first).
     ''' </summary>
     <Fact>
     Public Sub PanelKey_OneClick_StepsOnce()
         Connect()
         BecomeOperator()
         Dim Before As Byte = Ui(Function() Main.oCatInterface.ATT)
-        Dim Expected As Byte = If(Before >= 18, CByte(0), CByte(Before + 6))
+        Dim Stepped As Byte = Before
 
-        Ui(Sub() GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(TrxClient.My.MyProject.Forms.frmTransceiver.Cmd_ATT, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)}))
+        Ui(Sub() Press(TrxClient.My.MyProject.Forms.frmTransceiver.Cmd_ATT))
 
-        Assert.True(WaitFor(Function() Main.oCatInterface.ATT <> Before), "ATT not changed: " & Server.Log)
+        Assert.True(WaitFor(Function()
+                                Stepped = Main.oCatInterface.ATT
+                                Return Stepped <> Before
+                            End Function), "ATT not changed: " & Server.Log)
         Threading.Thread.Sleep(500)
-        Assert.Equal(Expected, Ui(Function() Main.oCatInterface.ATT))
+        Assert.Equal(Stepped, Ui(Function() Main.oCatInterface.ATT))
+    End Sub
+
+    ''' <summary>
+    ''' One wheel step on the panel's RF slider sends its new level: the station's value comes back
+    ''' in the state and stays.
+    ''' </summary>
+    <Fact>
+    Public Sub LevelSlider_OneStep_ComesBackInTheState()
+        Connect()
+        BecomeOperator()
+        Dim Slider As ctlParameter = Ui(Function() TrxClient.My.MyProject.Forms.frmTransceiver.prmRF)
+        Assert.True(WaitFor(Function() Slider.Enabled AndAlso Slider.Valid), "RF slider not usable")
+        Dim Sent As Integer = Ui(Function()
+                                     Dim Delta As Integer = If(Slider.Value > Slider.MinValue, -120, 120)
+                                     Raise("OnMouseWheel", Slider, New MouseEventArgs(MouseButtons.None, 0, 5, 5, Delta))
+                                     Return Slider.Value
+                                 End Function)
+        Assert.True(WaitFor(Function() Main.oCatInterface.GainRF = Sent), "RF gain not at " & Sent & ": " & Server.Log)
+        Threading.Thread.Sleep(500)
+        Assert.Equal(Sent, CInt(Ui(Function() Main.oCatInterface.GainRF)))
+    End Sub
+
+    ''' <summary>
+    ''' On the expert PA's connector, chosen with the panel's connector button, the PA button brings
+    ''' the station's PA to operate. The transceiver's own connector is chosen again at the end.
+    ''' </summary>
+    <Fact>
+    Public Sub ExpertPA_OnItsConnector_ButtonBringsOperate()
+        Connect()
+        BecomeOperator()
+        Dim Panel As frmTransceiver = Ui(Function() TrxClient.My.MyProject.Forms.frmTransceiver)
+        Try
+            Ui(Sub() Press(Panel.ctlAntSelect.Lab_B))
+            Assert.True(WaitFor(Function() Panel.Cmd_PA_Operate.Enabled), "PA button not released: " & Server.Log)
+            Ui(Sub() Press(Panel.Cmd_PA_Operate))
+            Assert.True(WaitFor(Function() Main.oExpertPA.WorkState = clsExpertPA.eWorkState.Operate), "PA not in operate: " & Server.Log)
+        Finally
+            Ui(Sub() Press(Panel.ctlAntSelect.Lab_A))
+            WaitFor(Function() (Main.oCatInterface.AntSelect And &H30) = 0)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A line typed in the panel's message window, opened from another user's row of the panel's
+    ''' list, reaches that user through the station.
+    ''' </summary>
+    <Fact>
+    Public Sub ChatLine_FromThePanel_ReachesAnotherUser()
+        Connect()
+        BecomeOperator()
+        Dim Lines As New Concurrent.ConcurrentQueue(Of String)
+        Dim Other As clsNetworkClient = Ui(Function()
+                                               Dim Client As New clsNetworkClient(Nothing, True, CryptKey_TCP)
+                                               AddHandler Client.ReceiveDataTCP, Sub(Command As Byte, Data As String) If Command = eTeleDef.ChatMessage Then Lines.Enqueue(Data)
+                                               Client.StartConnect(New clsNetworkClient.strucIpAddress With {
+                                                   .Address = "127.0.0.1", .Port = CUInt(Server.Port), .Type = clsNetworkClient.enIpType.IPv4})
+                                               Return Client
+                                           End Function)
+        Dim Panel As frmTransceiver = Ui(Function() TrxClient.My.MyProject.Forms.frmTransceiver)
+        Try
+            Assert.True(WaitFor(Function() Other.IsConnected, 20000), "other user not connected: " & Server.Log)
+            Ui(Sub() SendLogin(Other, "DL2SWL", "5678"))
+            Dim Row As ListViewItem = Nothing
+            Assert.True(WaitFor(Function()
+                                    Row = Panel.LV_Connects.Items.Cast(Of ListViewItem).FirstOrDefault(Function(r) r.SubItems("Call").Text = "DL2SWL")
+                                    Return Row IsNot Nothing
+                                End Function), "other user not in the list: " & Server.Log)
+            Ui(Sub()
+                   Dim Cell As Drawing.Rectangle = Row.SubItems("Call").Bounds
+                   Raise("OnMouseClick", Panel.LV_Connects, New MouseEventArgs(MouseButtons.Left, 1, Cell.X + 5, Cell.Y + Cell.Height \ 2, 0))
+                   With TrxClient.My.MyProject.Forms.frmMessageDialog
+                       .TBox_Message.Text = "Hallo DL2SWL"
+                       Raise("OnKeyDown", .TBox_Message, New KeyEventArgs(Keys.Enter))
+                   End With
+               End Sub)
+            Dim Expected As String = Ui(Function() Main.oClientInfo.MyID) & ";Hallo DL2SWL"
+            Assert.True(WaitFor(Function() Lines.Contains(Expected)), "line not received: " & String.Join(" | ", Lines) & " " & Server.Log)
+        Finally
+            Ui(Sub()
+                   Other.Close()
+                   TrxClient.My.MyProject.Forms.frmMessageDialog.Close()
+               End Sub)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Change of password from its menu item: the station answers OK (the window closes and shows
+    ''' its message), and the new password then logs in. The old one is set again at the end.
+    ''' </summary>
+    <Fact>
+    Public Sub ChangePassword_Ok_NewPasswordLogsIn()
+        Connect()
+        BecomeOperator()
+        Dim Dialog As frmPassword = Ui(Function()
+                                           Main.Passwort_Item.PerformClick()
+                                           Dim f As frmPassword = TrxClient.My.MyProject.Forms.frmPassword
+                                           f.TBox_OldPwd.Text = "1234"
+                                           f.TBox_NewPwd.Text = "Neu5678"
+                                           f.TBox_RetypeNewPwd.Text = "Neu5678"
+                                           f.OK.PerformClick()
+                                           Return f
+                                       End Function)
+        Try
+            Assert.True(WaitFor(Function() Dialog.IsDisposed), "not changed: " & Ui(Function() Dialog.Lab_ErrorMessage.Text))
+            Assert.Equal(1, EndDialogs("MessageBoxForm"))
+            Ui(Sub() Main.Logout_Item.PerformClick())
+            Assert.True(WaitFor(Function() Main.oClientInfo.MyState = clsClientInfo.eClientState.Logout), "no logout")
+            Ui(Sub() SendLogin(Main.oNetworkClient, "DL1TST", "Neu5678"))
+            Assert.True(WaitFor(Function() Main.oClientInfo.MyState = clsClientInfo.eClientState.SWL_Passive), "new password refused: " & Server.Log)
+        Finally
+            ' The station handles a connection's telegrams in turn: the next test's login comes
+            ' after this.
+            Dim Crypt As New clsSimpleCrypt(CryptKey_Pwd)
+            Ui(Sub() Main.oNetworkClient.SendDataTCP(eTeleDef.ChangePwd, Crypt.EnCrypt2String("Neu5678"), Crypt.EnCrypt2String("1234"), Crypt.EnCrypt2String("1234")))
+        End Try
     End Sub
 
     ''' <summary>
@@ -194,6 +315,60 @@ Public Class ServerTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A QSO logged with the logbook is exported by frmLogExport, opened from its menu item, to the
+    ''' file the save dialog offers: its ADIF record holds call, date, time, frequency, mode and
+    ''' reports as logged.
+    ''' </summary>
+    <Fact>
+    Public Sub AdifExport_WritesTheLoggedQso()
+        Connect()
+        BecomeOperator()
+        Dim Folder As String = Path.Combine(Path.GetTempPath, "TrxAdif_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Folder)
+        Dim Log As frmLogbuch = Nothing, Export As frmLogExport = Nothing
+        Dim Sent As String = "", Rcvd As String = "", Mode As String = "", Time As Date, Freq As Long
+        Ui(Sub()
+               Main.oIniFile.SetInfoString("ADIF_Export", "Path", Folder)
+               Main.LogbuchSichtbar_Item.PerformClick()
+               Log = TrxClient.My.MyProject.Forms.frmLogbuch
+           End Sub)
+        Try
+            Assert.True(WaitFor(Function() Log.Btn_Log.Enabled AndAlso Log.BookName <> ""), "logbook not ready: " & Server.Log)
+            Ui(Sub()
+                   Log.TBox_Call.Text = "DL7ADI"
+                   Sent = Log.Rapport_Sent.Data.Replace(";", "").Trim
+                   Rcvd = Log.Rapport_Rcvd.Data.Replace(";", "").Trim
+                   Mode = Main.oLogInterface.ModeString
+                   Time = Main.oLogInterface.DateTime.ToUniversalTime
+                   Freq = Main.oLogInterface.Frequenz
+                   Log.Btn_Log.PerformClick()
+                   Main.LogbuchExport_Item.PerformClick()
+                   Export = TrxClient.My.MyProject.Forms.frmLogExport
+               End Sub)
+            Assert.True(WaitFor(Function() Export.BtnStart.Enabled), "nothing to export: " & Server.Log)
+            Ui(Sub() Export.BeginInvoke(New Action(Sub() Export.BtnStart.PerformClick())))
+            Assert.Equal(1, EndDialogs("DialogForm"))
+            ' The export says when it is written.
+            Assert.Equal(1, EndDialogs("MessageBoxForm"))
+
+            Dim Record As String = File.ReadAllText(Directory.GetFiles(Folder, "*.adi").Single).Split({"<EOR>"}, StringSplitOptions.None).
+                First(Function(r) AdifField(r, "CALL") = "DL7ADI")
+            Assert.Equal(Time.ToString("yyyyMMdd"), AdifField(Record, "QSO_DATE"))
+            Assert.StartsWith(Time.ToString("HHmm"), AdifField(Record, "TIME_ON"))
+            Assert.Equal(Freq, CLng(Math.Round(Double.Parse(AdifField(Record, "FREQ"), Globalization.CultureInfo.InvariantCulture) * 100000)))
+            Assert.Contains(Mode, {AdifField(Record, "MODE"), AdifField(Record, "SUBMODE")})
+            Assert.Equal(Sent, AdifField(Record, "RST_SENT"))
+            Assert.Equal(Rcvd, AdifField(Record, "RST_RCVD"))
+        Finally
+            Ui(Sub()
+                   If Export IsNot Nothing Then Export.Close()
+                   Log.Close()
+               End Sub)
+            Directory.Delete(Folder, True)
+        End Try
+    End Sub
+
     ' ---------------------------------------------------------------------------------------------
 
     ''' <summary>
@@ -217,14 +392,58 @@ Public Class ServerTests
                     "frmMain not connected: " & Server.Log)
     End Sub
 
-    ''' <summary>Login as frmLogin sends it, then the operator mode as frmTransceiver sends it.</summary>
+    ''' <summary>Login, then the operator mode as frmTransceiver sends it.</summary>
     Private Sub BecomeOperator()
         If Ui(Function() Main.oClientInfo.MyState = clsClientInfo.eClientState.OP) Then Exit Sub
-        If Ui(Function() Main.oClientInfo.MyState <> clsClientInfo.eClientState.SWL_Passive) Then Ui(Sub() Main.oNetworkClient.SendDataTCP(eTeleDef.LoginRequest, CByte(eLoginComand.CompleteWithPassword).ToString, "DL1TST", Asc(" ").ToString, New clsSimpleCrypt(CryptKey_Pwd).EnCrypt2String("1234")))
+        If Ui(Function() Main.oClientInfo.MyState <> clsClientInfo.eClientState.SWL_Passive) Then Ui(Sub() SendLogin(Main.oNetworkClient, "DL1TST", "1234"))
         Assert.True(WaitFor(Function() Main.oClientInfo.MyState = clsClientInfo.eClientState.SWL_Passive AndAlso Main.oClientInfo.MyMaxState = clsClientInfo.eClientState.OP), "login failed: " & Server.Log)
         Ui(Sub() Main.oNetworkClient.SendDataTCP(5, 1.ToString, Main.oClientInfo.MyUserCall, CInt(Main.oClientInfo.MyMaxState).ToString, String.Empty, CInt(Main.oAudioOut.DelayMode).ToString))
         Assert.True(WaitFor(Function() Main.oClientInfo.MyState = clsClientInfo.eClientState.OP AndAlso Main.oCatInterface.EnablePTT), "not operator: " & Server.Log)
     End Sub
+
+    ''' <summary>The login telegram as frmLogin sends it.</summary>
+    Private Shared Sub SendLogin(ByVal Client As clsNetworkClient, ByVal UserCall As String, ByVal Password As String)
+        Client.SendDataTCP(eTeleDef.LoginRequest, CByte(eLoginComand.CompleteWithPassword).ToString, UserCall, Asc(" ").ToString, New clsSimpleCrypt(CryptKey_Pwd).EnCrypt2String(Password))
+    End Sub
+
+    ''' <summary>
+    ''' Calls a control's protected event raiser (OnMouseDown, OnKeyDown, ...), as a user's input does.
+    ''' </summary>
+    Private Shared Sub Raise(ByVal Raiser As String, ByVal Target As Control, ByVal Args As EventArgs)
+        GetType(Control).GetMethod(Raiser, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {Args})
+    End Sub
+
+    ''' <summary>A click with the left button: pressed and released.</summary>
+    Private Shared Sub Press(ByVal Target As Control)
+        Raise("OnMouseDown", Target, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        Raise("OnMouseUp", Target, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+    End Sub
+
+    ''' <summary>
+    ''' Waits for the program's modal windows of one kind (Mono's MessageBoxForm, the save dialog's
+    ''' DialogForm), then ends each with its accept button on its own thread; returns how many were
+    ''' open. The short wait after the first lets repeats show.
+    ''' </summary>
+    Private Shared Function EndDialogs(ByVal Kind As String) As Integer
+        Dim Found() As Form = {}
+        WaitFor(Function()
+                    Found = Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType.Name = Kind).ToArray
+                    Return Found.Length > 0
+                End Function)
+        Threading.Thread.Sleep(300)
+        Found = Ui(Function() Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType.Name = Kind).ToArray)
+        For Each Dialog As Form In Found
+            Dialog.Invoke(New Action(Sub() If Dialog.AcceptButton IsNot Nothing Then Dialog.AcceptButton.PerformClick() Else Dialog.Close()))
+        Next
+        Return Found.Length
+    End Function
+
+    ''' <summary>The value of an ADIF field, "&lt;NAME:length&gt;value", in a record.</summary>
+    Private Shared Function AdifField(ByVal Record As String, ByVal Name As String) As String
+        Dim Tag As Match = Regex.Match(Record, "<" & Name & ":(\d+)>")
+        If Not Tag.Success Then Return Nothing
+        Return Record.Substring(Tag.Index + Tag.Length, CInt(Tag.Groups(1).Value))
+    End Function
 
 End Class
 

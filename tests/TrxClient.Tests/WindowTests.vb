@@ -6,11 +6,9 @@ Imports TrxClient
 <Collection("UI")>
 Public Class WindowTests
 
-    Private Shared Function Main() As frmMain
-        Dim f As frmMain = UiThread.Main
-        If Not f.Visible Then f.Show()
-        Return f
-    End Function
+    Public Sub New()
+        Ui(Sub() Main.Show())
+    End Sub
 
     ''' <summary>A field of a window (WithEvents fields are properties).</summary>
     Private Shared Function FieldOf(ByVal Frm As Form, ByVal Name As String) As Object
