@@ -286,32 +286,20 @@ Public Class ServerTests
         Connect()
         BecomeOperator()
         Dim Log As frmLogbuch = Nothing
-        Ui(Sub()
-               Main.LogbuchSichtbar_Item.PerformClick()
-               Log = TrxClient.My.MyProject.Forms.frmLogbuch
-           End Sub)
         Try
-            Assert.True(WaitFor(Function() Log.Btn_Log.Enabled AndAlso Log.BookName <> ""), "logbook not ready: " & Server.Log)
-            Dim Sent As String = "", Rcvd As String = "", Mode As String = ""
-            Ui(Sub()
-                   Log.TBox_Call.Text = "DL9XYZ"
-                   Sent = Log.Rapport_Sent.Data.Replace(";", "").Trim
-                   Rcvd = Log.Rapport_Rcvd.Data.Replace(";", "").Trim
-                   Mode = Main.oLogInterface.ModeString
-                   Log.Btn_Log.PerformClick()
-               End Sub)
+            Dim Qso As LoggedQso = LogQso("DL9XYZ", Log)
             Dim Row As ListViewItem = Nothing
             Assert.True(WaitFor(Function()
                                     Row = Log.LV_Logs.Items.Cast(Of ListViewItem).FirstOrDefault(Function(r) r.SubItems(2).Text = "DL9XYZ")
                                     Return Row IsNot Nothing
                                 End Function), "no row: " & Server.Log)
             Ui(Sub()
-                   Assert.Equal(Sent, Row.SubItems(6).Text)
-                   Assert.Equal(Rcvd, Row.SubItems(7).Text)
-                   Assert.Equal(Mode, Row.SubItems(12).Text)
+                   Assert.Equal(Qso.Sent, Row.SubItems(6).Text)
+                   Assert.Equal(Qso.Rcvd, Row.SubItems(7).Text)
+                   Assert.Equal(Qso.Mode, Row.SubItems(12).Text)
                End Sub)
         Finally
-            Ui(Sub() Log.Close())
+            Ui(Sub() If Log IsNot Nothing Then Log.Close())
         End Try
     End Sub
 
@@ -327,22 +315,10 @@ Public Class ServerTests
         Dim Folder As String = Path.Combine(Path.GetTempPath, "TrxAdif_" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(Folder)
         Dim Log As frmLogbuch = Nothing, Export As frmLogExport = Nothing
-        Dim Sent As String = "", Rcvd As String = "", Mode As String = "", Time As Date, Freq As Long
-        Ui(Sub()
-               Main.oIniFile.SetInfoString("ADIF_Export", "Path", Folder)
-               Main.LogbuchSichtbar_Item.PerformClick()
-               Log = TrxClient.My.MyProject.Forms.frmLogbuch
-           End Sub)
+        Ui(Sub() Main.oIniFile.SetInfoString("ADIF_Export", "Path", Folder))
         Try
-            Assert.True(WaitFor(Function() Log.Btn_Log.Enabled AndAlso Log.BookName <> ""), "logbook not ready: " & Server.Log)
+            Dim Qso As LoggedQso = LogQso("DL7ADI", Log)
             Ui(Sub()
-                   Log.TBox_Call.Text = "DL7ADI"
-                   Sent = Log.Rapport_Sent.Data.Replace(";", "").Trim
-                   Rcvd = Log.Rapport_Rcvd.Data.Replace(";", "").Trim
-                   Mode = Main.oLogInterface.ModeString
-                   Time = Main.oLogInterface.DateTime.ToUniversalTime
-                   Freq = Main.oLogInterface.Frequenz
-                   Log.Btn_Log.PerformClick()
                    Main.LogbuchExport_Item.PerformClick()
                    Export = TrxClient.My.MyProject.Forms.frmLogExport
                End Sub)
@@ -354,16 +330,16 @@ Public Class ServerTests
 
             Dim Record As String = File.ReadAllText(Directory.GetFiles(Folder, "*.adi").Single).Split({"<EOR>"}, StringSplitOptions.None).
                 First(Function(r) AdifField(r, "CALL") = "DL7ADI")
-            Assert.Equal(Time.ToString("yyyyMMdd"), AdifField(Record, "QSO_DATE"))
-            Assert.StartsWith(Time.ToString("HHmm"), AdifField(Record, "TIME_ON"))
-            Assert.Equal(Freq, CLng(Math.Round(Double.Parse(AdifField(Record, "FREQ"), Globalization.CultureInfo.InvariantCulture) * 100000)))
-            Assert.Contains(Mode, {AdifField(Record, "MODE"), AdifField(Record, "SUBMODE")})
-            Assert.Equal(Sent, AdifField(Record, "RST_SENT"))
-            Assert.Equal(Rcvd, AdifField(Record, "RST_RCVD"))
+            Assert.Equal(Qso.Time.ToString("yyyyMMdd"), AdifField(Record, "QSO_DATE"))
+            Assert.StartsWith(Qso.Time.ToString("HHmm"), AdifField(Record, "TIME_ON"))
+            Assert.Equal(Qso.Freq, CLng(Math.Round(Double.Parse(AdifField(Record, "FREQ"), Globalization.CultureInfo.InvariantCulture) * 100000)))
+            Assert.Contains(Qso.Mode, {AdifField(Record, "MODE"), AdifField(Record, "SUBMODE")})
+            Assert.Equal(Qso.Sent, AdifField(Record, "RST_SENT"))
+            Assert.Equal(Qso.Rcvd, AdifField(Record, "RST_RCVD"))
         Finally
             Ui(Sub()
                    If Export IsNot Nothing Then Export.Close()
-                   Log.Close()
+                   If Log IsNot Nothing Then Log.Close()
                End Sub)
             Directory.Delete(Folder, True)
         End Try
@@ -401,6 +377,37 @@ Public Class ServerTests
         Assert.True(WaitFor(Function() Main.oClientInfo.MyState = clsClientInfo.eClientState.OP AndAlso Main.oCatInterface.EnablePTT), "not operator: " & Server.Log)
     End Sub
 
+    ''' <summary>What the logbook form logged: reports, mode, UTC time and frequency.</summary>
+    Private Structure LoggedQso
+        Dim Sent, Rcvd, Mode As String
+        Dim Time As Date
+        Dim Freq As Long
+    End Structure
+
+    ''' <summary>
+    ''' The operator opens the logbook from its menu item (Log, for the caller to close) and logs a
+    ''' QSO with the call through the form.
+    ''' </summary>
+    Private Function LogQso(ByVal WorkedCall As String, ByRef Log As frmLogbuch) As LoggedQso
+        Dim Book As frmLogbuch = Ui(Function()
+                                        Main.LogbuchSichtbar_Item.PerformClick()
+                                        Return TrxClient.My.MyProject.Forms.frmLogbuch
+                                    End Function)
+        Log = Book
+        Assert.True(WaitFor(Function() Book.Btn_Log.Enabled AndAlso Book.BookName <> ""), "logbook not ready: " & Server.Log)
+        Return Ui(Function()
+                      Book.TBox_Call.Text = WorkedCall
+                      Dim Qso As New LoggedQso With {
+                          .Sent = Book.Rapport_Sent.Data.Replace(";", "").Trim,
+                          .Rcvd = Book.Rapport_Rcvd.Data.Replace(";", "").Trim,
+                          .Mode = Main.oLogInterface.ModeString,
+                          .Time = Main.oLogInterface.DateTime.ToUniversalTime,
+                          .Freq = Main.oLogInterface.Frequenz}
+                      Book.Btn_Log.PerformClick()
+                      Return Qso
+                  End Function)
+    End Function
+
     ''' <summary>The login telegram as frmLogin sends it.</summary>
     Private Shared Sub SendLogin(ByVal Client As clsNetworkClient, ByVal UserCall As String, ByVal Password As String)
         Client.SendDataTCP(eTeleDef.LoginRequest, CByte(eLoginComand.CompleteWithPassword).ToString, UserCall, Asc(" ").ToString, New clsSimpleCrypt(CryptKey_Pwd).EnCrypt2String(Password))
@@ -425,13 +432,9 @@ Public Class ServerTests
     ''' open. The short wait after the first lets repeats show.
     ''' </summary>
     Private Shared Function EndDialogs(ByVal Kind As String) As Integer
-        Dim Found() As Form = {}
-        WaitFor(Function()
-                    Found = Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType.Name = Kind).ToArray
-                    Return Found.Length > 0
-                End Function)
+        WaitFor(Function() Application.OpenForms.Cast(Of Form).Any(Function(f) f.GetType.Name = Kind))
         Threading.Thread.Sleep(300)
-        Found = Ui(Function() Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType.Name = Kind).ToArray)
+        Dim Found() As Form = Ui(Function() Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType.Name = Kind).ToArray)
         For Each Dialog As Form In Found
             Dialog.Invoke(New Action(Sub() If Dialog.AcceptButton IsNot Nothing Then Dialog.AcceptButton.PerformClick() Else Dialog.Close()))
         Next
