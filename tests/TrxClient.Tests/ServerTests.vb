@@ -325,8 +325,9 @@ Public Class ServerTests
             Assert.True(WaitFor(Function() Export.BtnStart.Enabled), "nothing to export: " & Server.Log)
             Ui(Sub() Export.BeginInvoke(New Action(Sub() Export.BtnStart.PerformClick())))
             Assert.Equal(1, EndDialogs("DialogForm"))
-            ' The export says when it is written.
+            ' The export says when it is written; the window is closed once Start is enabled again.
             Assert.Equal(1, EndDialogs("MessageBoxForm"))
+            Assert.True(WaitFor(Function() Export.BtnStart.Enabled))
 
             Dim Record As String = File.ReadAllText(Directory.GetFiles(Folder, "*.adi").Single).Split({"<EOR>"}, StringSplitOptions.None).
                 First(Function(r) AdifField(r, "CALL") = "DL7ADI")
