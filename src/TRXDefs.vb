@@ -42,7 +42,7 @@ Public Class clsClientInfo
                 Dim Split As clsStringSplit
                 ' For a comma list such as "X1,X2", part 0 from clsStringSplit becomes
                 ' FirstStationCall.
-                If StationCall.Contains(",") Then
+                If StationCall IsNot Nothing AndAlso StationCall.Contains(",") Then
                     Split = New clsStringSplit(StationCall, ","c)
                     lcFirstStationCall = Split.GetStr(0)
                 Else
@@ -78,11 +78,13 @@ Public Class clsClientInfo
     End Function
 
     Public Sub SetConnectCheckTime(Key As Integer, Time As Integer)
-        Dim ClientData As sClientInfo = CType(htClientInfo.Item(Key), sClientInfo)
-        ClientData.ConnectCheckTime = Time
-        ' sClientInfo is a value type, so the changed copy must be written back. For a missing key
-        ' this adds a default entry that has only ConnectCheckTime set.
-        htClientInfo(Key) = ClientData
+        SyncLock htClientInfo.SyncRoot
+            Dim ClientData As sClientInfo = CType(htClientInfo.Item(Key), sClientInfo)
+            ClientData.ConnectCheckTime = Time
+            ' sClientInfo is a value type, so the changed copy must be written back. For a missing key
+            ' this adds a default entry that has only ConnectCheckTime set.
+            htClientInfo(Key) = ClientData
+        End SyncLock
     End Sub
 
     <Flags>
@@ -204,16 +206,18 @@ Public Class clsClientInfo
         ' For each entry, ClientRemove is raised before the table is emptied. For the own entry,
         ' setting MyID to 0 first raises NewMyState(Logout, Logout), then NewMyState(Disconnect,
         ' old state). Handlers must not change the table during this loop.
-        For Each ClientEntry In htClientInfo
-            clientinfo = CType(ClientEntry.Value, sClientInfo)
-            If MyID = clientinfo.ID Then
-                StationCall = String.Empty
-                MyID = 0
-                RaiseEvent NewMyState(eClientState.Disconnect, clientinfo.State)
-            End If
-            RaiseEvent ClientRemove(clientinfo.ID)
-        Next
-        htClientInfo.Clear()
+        SyncLock htClientInfo.SyncRoot
+            For Each ClientEntry In htClientInfo
+                clientinfo = CType(ClientEntry.Value, sClientInfo)
+                If MyID = clientinfo.ID Then
+                    StationCall = String.Empty
+                    MyID = 0
+                    RaiseEvent NewMyState(eClientState.Disconnect, clientinfo.State)
+                End If
+                RaiseEvent ClientRemove(clientinfo.ID)
+            Next
+            htClientInfo.Clear()
+        End SyncLock
     End Sub
 
     Public Function IsExist(ID As Integer) As Boolean
@@ -290,17 +294,21 @@ Public Class clsClientInfo
             End If
         End Get
         Set(value As eClientState)
-            Dim ClientData As sClientInfo = CType(htClientInfo.Item(lcMyID), sClientInfo)
+            Dim Changed As Boolean
+            SyncLock htClientInfo.SyncRoot
+                Dim ClientData As sClientInfo = CType(htClientInfo.Item(lcMyID), sClientInfo)
 
-            If ClientData.User.MaxPossibleState <> value Then
-                ClientData.User.MaxPossibleState = value
+                Changed = ClientData.User.MaxPossibleState <> value
+                If Changed Then
+                    ClientData.User.MaxPossibleState = value
 
-                ' The structure is a copy, so it must be stored back for the change to take
-                ' effect.
-                htClientInfo(lcMyID) = ClientData
+                    ' The structure is a copy, so it must be stored back for the change to take
+                    ' effect.
+                    htClientInfo(lcMyID) = ClientData
+                End If
+            End SyncLock
 
-                RaiseEvent NewMyMaxState(value)
-            End If
+            If Changed Then RaiseEvent NewMyMaxState(value)
         End Set
     End Property
     Public ReadOnly Property MyUserCall As String
