@@ -103,9 +103,9 @@ Public Class clsAudioInput
     Friend Function OpenDevice(ByVal Description As String, ByVal WaveFormatType As WaveFormatType) As Boolean
 
         For i As Integer = 0 To arDevice.Count - 1
-            ' The match is exact against the untrimmed Description, while GetNameDevice returns
+            ' Matches the Description without surrounding spaces, as GetNameDevice returns
             ' trimmed names. When nothing matches, the previous open state is returned.
-            If Description = CType(arDevice.Item(i), DeviceInformation).Description Then
+            If Trim(Description) = Trim(CType(arDevice.Item(i), DeviceInformation).Description) Then
                 Dim dev As DeviceInformation = CType(arDevice.Item(i), DeviceInformation)
                 InputIsOpen = OpenDev(dev.DriverGuid, WaveFormatType)
                 IndexInDevice = i
@@ -226,8 +226,14 @@ Public Class clsAudioInput
             ' Abort runs before the buffer is disposed, so the worker stops reading from it first.
             ' When no thread was ever started, the exception is swallowed.
             threadWaitNotifyPoints.Abort()
+            threadWaitNotifyPoints.Join()
         Catch
         End Try
+
+        If capNotify IsNot Nothing Then
+            capNotify.Dispose()
+            capNotify = Nothing
+        End If
 
         If capBuffer IsNot Nothing Then
             capBuffer.Stop()
@@ -237,6 +243,10 @@ Public Class clsAudioInput
         If Not IsNothing(captureDevice) Then
             captureDevice.Dispose()
             captureDevice = Nothing
+        End If
+        If NotifyEvent IsNot Nothing Then
+            NotifyEvent.Close()
+            NotifyEvent = Nothing
         End If
     End Sub
 

@@ -184,6 +184,11 @@ Namespace Microsoft.DirectX.DirectSound
                 Target.SetNotifications(positionArray)
             End SyncLock
         End Sub
+
+        ''' <summary>Releases the callers' events: the cursor signals none of them any more.</summary>
+        Public Sub Dispose()
+            SetNotificationPositions({})
+        End Sub
     End Class
 
 End Namespace
