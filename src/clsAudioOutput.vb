@@ -276,17 +276,18 @@ Friend Class clsAudioOutput
         End Get
         Set(ByVal Value As enDelayMode)
             ' Changing the delay rebuilds every buffer. Audio already queued is discarded, and
-            ' file playback on A and B is ended.
+            ' file playback on A, B and C is ended.
             Dim bResult(1) As Object
             '**** wenn neuer Wert
             If Value = lcDelayMode Then Exit Property
             '**** Einstellung übernehmen
             lcDelayMode = Value
             '**** wenn Play aktiv ist
-            If mPlayFileA Or mPlayFileB Then
+            If mPlayFileA Or mPlayFileB Or mPlayFileC Then
                 '**** Play stoppen
                 mPlayFileA = False
                 mPlayFileB = False
+                mPlayFileC = False
                 oAudioPlay.Close()
                 '**** Infos an ObjCaller senden
                 bResult(0) = False
@@ -423,7 +424,7 @@ Friend Class clsAudioOutput
         Set(ByVal Value As Integer)
             If Not lcVolumeA = Value Then
                 lcVolumeA = Value
-                SetMuteA(MuteA)
+                SetMuteA(MuteA Or MuteA_General)
             End If
         End Set
     End Property
@@ -609,9 +610,10 @@ Friend Class clsAudioOutput
     Friend Function OpenDevice(ByVal Description As String, ByVal WaveFormatType As WaveFormatType) As Boolean
         Dim oDeviceInfo As DirectSound.DeviceInformation
         For lp = 0 To arDevice.Count - 1
-            ' Matches the exact Description. GetNameDevice returns trimmed names. With no
-            ' match, nothing changes and the previous open state is returned.
-            If Description = CType(arDevice(lp), DeviceInformation).Description Then
+            ' Matches the Description without surrounding spaces, as GetNameDevice returns
+            ' trimmed names. With no match, nothing changes and the previous open state is
+            ' returned.
+            If Trim(Description) = Trim(CType(arDevice(lp), DeviceInformation).Description) Then
                 oDeviceInfo = CType(arDevice(lp), DeviceInformation)
                 OutputIsOpen = OpenDev(oDeviceInfo.DriverGuid, WaveFormatType)
                 IndexOutDevice = lp
@@ -673,6 +675,12 @@ Friend Class clsAudioOutput
         oDescr.CanGetCurrentPosition = True
         oDescr.ControlPositionNotify = True
         '**** Secondary-Buffer anlegen und mit Daten füllen
+        If Not IsNothing(threadWaitNotifyPointsA) Then threadWaitNotifyPointsA.Abort()
+        If Not IsNothing(waveformBufferA) Then waveformBufferA.Dispose()
+        If Not IsNothing(threadWaitNotifyPointsB) Then threadWaitNotifyPointsB.Abort()
+        If Not IsNothing(waveformBufferB) Then waveformBufferB.Dispose()
+        If Not IsNothing(threadWaitNotifyPointsC) Then threadWaitNotifyPointsC.Abort()
+        If Not IsNothing(waveformBufferC) Then waveformBufferC.Dispose()
         waveformBufferA = New SecondaryBuffer(oDescr, soundDevice)
         waveformBufferB = New SecondaryBuffer(oDescr, soundDevice)
         waveformBufferC = New SecondaryBuffer(oDescr, soundDevice)
@@ -1159,6 +1167,7 @@ Friend Class clsAudioOutput
             ' Abort throws when the thread was never created, which is caught here. The thread
             ' stops before its buffer is disposed, so it does not use a disposed buffer.
             threadWaitNotifyPointsA.Abort()
+            threadWaitNotifyPointsA.Join()
         Catch
         End Try
         '**** SecondaryBuffer freigeben
@@ -1169,6 +1178,7 @@ Friend Class clsAudioOutput
         '**** Read-Thread B beenden
         Try
             threadWaitNotifyPointsB.Abort()
+            threadWaitNotifyPointsB.Join()
         Catch
         End Try
         '**** SecondaryBuffer freigeben
@@ -1179,6 +1189,7 @@ Friend Class clsAudioOutput
         '**** Read-Thread C beenden
         Try
             threadWaitNotifyPointsC.Abort()
+            threadWaitNotifyPointsC.Join()
         Catch
         End Try
         '**** SecondaryBuffer freigeben
@@ -1186,6 +1197,13 @@ Friend Class clsAudioOutput
             waveformBufferC.Dispose()
             waveformBufferC = Nothing
         End If
+        '**** Notify-Objekte und Event-Handles freigeben
+        If Not IsNothing(notifyA) Then notifyA.Dispose()
+        If Not IsNothing(notifyB) Then notifyB.Dispose()
+        If Not IsNothing(notifyC) Then notifyC.Dispose()
+        If Not IsNothing(NotifyEventA) Then NotifyEventA.Close()
+        If Not IsNothing(NotifyEventB) Then NotifyEventB.Close()
+        If Not IsNothing(NotifyEventC) Then NotifyEventC.Close()
         '**** Sound-Device freigeben
         If Not IsNothing(soundDevice) Then
             ' The device is released after the buffers created on it.
