@@ -138,6 +138,7 @@ Friend Class clsAudioPlay
         Dim lcSegment As Integer
         Dim lcptr As Long
         Dim i As Integer
+        Dim lcRead As Integer
 
         GetData = False
         If IsNothing(fs) = False Then
@@ -169,7 +170,10 @@ Friend Class clsAudioPlay
                     Next i
                 End If
 
-                fs.Read(Data, 0, Data.Length)
+                lcRead = fs.Read(Data, 0, CInt(Math.Min(Data.Length, AudioBufferLength + WAVE_FILE_HEADER_LENGTH - fs.Position)))
+                For i = lcRead To UBound(Data)
+                    Data(i) = 0
+                Next i
                 GetData = True
             End If
         End If
