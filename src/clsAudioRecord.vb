@@ -67,8 +67,10 @@ Friend Class clsAudioRecord
         ByRef Data() As Byte, _
         ByRef CwData() As Byte) As Boolean
         ' $B??(BCW$B$N%G!<%?$rFsL\0J9_$N%3%l%/%-%s%0$K#RKY2U=q$-9~$`(B
-        CwRecordBuffer.Add(CType(CwData, Byte()))
-        ' The CW block is buffered before the recording check and outside the lock.
+        SyncLock SyncObject.SyncRoot
+            CwRecordBuffer.Add(CType(CwData, Byte()))
+        End SyncLock
+        ' The CW block is buffered before the recording check, under the lock.
         Return (PutData(Data))
     End Function
     'Sub定義用
@@ -128,8 +130,8 @@ Friend Class clsAudioRecord
                     Next
                 End If
                 ' RIFF size at offset 4 and data size at offset 40. For example, 8000 audio
-                ' bytes write 8040 and 8000.
-                WriteBinary(4, lRecordSize + 36 + 4)
+                ' bytes with no CW blocks write 8036 and 8000.
+                WriteBinary(4, CInt(fs.Length - 8))
                 WriteBinary(40, lRecordSize)
                 With fs
                     .Flush()

@@ -24,6 +24,8 @@ Public Class AudioTests
             Assert.True(Recorder.PutData(Audio(Block), Cw(Block)))
         Next
         Recorder.Close()
+        ' The RIFF size counts all that follows its own 8 bytes, the CW blocks included.
+        Assert.Equal(CInt(New FileInfo(FileName).Length) - 8, BitConverter.ToInt32(File.ReadAllBytes(FileName), 4))
 
         Dim Player As New clsAudioPlay
         Dim Format As WaveFormatType, Size As Integer
