@@ -198,7 +198,7 @@ Friend Class clsCatInterface
 		' CSng parses with the current culture, so each "." in the input is swapped for that
 		' culture's decimal separator first. A German locale then reads "10.5" as 10.5 rather than
 		' 105.
-		Dim DecimalSeparator As String = System.Globalization.NumberFormatInfo.CurrentInfo.CurrencyDecimalSeparator
+		Dim DecimalSeparator As String = System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator
         For l As Integer = StrSplt.LowerIndex To StrSplt.UpperIndex
             Dim StrScale As New clsStringSplit(StrSplt.GetStr(l), ","c)
 
