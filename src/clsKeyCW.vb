@@ -290,6 +290,12 @@ Friend Class clsKeyCW
         Set(value As ePortMode)
             If value = lcPortMode Then Exit Property
             lcPortMode = value
+            ' Without a detected key the key is released and transmit ends at once.
+            If value <> ePortMode.KeyExist Then
+                privKeyOut = False
+                lcTxActiveCounter = 0
+                privTxActive = False
+            End If
             RaiseEvent evPortMode(lcPortMode)
         End Set
     End Property
