@@ -3,7 +3,7 @@ Imports System.IO.Ports
 Public Class clsPTT
 
 #Region "Windows-API"
-   Private Declare Function GetAsyncKeyState Lib "user32.dll" (ByVal vKey As Long) As Long
+   Private Declare Function GetAsyncKeyState Lib "user32.dll" (ByVal vKey As Integer) As Short
 #End Region
 
 #Region "Enums / Delegaten"
@@ -71,6 +71,7 @@ Public Class clsPTT
    Private lcStateCommon As Boolean = False
    Private lcPortMode As ePortMode = Nothing
    Private lcPort As String
+   Private ReadOnly lcSyncContext As System.Threading.SynchronizationContext = System.Threading.SynchronizationContext.Current
 
    Friend Sub New()
       ' Polls the space key every 50 ms; VOX starts stopped with a 100 ms hold time.
@@ -346,8 +347,10 @@ Public Class clsPTT
    ''' </summary>
    Private Sub SerialPort_PinChanged(ByVal sender As Object, ByVal e As System.IO.Ports.SerialPinChangedEventArgs) Handles SerialPort.PinChanged
       If e.EventType = SerialPinChange.CtsChanged Then
+         ' The state update runs on the thread that created this object.
+         Dim lcHandler As System.Threading.SendOrPostCallback = Sub(state As Object)
          Try
-            If lcExternKeyEnable Then
+            If sender Is SerialPort AndAlso lcExternKeyEnable Then
                If SerialPort.CtsHolding Then
                   lcStatePTT = lcStatePTT Or eSourcePTT.External
                Else
@@ -368,6 +371,12 @@ Public Class clsPTT
             ' Any failure shuts down the serial port and the space-key watchdog together.
             Close()
          End Try
+         End Sub
+         If lcSyncContext Is Nothing Then
+            lcHandler(Nothing)
+         Else
+            lcSyncContext.Post(lcHandler, Nothing)
+         End If
       End If
    End Sub
 #End Region

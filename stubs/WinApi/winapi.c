@@ -298,11 +298,11 @@ static pthread_mutex_t x_lock = PTHREAD_MUTEX_INITIALIZER;
 static Display *x_dpy;
 static int x_tried;
 
-/* Declared "ByVal vKey As Long ... As Long": 64-bit argument and result. Only the low byte of
- * the argument is used, so an Integer declaration works as well. */
-int64_t GetAsyncKeyState(int64_t vKey)
+/* Declared "ByVal vKey As Integer ... As Short", as in user32: bit 15 is set while the key is
+ * down. Only the low byte of the argument is used. */
+int16_t GetAsyncKeyState(int32_t vKey)
 {
-    int vk = (int)(vKey & 0xFF), down = 0;
+    int vk = vKey & 0xFF, down = 0;
     KeySym sym = 0;
 
     pthread_mutex_lock(&x_lock);
@@ -335,7 +335,7 @@ int64_t GetAsyncKeyState(int64_t vKey)
         }
     }
     pthread_mutex_unlock(&x_lock);
-    return down ? 0x8000 : 0;
+    return down ? (int16_t)0x8000 : 0;
 }
 
 /* Hot keys are not registered with the X server; the ShuttleXpress keys are polled instead. */
