@@ -84,7 +84,11 @@ Public Class clsProtocol
     End Property
 
     Public Sub BlankLine()
-        If GetRelease(eProtocolType.ptBasic) = True Then MessageArray.Add("")
+        If GetRelease(eProtocolType.ptBasic) = True Then
+            SyncLock MessageArray
+                MessageArray.Add("")
+            End SyncLock
+        End If
     End Sub
 
     Public Function GetRelease(ByVal Type As eProtocolType) As Boolean
