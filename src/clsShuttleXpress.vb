@@ -11,7 +11,7 @@ Public Class clsShuttleXpress
     Private WithEvents Timer As Timer = Nothing
 
     Private Declare Function SetWindowTheme Lib "uxtheme" (ByVal hWnd As Integer, Optional ByRef pszSubAppName As String = Nothing, Optional ByRef pszSubIdList As String = Nothing) As Integer
-    Private Declare Function GetAsyncKeyState Lib "user32.dll" (ByVal vKey As Long) As Long
+    Private Declare Function GetAsyncKeyState Lib "user32.dll" (ByVal vKey As Integer) As Short
 
     Private Structure strucButton
         Dim vKey As Int64
@@ -21,6 +21,7 @@ Public Class clsShuttleXpress
     Private ReadOnly ButtonState(4) As strucButton	  'Zum speichern der Werte des Shuttle Xpress
 
     Private lcJogPlus As Boolean
+    Private lcJogMinus As Boolean
     Private lcJogInc As Integer
 
     Friend Sub New()
@@ -45,7 +46,7 @@ Public Class clsShuttleXpress
         Dim lRet As Boolean
 
         For i = LBound(ButtonState) To UBound(ButtonState)
-            lRet = CBool(GetAsyncKeyState(ButtonState(i).vKey) And &H8000)
+            lRet = CBool(GetAsyncKeyState(CInt(ButtonState(i).vKey)) And &H8000)
             If lRet <> ButtonState(i).State Then    'Gab sich was an der StateÄnderung?
                 ButtonState(i).State = lRet			'Statusvariabel speichern
                 RaiseEvent ChangeButton(i, ButtonState(i).State)	'Ändernedes Event auslösen
@@ -58,8 +59,8 @@ Public Class clsShuttleXpress
         lcJogPlus = lRet
 
         lRet = CBool(GetAsyncKeyState(&H82) And &H8000)
-        If lRet And Not lcJogPlus Then lcJogInc -= 1
-        lcJogPlus = lRet
+        If lRet And Not lcJogMinus Then lcJogInc -= 1
+        lcJogMinus = lRet
 
     End Sub
 
