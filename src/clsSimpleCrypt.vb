@@ -41,7 +41,7 @@ Friend Class clsSimpleCrypt
         If IsNothing(Data) Then Return Nothing
         Dim lpIndex As Integer
         Dim lnCryptKey As Byte
-        Dim lnData() As Byte = Data
+        Dim lnData() As Byte = CType(Data.Clone(), Byte())
         If Not IsNothing(CryptKey) Then
             For lpIndex = LBound(lnData) To UBound(lnData)
                 lnCryptKey = CryptKey((lpIndex + UBound(lnData)) Mod UBound(CryptKey))    ' считываем значение из ключа со смещением
