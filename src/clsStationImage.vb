@@ -36,7 +36,9 @@ Friend Class clsStationImage
     End Sub
     Friend Sub ImageComplete()
         Using ms As MemoryStream = New MemoryStream(arImage)
-            StationImage = New Bitmap(ms)
+            Using tmp As Bitmap = New Bitmap(ms)
+                StationImage = New Bitmap(tmp)
+            End Using
         End Using
         RaiseEvent NewImage(StationImage)
     End Sub
