@@ -89,7 +89,11 @@ Friend Class clsStringSplit
         'возвращает значение как Boolean
         '======================================================================================================
         If IsExist(Index) Then
-            Return CBool(DataArray(Index))
+            Try
+                Return CBool(DataArray(Index))
+            Catch ex As InvalidCastException
+                Return False
+            End Try
         Else
             Return False
         End If
