@@ -1,15 +1,15 @@
 Imports System.Runtime.InteropServices
 Imports Microsoft.VisualBasic.FileIO.FileSystem
 Public Class clsSystemFunctions
-    <StructLayout(LayoutKind.Sequential, Pack:=1, CharSet:=CharSet.Unicode)>
+    <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Unicode)>
     Protected Structure SHFILEOPSTRUCT
-        Public hWnd As Int32
+        Public hWnd As IntPtr
         Public wFunc As Int32
         Public pFrom As String
         Public pTo As String
         Public fFlags As Int16
         Public fAborted As Boolean
-        Public hNameMaps As Int32
+        Public hNameMaps As IntPtr
         Public sProgress As String
     End Structure
     Protected Const FO_DELETE As Int32 = &H3
@@ -18,7 +18,7 @@ Public Class clsSystemFunctions
 
     Public Shared Function SafeDelete(ByVal ParamArray files() As String) As Integer
         Dim f As SHFILEOPSTRUCT = Nothing
-        f.hWnd = 0
+        f.hWnd = IntPtr.Zero
         f.wFunc = FO_DELETE
         f.pFrom = String.Join(Chr(0), files) & Chr(0) & Chr(0)
         f.fFlags = FOF_ALLOWUNDO

@@ -430,19 +430,17 @@ int DwmIsCompositionEnabled(int32_t *pfEnabled)
 
 /* ------------------------------------------------------------------------ shell32 --- */
 
-/* As clsSystemFunctions declares it: Sequential, Pack 1, CharSet Unicode (UTF-16 strings). */
-#pragma pack(push, 1)
+/* As clsSystemFunctions declares it: Sequential, natural alignment, CharSet Unicode (UTF-16). */
 struct shfileop {
-    int32_t hWnd;
+    void *hWnd;
     int32_t wFunc;
     uint16_t *pFrom;
     uint16_t *pTo;
     int16_t fFlags;
     int32_t fAborted;
-    int32_t hNameMaps;
+    void *hNameMaps;
     uint16_t *sProgress;
 };
-#pragma pack(pop)
 
 /* One UTF-16 name to a UTF-8 Linux path (backslashes become '/'); returns the next name. */
 static const uint16_t *utf16_path(const uint16_t *w, char *out, size_t size)
