@@ -108,6 +108,7 @@ Friend Class clsTeleCodec
                 End If
             ElseIf DLE_Flag And ReceiveBuffer(lpIndex) = STX Then    ' --- Это начало записи
                 State = enTeleDataState.Type
+                DataIndex = 0
                 DLE_Flag = False
             ElseIf DLE_Flag And ReceiveBuffer(lpIndex) = ETX Then    ' --- Это конец записи
                 '-------------------------------------------------------------------------------------
@@ -131,12 +132,12 @@ Friend Class clsTeleCodec
                     Case eRecordType.ConnectCheck_Client
                         If Not IsNothing(lcConnectCheckClientCB) Then
                             lnByteData = oCrypt.DeCrypt(DataByte, 0, DataIndex)
-                            lcConnectCheckClientCB.Invoke(lcID, BitConverter.ToUInt64(lnByteData, 0), BitConverter.ToInt32(lnByteData, 8))
+                            If Not IsNothing(lnByteData) AndAlso lnByteData.Length >= 12 Then lcConnectCheckClientCB.Invoke(lcID, BitConverter.ToUInt64(lnByteData, 0), BitConverter.ToInt32(lnByteData, 8))
                         End If
                     Case eRecordType.ConnectCheck_Server
                         If Not IsNothing(lcConnectCheckServerCB) Then
                             lnByteData = oCrypt.DeCrypt(DataByte, 0, DataIndex)
-                            lcConnectCheckServerCB.Invoke(lcID, BitConverter.ToUInt64(lnByteData, 0), BitConverter.ToInt32(lnByteData, 8))
+                            If Not IsNothing(lnByteData) AndAlso lnByteData.Length >= 12 Then lcConnectCheckServerCB.Invoke(lcID, BitConverter.ToUInt64(lnByteData, 0), BitConverter.ToInt32(lnByteData, 8))
                         End If
                 End Select
                 DataIndex = 0
@@ -242,7 +243,7 @@ Friend Class clsTeleCodec
         Dim lpIndex As Integer
         Dim lpOutPos As Integer = 0
 
-        oCrypt.EnCrypt(Data)        ' шифровка данных
+        Dim lnCrypt() As Byte = oCrypt.EnCrypt(Data)        ' шифровка данных
 
         OutBytes(lpOutPos) = DLE                                        ' значение заголовка записи +0      
         lpOutPos += 1                                                   ' смещаем указатель на +1        
@@ -257,11 +258,11 @@ Friend Class clsTeleCodec
             lpOutPos += 1                                               ' после нее вставляется еще команда DLE
         End If
         ' добавление данных с прозрачностью                       
-        If Not IsNothing(Data) Then
-            For lpIndex = 0 To Data.Length - 1
-                OutBytes(lpOutPos) = Data(lpIndex)                   ' данные с +4
+        If Not IsNothing(lnCrypt) Then
+            For lpIndex = 0 To lnCrypt.Length - 1
+                OutBytes(lpOutPos) = lnCrypt(lpIndex)                   ' данные с +4
                 lpOutPos += 1                                           ' увеличиваем указатель
-                If Data(lpIndex) = DLE Then
+                If lnCrypt(lpIndex) = DLE Then
                     OutBytes(lpOutPos) = DLE                            ' А если встретился DLE - то значания не менять
                     lpOutPos += 1                                       ' i то DLE дублируется    
                 End If

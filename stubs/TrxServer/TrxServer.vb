@@ -605,9 +605,8 @@ Friend Class clsSrvClient
     End Sub
 
     Friend Sub SendBytes(ByVal Command As eTeleDef, ByVal Data() As Byte)
-        Dim Copy() As Byte = CType(Data.Clone, Byte())        ' Coder encrypts in place
-        Dim Buffer(Copy.Length * 2 + 16) As Byte
-        Dim Length As Integer = Encoder.Coder(CByte(Command), Copy, Buffer)
+        Dim Buffer(Data.Length * 2 + 16) As Byte
+        Dim Length As Integer = Encoder.Coder(CByte(Command), Data, Buffer)
         Enqueue(Buffer, Length)
     End Sub
 
