@@ -18,7 +18,9 @@ Public Class ctlAmpel
         End Get
         Set(ByVal value As eState)
             lcState = value
+            Dim oldImage As Image = Me.PBox_Ampel.Image
             Me.PBox_Ampel.Image = GetAmpelImage(lcState)
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         End Set
     End Property
     ''' <summary>
