@@ -47,8 +47,8 @@ Public Class ctlBar
         Else
 
             Using pn As New Pen(ForeColor, Height)
-                pt1 = New Point(0, 0)
-                pt2 = New Point(Value2Bar(Value), 0)
+                pt1 = New Point(0, Me.Height / 2)
+                pt2 = New Point(Value2Bar(Value), Me.Height / 2)
                 e.Graphics.DrawLine(pn, pt1, pt2)
                 If PeakHoldValue > 0 Then
                     pt1.X = Value2Bar(PeakHoldValue)
