@@ -149,7 +149,7 @@ Public Class ctlButton
     End Function
 
     Private Sub ctlButton_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-        RectButton.Size = Me.Size
+        RectButton.Size = New Size(Me.Width - 1, Me.Height - 1)
         Invalidate()
     End Sub
 
