@@ -76,6 +76,7 @@ Public Class ctlCallSelect
     Public Sub Reset()
         lcSingleCall = String.Empty
         CBox_Call.Items.Clear()
+        SetControlVisible(Enabled, lcMulti)
     End Sub
 
     Public ReadOnly Property SelectedCall() As String
@@ -112,7 +113,7 @@ Public Class ctlCallSelect
 
     Private Sub CBox_Call_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CBox_Call.SelectedIndexChanged
         ' Moves focus off the list, so arrow keys no longer change the selection.
-        BtnFocus.Focus()
+        If CBox_Call.Focused Then BtnFocus.Focus()
         ' Raises the event only when the index has actually changed.
         If SelectedIndex <> CBox_Call.SelectedIndex Then
             SelectedIndex = CBox_Call.SelectedIndex
