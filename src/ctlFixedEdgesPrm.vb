@@ -138,7 +138,7 @@ Public Class ctlFixedEdgesPrm
     ''' <summary>
     ''' Read once, when the control is built, so a later change of culture is not picked up.
     ''' </summary>
-    Dim DecimalSeparatorCode As Integer = Asc(System.Globalization.NumberFormatInfo.CurrentInfo.CurrencyDecimalSeparator)
+    Dim DecimalSeparatorCode As Integer = Asc(System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
 
     Private Sub TBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
 
@@ -199,7 +199,7 @@ Public Class ctlFixedEdgesPrm
             Dim MyValue As Single = TBox_Low.Text
             ' Low is checked against the committed high edge, not the text still being typed in
             ' the high box.
-            If MyValue >= AreaLow And MyValue <= CSng(TBox_High.Tag) Then
+            If MyValue >= AreaLow And (CSng(TBox_High.Tag) = 0 Or MyValue <= CSng(TBox_High.Tag)) Then
                 TBox_Low.ForeColor = Me.ForeColor
                 TBox_Low.BackColor = TBoxBackColor
             Else
