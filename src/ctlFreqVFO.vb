@@ -213,8 +213,8 @@ Public Class ctlFreqVFO
             Dim lcTmp As Label = DirectCast(sender, Label)
             ' Tag holds the digit position, 1 to 9. The decimal point labels carry 0, so hovering
             ' over them selects nothing.
-            Me.SelectedDigitMouse = CInt(lcTmp.Tag)
-            If Me.SelectedDigitMouse > 0 Then
+            If CInt(lcTmp.Tag) > 0 Then
+                Me.SelectedDigitMouse = CInt(lcTmp.Tag)
                 Me.DigitHighLightOn(Me.SelectedDigitMouse)
                 Me.MouseOverDigit = True
                 ' The auto-off timer is stopped so the highlight stays for as long as the mouse
@@ -252,17 +252,17 @@ Public Class ctlFreqVFO
     End Sub
 
     ''' <summary>
-    ''' WParam carries the signed wheel delta in its high word. Clearing the low 16 bits and
-    ''' dividing by 65536 extracts it: one notch forward gives &amp;H00780000, which becomes 120,
+    ''' WParam carries the signed wheel delta in its high word. Shifting the low 32 bits to the top
+    ''' and then right by 48 extracts it with its sign: one notch forward gives &amp;H00780000, which becomes 120,
     ''' and 120 / 120.0 is one step.
     ''' </summary>
     Protected Overloads Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         If (m.Msg = WM_MOUSEWHEEL) Then
             Dim iDelta As Int64
             If WheelDirection = True Then
-                iDelta = ((CLng(m.WParam) And &HFFFFFFFFFFFF0000L) \ 65536L) * -1L
+                iDelta = ((CLng(m.WParam) << 32) >> 48) * -1L
             Else
-                iDelta = ((CLng(m.WParam) And &HFFFFFFFFFFFF0000L) \ 65536L)
+                iDelta = ((CLng(m.WParam) << 32) >> 48)
             End If
             ' CInt rounds the notch count, so a partial delta below half a notch still raises
             ' ChangeFrequEvent, with a step of 0.
