@@ -52,7 +52,7 @@ Public Class ctlParameter
     ''' + SliderValue.
     ''' </summary>
     Dim SliderStart As Integer = 55
-    Dim SliderLength As Integer = 100
+    Const SliderLength As Integer = 100
     Dim SliderValue As Integer = 0
 
 #Region " Initialization "
@@ -221,7 +221,7 @@ Public Class ctlParameter
         If Enabled Then
             ' The knob is tested first, so a press where the knob overlaps the button counts as a
             ' drag.
-            If MouseOverSlider(e.X, e.Y) Then
+            If Valid And MouseOverSlider(e.X, e.Y) Then
                 MouseState = eMouseState.DownOverSlider
                 Invalidate()
             ElseIf Button And MouseOverButton(e.X, e.Y) Then
@@ -444,6 +444,8 @@ Public Class ctlParameter
         End Get
         Set(ByVal mValue As Integer)
             lcMinValue = mValue
+            If lcValue < lcMinValue Then lcValue = lcMinValue
+            SliderValue = Value2Slider(Value)
             Invalidate()
         End Set
     End Property
@@ -454,6 +456,8 @@ Public Class ctlParameter
         End Get
         Set(ByVal mValue As Integer)
             lcMaxValue = mValue
+            If lcValue > lcMaxValue Then lcValue = lcMaxValue
+            SliderValue = Value2Slider(Value)
             Invalidate()
         End Set
     End Property
