@@ -106,6 +106,7 @@ Public Class ctlRapport
     End Property
 
     Private Sub Lab_R_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Lab_R.MouseDown
+        If Not Me.Enabled Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             ' The bound check comes before the increment, so CByte never sees a value outside 1 to
             ' 5.
@@ -120,6 +121,7 @@ Public Class ctlRapport
     End Sub
 
     Private Sub Lab_S_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Lab_S.MouseDown
+        If Not Me.Enabled Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             If RptS < CByte(9) Then
                 RptS = CByte(RptS + 1)
@@ -132,6 +134,7 @@ Public Class ctlRapport
     End Sub
 
     Private Sub Lab_T_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Lab_T.MouseDown
+        If Not Me.Enabled Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             If RptT < CByte(9) Then
                 RptT = CByte(RptT + 1)
