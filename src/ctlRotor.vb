@@ -317,6 +317,7 @@ Friend Class ctlRotor
                 ' Undoes the marker rotation so the pointer below is rotated from north, not from
                 ' the marker angle.
                 lcgraphics.RotateTransform(CSng(SliderWinkel * -1))
+                myBrush.Dispose()
             End If
 
             ' RotateTransform turns clockwise on screen, so heading 0 keeps the pointer tip (0,
@@ -330,6 +331,11 @@ Friend Class ctlRotor
         End If
 
         e.Graphics.DrawImageUnscaled(lcbitmap, 0, 0)
+        lcObjPen.Dispose()
+        LcFont.Dispose()
+        LcPen.Dispose()
+        LcBritsch.Dispose()
+        lcgraphics.Dispose()
         lcbitmap.Dispose()
     End Sub
 
@@ -472,7 +478,7 @@ Friend Class ctlRotor
         ElseIf Asc(e.KeyChar) = 27 Then  'Escape: Abbruch
             TBox_Direction.Visible = False
             Lab_Direction.Visible = True
-        ElseIf (Asc(e.KeyChar) < 48 Or Asc(e.KeyChar) > 57) Then '0-9
+        ElseIf (Asc(e.KeyChar) < 48 Or Asc(e.KeyChar) > 57) And Asc(e.KeyChar) <> 8 Then '0-9
             e.Handled = True
         End If
     End Sub
