@@ -3,6 +3,7 @@ Public Class ctlSelectProperty
     Public Event evTextChanged(ByVal Data As String)
 
     Private lcSelectChangeEnabled As Boolean
+    Private lcSelected As Boolean
 
     Public Sub New()
 
@@ -10,14 +11,16 @@ Public Class ctlSelectProperty
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
+        lcSelected = PBox_Selected.Visible
 
     End Sub
 
     Public Property Selected() As Boolean
         Get
-            Return PBox_Selected.Visible
+            Return lcSelected
         End Get
         Set(ByVal Value As Boolean)
+            lcSelected = Value
             PBox_Selected.Visible = Value
             PBox_Unselected.Visible = Not Value
         End Set
