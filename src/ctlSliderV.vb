@@ -132,6 +132,7 @@ Public Class ctlSliderV
 
     Private Sub ctlSliderV_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         SliderHeight = Me.Height - 2 * SliderStart
+        SliderValue = Value2Slider(Value)
         Me.Invalidate()
     End Sub
 
@@ -347,6 +348,8 @@ Public Class ctlSliderV
         Set(ByVal newMin As Integer)
             If Not MinValue = newMin Then
                 lcMinValue = newMin
+                If lcValue < lcMinValue Then lcValue = lcMinValue
+                SliderValue = Value2Slider(Value)
                 RaiseEvent ChangeDisplayValue((Value2DisplayValue(Value)))
                 Me.Invalidate()
             End If
@@ -360,6 +363,8 @@ Public Class ctlSliderV
         Set(ByVal newMax As Integer)
             If Not lcMaxValue = newMax Then
                 lcMaxValue = newMax
+                If lcValue > lcMaxValue Then lcValue = lcMaxValue
+                SliderValue = Value2Slider(Value)
                 RaiseEvent ChangeDisplayValue((Value2DisplayValue(Value)))
                 Me.Invalidate()
             End If
