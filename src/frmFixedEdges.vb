@@ -9,7 +9,7 @@ Public Class frmFixedEdges
     Private PrmArray(3) As ctlFixedEdgesPrm
     Private EventBlocker As Boolean
     Private FixedEdgesArea() As strucFixedEdges
-    Private DecimalSeparator As String = NumberFormatInfo.CurrentInfo.CurrencyDecimalSeparator
+    Private DecimalSeparator As String = NumberFormatInfo.CurrentInfo.NumberDecimalSeparator
     Private WithEvents Timer_Watchdog As New Timer() With {.Interval = 400}
 
 #Region " From oder To ControlsCode"
@@ -134,6 +134,7 @@ Public Class frmFixedEdges
     Private Function GetFrequAreaIndex(ByVal Data As UInt32) As Integer
         ' FrequenzA is scaled to the MHz units of the band list, e.g. 1420000 / 100000 = 14.2.
         Dim LineFreq As Single = Data / 100000.0F
+        If FixedEdgesArea Is Nothing Then Return -1
         For n As Integer = 0 To FixedEdgesArea.Count - 1
             ' Both band ends are inclusive. If bands overlap, the first matching one wins.
             If LineFreq >= FixedEdgesArea(n).LowFrequenz And LineFreq <= FixedEdgesArea(n).HighFrequenz Then
