@@ -132,9 +132,9 @@ Public Class frmLogExport
             .Filter = "File|*.adi"
             .AddExtension = True
             If oIniFile.GetInfoString("ADIF_Export", "Path", sPath) = True AndAlso IO.Directory.Exists(sPath) = True Then
-                ' Collapses a doubled separator when the stored path already ends in "\", as with
+                ' Adds a separator only when the stored path does not already end in "\", as with
                 ' a drive root.
-                .FileName = (sPath & "\" & frmLogbuch.BookName & "_" & frmMain.oClientInfo.MyUserCall & ".adi").Replace("\\", "\")
+                .FileName = IO.Path.Combine(sPath, frmLogbuch.BookName & "_" & frmMain.oClientInfo.MyUserCall & ".adi")
             End If
             If .ShowDialog = Windows.Forms.DialogResult.OK Then
                 oIniFile.SetInfoString("ADIF_Export", "Path", IO.Path.GetDirectoryName(.FileName))
@@ -170,9 +170,8 @@ Public Class frmLogExport
                 Dim oStringSplit As New clsStringSplit(Data, ";"c)
                 Dim tBegin As String = oStringSplit.GetStr(1)
                 Dim tEnde As String = oStringSplit.GetStr(2)
-                ' A count above 32767 fails in CShort. That exception is caught and shown in
-                ' oNetworkClient_ReceiveDataTCP.
-                Dim nRecords As Short = CShort(oStringSplit.GetInt(3))
+                ' Any exception here is caught and shown in oNetworkClient_ReceiveDataTCP.
+                Dim nRecords As Integer = CInt(oStringSplit.GetInt(3))
                 Dim sBegin As DateTime
                 Dim sEnde As DateTime
 
@@ -195,14 +194,14 @@ Public Class frmLogExport
                     ' The pickers are reset to the server's range only when field 0 is false.
                     ' Otherwise they keep whatever the user had selected.
                     If oStringSplit.GetBool(0) = False Then
-                        ' The range is widened back to the stored minimum and today before
+                        ' The range is widened back to the stored minimum and the latest allowed date before
                         ' assigning Value. Assigning a date outside the current MinDate to MaxDate
                         ' throws, and the new range may lie outside the old one. Narrowing comes
                         ' only after Value is set.
                         DateBegin.MinDate = CDate(DateBegin.Tag)
-                        DateBegin.MaxDate = Now
+                        DateBegin.MaxDate = DateTimePicker.MaximumDateTime
                         DateEnd.MinDate = CDate(DateEnd.Tag)
-                        DateEnd.MaxDate = Now
+                        DateEnd.MaxDate = DateTimePicker.MaximumDateTime
                         DateBegin.Value = sBegin
                         DateEnd.Value = sEnde
                         DateBegin.MinDate = sBegin
