@@ -66,7 +66,7 @@ Friend Class frmLogbuch
     End Structure
 
     Private Declare Function GetAsyncKeyState Lib "user32.dll" ( _
-            ByVal vKey As Long) As Long
+            ByVal vKey As Integer) As Short
     Private Declare Function GetForegroundWindow Lib "user32.dll" () As Integer
 
     Private Declare Function DwmIsCompositionEnabled Lib "dwmapi.dll" ( _
@@ -1895,6 +1895,7 @@ Friend Class frmLogbuch
             CosAlpha1 = ((Math.Cos(LongStation - LongCountry) * _
                 Math.Cos(LatiStation) * Math.Cos(LatiCountry)) + _
                 (Math.Sin(LatiStation) * Math.Sin(LatiCountry)))
+            CosAlpha1 = Math.Max(-1.0, Math.Min(1.0, CosAlpha1))
             ' The central angle comes from the spherical law of cosines, computed as
             ' atan(sin/|cos|) and mirrored to π − angle for a negative cosine, so it spans 0 to π.
             ' A cosine of exactly 0 gives an infinite ratio, and Atan returns π/2.
