@@ -640,7 +640,7 @@ Public Class frmScope
                             ' example: 50 * 1.593 = 79.65, which becomes 80.
                             Grau_8Bit = .Data(i) * 1.593
                         Else
-                            Grau_8Bit = 160
+                            Grau_8Bit = 255
                         End If
                         ' Below 128 the colour fades from blue to green: 0 gives B255 G0, and 100
                         ' gives G200 B55. From 128 upward red rises and green falls: 150 gives R46
@@ -723,10 +723,12 @@ Public Class frmScope
             If oCatInterface.ScopeHold Then
                 brush = New SolidBrush(Color.White)
                 grfx.FillRectangle(brush, 70, 3, lcRect.Width + (Offset * 2), lcRect.Height)
+                brush.Dispose()
                 grfx.DrawString(Text, fnt_Mode, Brushes.Black, 70 + Offset, 3)
             Else
                 brush = New SolidBrush(Color.Gray)
                 grfx.FillRectangle(brush, 70, 3, lcRect.Width + (Offset * 2), lcRect.Height)
+                brush.Dispose()
                 grfx.DrawString(Text, fnt_Mode, Brushes.DarkGray, 70 + Offset, 3)
             End If
 
@@ -735,6 +737,7 @@ Public Class frmScope
             brush = New SolidBrush(Color.MediumBlue)
             lcRect.Size = Size
             grfx.FillRectangle(brush, PB_ScopeHeadline.Size.Width - 175, 3, lcRect.Width + (Offset * 2), lcRect.Height)
+            brush.Dispose()
 
             If ScopeType = eScopeType.Center Then
                 grfx.DrawString(Text, fnt_Mode, Brushes.White, PB_ScopeHeadline.Size.Width - 175 + Offset, 3)
@@ -846,6 +849,7 @@ ScopeScaleing:
                 lcRect.Y = 2
                 grfx.FillRectangle(brush, lcRect)
                 grfx.DrawString(TextBitmap, fnt, Brushes.White, lcRect.X, lcRect.Y)
+                brush.Dispose()
 
                 If VFO < FrequLeft Then
                     grfx.DrawString("<<", fnt, Brushes.LightGreen, 0, 20)
@@ -872,6 +876,7 @@ ScopeScaleing:
                 lcRect.Y = 2
                 grfx.FillRectangle(brush, lcRect)
                 grfx.DrawString("-" + TextBitmap, fnt, Brushes.White, 0, 0)
+                brush.Dispose()
 
                 TextBitmap = "+" + TextBitmap
                 brush = New SolidBrush(PB_ScopeWave.BackColor)
@@ -880,6 +885,7 @@ ScopeScaleing:
                 lcRect.Y = 2
                 grfx.FillRectangle(brush, lcRect)
                 grfx.DrawString(TextBitmap, fnt, Brushes.White, PB_ScopeWave.Width - grfx.MeasureString(TextBitmap, fnt).Width, 0)
+                brush.Dispose()
 
             End If
 
