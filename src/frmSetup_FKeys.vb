@@ -430,6 +430,10 @@ Friend Class frmSetup_FKeys
                 lcRecorderMode = Value
                 ' Stoppt wiedergabe
                 oAudioOut.PlayStop()
+                ' Laufende Aufnahme schließen
+                If oAudioRecord.IsRecord Then
+                    oAudioRecord.Close()
+                End If
                 ' Alle Dateien löschen
                 ClearAllFilesInDir(TempDirInfo.FullName)
                 ' Zeichnet Buttons neu auf .. versch. Verzeichnisse 
@@ -547,6 +551,10 @@ Friend Class frmSetup_FKeys
         oCatInterface = Nothing
         oKeyCW = Nothing
         oLanguage = Nothing
+        ' Laufende Aufnahme schließen
+        If oAudioRecord.IsRecord Then
+            oAudioRecord.Close()
+        End If
         oAudioRecord = Nothing
     End Sub
 #End Region
