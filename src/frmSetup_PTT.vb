@@ -100,7 +100,7 @@ Friend Class frmSetup_PTT
       Lab_VOX_Delay.Text = (.VOX_Delay / 1000.0!).ToString("#0.0 sec")
 
       If .VOX_Pegel < TBar_VOX_Pegel.Minimum Then
-        .VOX_Pegel = TBar_VOX_Pegel.Maximum
+        .VOX_Pegel = TBar_VOX_Pegel.Minimum
       ElseIf oPTT.VOX_Pegel > TBar_VOX_Pegel.Maximum Then
         .VOX_Pegel = TBar_VOX_Pegel.Maximum
       End If
