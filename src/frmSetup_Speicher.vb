@@ -203,7 +203,7 @@ Friend Class frmSetup_Speicher
         Dim Data As clsMemory.strucMemory
         With Data
             .Release = True
-            .Name = TBox_Name.Text
+            .Name = TBox_Name.Text.Replace(":", String.Empty).Replace(";", String.Empty).Replace("|", String.Empty)
             .fVFO = String2Frequ(TBox_VFO.Text)
             .dfTx = FrequShiftString2Frequ(TBox_dfTx.Text)
             .Mode = oMemory.String2Mode(CBox_Mode.SelectedItem.ToString)
@@ -287,7 +287,11 @@ Friend Class frmSetup_Speicher
         If IsNumeric(ShiftStr) Then
             ' This is the reverse of FrequShift2String, so "-0.6" becomes -60000. Text that is not
             ' numeric gives 0, which means no shift.
-            Return CDbl(ShiftStr) * 100000
+            Try
+                Return CDbl(ShiftStr) * 100000
+            Catch ex As OverflowException
+                Return 0
+            End Try
         Else
             Return 0
         End If
