@@ -596,8 +596,8 @@ Partial Friend Class frmTransceiver
 
   Private Sub oClientInfo_NewMyMaxState(ByVal State As clsClientInfo.eClientState) Handles oClientInfo.NewMyMaxState
     SetRBtnEnable()
-    ' PTT availability here follows the maximum state, not the current one.
-    oPTT.Enable = State = clsClientInfo.eClientState.OP And oCatInterface.EnablePTT
+    ' PTT availability here follows the current state, not the maximum one.
+    oPTT.Enable = oClientInfo.MyState = clsClientInfo.eClientState.OP And oCatInterface.EnablePTT
   End Sub
 
   Private Sub oClientInfo_NewMyState(ByVal State As clsClientInfo.eClientState, ByVal OldState As clsClientInfo.eClientState) Handles oClientInfo.NewMyState
