@@ -159,8 +159,9 @@ Public Class frmUpdate
             Path = Me.Lab_DownloadPath.Text & "\TrxClient_Install.exe"
 
             Select Case clsUploadData.FileBufferCheckAndWriteFile(Path)
-                Case clsUploadData.enFileState.NoData
-                Case clsUploadData.enFileState.FileWritewError
+                Case clsUploadData.enFileState.NoData, clsUploadData.enFileState.FileWritewError
+                    MsgBox(oLanguage.GetString("Fehler bei Download !"), MsgBoxStyle.Critical)
+                    Btn_Download.Enabled = True
                 Case clsUploadData.enFileState.OK
                     If CBox_InstallStart.Checked = True Then
                         Process.Start(Path, "/DIR=" & Chr(34) & System.IO.Path.GetDirectoryName(Application.ExecutablePath) & Chr(34))
