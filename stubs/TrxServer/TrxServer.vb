@@ -53,7 +53,7 @@
 '   (frmMain should open frmPassword), 12 first login of this call since server start, 0 other logins.
 '   After a good login: LoginResult, ClientInfo2Client (State 32 SWL_Passive) to all,
 '   ChangeMaximalPossibleState, RxDataTele.
-' - Login &H05 (sent by frmTransceiver.5): `"1;UserCall;<state>;;<DelayMode>"`. State 32, or the
+' - Login &H05 (sent by frmTransceiver.UsersAndMessages): `"1;UserCall;<state>;;<DelayMode>"`. State 32, or the
 '   user's MaxPossibleState when no other client holds OP/SWL_Active/SysAdmin; otherwise the server
 '   answers LoginResult &H2C "5" (OperatorIsRunning) and the state stays. Reply: ClientInfo2Client to all.
 ' - LogoutTrigger &H03 (empty): log out; State = Logout (2), UserCall "" -> ClientInfo2Client to all.
@@ -90,7 +90,7 @@
 '   25 Clarifier (bool)  26 ClarOffset (Int16, Hz, -1000..1000; the panel shows +-1.00 kHz)
 '   27 ATT (Byte, dB; 0 = off)  28 IPO (Byte, index into IPO_Values; 0 = off)
 '   29 Split (bool)  30 Tuner (Byte: 0 off, 1 on, 2 tuning)  31 HiSWR (bool)  32 OVF (bool)
-'   33 RoofingFilter (Byte code as frmTransceiver.6 RoofingFilterInfo)
+'   33 RoofingFilter (Byte code as frmTransceiver.StationEvents RoofingFilterInfo)
 '   34 WithDSP (UShort, IF width in Hz)  35 Narrow (bool)  36 EnablePTT (bool: this client may key)
 '   37 CTCSS (UShort, 0.1 Hz, 0 = off)
 '   38 AntSelect (Byte: bits 4-5 connector index, bit 3 set, bits 0-2 antenna index in the
