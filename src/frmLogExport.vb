@@ -113,12 +113,12 @@ Public Class frmLogExport
     '----------------------------------------------------------------------------
     Private Sub RequestExportInfo(ByVal WithoutQslSent As Boolean, ByVal WithDate As Boolean)
         If WithDate = False Then
-            oNetworkClient.SendDataTCP(25, CInt(WithoutQslSent And &H1).ToString)
+            oNetworkClient.SendDataTCP(eTeleDef.RequLogExportInfo, CInt(WithoutQslSent And &H1).ToString)
         Else
             ' The upper bound sent is midnight after the chosen end day, so the whole end day is
             ' covered. For example, an end of day N at 14:30 becomes day N+1 at 00:00. The lower
             ' bound is midnight of the begin day. Both are OLE Automation dates sent as hex text.
-            oNetworkClient.SendDataTCP(25, CInt(WithoutQslSent And &H1).ToString, DoubleToHexString(DateBegin.Value.Subtract(DateBegin.Value.TimeOfDay).ToOADate), DoubleToHexString(DateEnd.Value.Subtract(DateEnd.Value.TimeOfDay).AddDays(1).ToOADate))
+            oNetworkClient.SendDataTCP(eTeleDef.RequLogExportInfo, CInt(WithoutQslSent And &H1).ToString, DoubleToHexString(DateBegin.Value.Subtract(DateBegin.Value.TimeOfDay).ToOADate), DoubleToHexString(DateEnd.Value.Subtract(DateEnd.Value.TimeOfDay).AddDays(1).ToOADate))
         End If
     End Sub
 #Region "TCP Kommunikation"
@@ -141,7 +141,7 @@ Public Class frmLogExport
                 ' The same range rule applies here as in RequestExportInfo. The two flags go out
                 ' as "1" or "0" because True And &H1 gives 1, not the -1 that CInt(True) alone
                 ' would give.
-                oNetworkClient.SendDataTCP(26, CInt(RBtn_QsoWithoutQslSent.Checked And &H1).ToString, CInt(CBox_SetQslSent.Checked And &H1).ToString, DoubleToHexString(DateBegin.Value.Subtract(DateBegin.Value.TimeOfDay).ToOADate), DoubleToHexString(DateEnd.Value.Subtract(DateEnd.Value.TimeOfDay).AddDays(1).ToOADate))
+                oNetworkClient.SendDataTCP(eTeleDef.CreateLogExportData, CInt(RBtn_QsoWithoutQslSent.Checked And &H1).ToString, CInt(CBox_SetQslSent.Checked And &H1).ToString, DoubleToHexString(DateBegin.Value.Subtract(DateBegin.Value.TimeOfDay).ToOADate), DoubleToHexString(DateEnd.Value.Subtract(DateEnd.Value.TimeOfDay).AddDays(1).ToOADate))
                 BtnStart.Enabled = False
                 BtnAbort.Enabled = True
             End If
@@ -166,7 +166,7 @@ Public Class frmLogExport
     End Sub
     Private Sub ReceiveDataTCP_Worker(ByVal Command As Byte, ByVal Data As String)
         Select Case Command
-            Case 56
+            Case eTeleDef.LogExportInfo
                 Dim oStringSplit As New clsStringSplit(Data, ";"c)
                 Dim tBegin As String = oStringSplit.GetStr(1)
                 Dim tEnde As String = oStringSplit.GetStr(2)
@@ -210,7 +210,7 @@ Public Class frmLogExport
                         DateEnd.MaxDate = sEnde
                     End If
                 End If
-            Case 57
+            Case eTeleDef.LogExportDataReady
                 ' A count of zero sends no request and only restores the buttons.
                 NumberOfExportData = CInt(Data)
                 If NumberOfExportData > 0 Then
@@ -224,13 +224,13 @@ Public Class frmLogExport
                     bFlagAbort = False
                     ' Records are fetched one at a time by 1-based number. Each reply 58 triggers
                     ' the next request, so only one request is ever outstanding.
-                    oNetworkClient.SendDataTCP(27, CounterExportData.ToString)
+                    oNetworkClient.SendDataTCP(eTeleDef.RequLogExportData, CounterExportData.ToString)
                 Else
                     BtnStart.Enabled = True
                     BtnAbort.Enabled = False
                 End If
 
-            Case 58
+            Case eTeleDef.LogExportData
                 ' Abort takes effect only when the next record arrives. Everything collected so
                 ' far is dropped and no further request is sent.
                 If bFlagAbort = False Then
@@ -240,7 +240,7 @@ Public Class frmLogExport
                     arExportData.Add(Data)
                     If CounterExportData < NumberOfExportData Then
                         CounterExportData += 1
-                        oNetworkClient.SendDataTCP(27, CounterExportData.ToString)
+                        oNetworkClient.SendDataTCP(eTeleDef.RequLogExportData, CounterExportData.ToString)
                     Else
                         ' The file is written on the next Tick, one Interval after the last
                         ' record, and not inside this receive handler.

@@ -308,7 +308,7 @@ Friend Class frmLogbuch
         bInitializeFlag = False
 
         ' Command 20 is sent again by oClientInfo_NewMyState after a reconnect.
-        If (oNetworkClient.IsConnected()) Then oNetworkClient.SendDataTCP(20)
+        If (oNetworkClient.IsConnected()) Then oNetworkClient.SendDataTCP(eTeleDef.DB_AccessStateRequest)
     End Sub
 
     Friend ReadOnly Property BookName() As String
@@ -646,7 +646,7 @@ Friend Class frmLogbuch
         ' When a prefix is entered the lookup uses it (see TBox_CallPraefix_TextChanged), so only
         ' a call without a prefix is sent from here.
         If TBox_CallPraefix.Text = "" Then
-            oNetworkClient.SendDataTCP(21, TBox_Call.Text)
+            oNetworkClient.SendDataTCP(eTeleDef.WrkdCall, TBox_Call.Text)
         End If
     End Sub
 
@@ -678,7 +678,7 @@ Friend Class frmLogbuch
                 ' name, QTH and comment inputs reject ";". The time is UTC packed by
                 ' DoubleToHexString, and CInt gives "-1" for a checked box and "0" for an
                 ' unchecked one.
-                oNetworkClient.SendDataTCP(15,
+                oNetworkClient.SendDataTCP(eTeleDef.LoggingData,
                                             oClientInfo.MyUserCall,
                                             DoubleToHexString(.DateTime.ToUniversalTime.ToOADate),
                                   TBox_CallPraefix.Text.Trim + ";" + TBox_Call.Text.Trim + ";" + TBox_CallSuffix.Text.Trim,
@@ -717,7 +717,7 @@ Friend Class frmLogbuch
         Dim oStringSplit As clsStringSplit
 
         Select Case Command
-            Case 47
+            Case eTeleDef.LoggingFinished
                 ' Clears the entry fields and QSL boxes, and re-enables Btn_Log only for an OP.
                 TBox_CallPraefix.Text = ""
                 Lab_Slash1.Visible = False
@@ -739,10 +739,10 @@ Friend Class frmLogbuch
                     End If
                 End If
 
-            Case 46
+            Case eTeleDef.CountryResult
                 Lab_Country.Text = Data
 
-            Case 49
+            Case eTeleDef.NumberOfViewRecords
                 ' A non-numeric count throws here, and oNetworkClient_ReceiveDataTCP catches it.
                 NumberOfCursorRecords = CInt(Data)
                 'Abfrage der Anzahl der Sätze
@@ -762,7 +762,7 @@ Friend Class frmLogbuch
             ' 1-based position and field 1 the total. Position 1 resets the buffer, and the list
             ' is rebuilt only when position equals total: with 3 records, the first two are
             ' buffered and the third triggers the rebuild.
-            Case 48
+            Case eTeleDef.LogData
                 'Rückmeldung der QSO-Liste
                 oSubItem = New ListViewItem.ListViewSubItem
                 oStringSplit = New clsStringSplit(Data, ";"c)
@@ -1003,7 +1003,7 @@ Friend Class frmLogbuch
                 ' The buffer is emptied after the rebuild, so the next list always starts fresh.
                 QsoRecordList.Clear()
 
-            Case 50
+            Case eTeleDef.DB_AccessState
                 DB_Access = Data
                 ' The list opens only when MyState shares a bit with 56 (&H38) and the server
                 ' reported "DB_Ready". Any other reply locks the form.
@@ -1016,33 +1016,33 @@ Friend Class frmLogbuch
                     MenueEnabled(False)
                 End If
 
-            Case 54 'Fehler Überschreiben Feld
+            Case eTeleDef.UpdateLogDataFinish 'Fehler Überschreiben Feld
                 If Not IsNothing(LvSubItemEdit) Then
                     LvSubItemEdit.BackColor = Color.White
                     LvSubItemEdit = Nothing
                 End If
 
-            Case 55 'Fehler Löschen Feld
+            Case eTeleDef.UpdateLogCallFinish 'Fehler Löschen Feld
                 If Not IsNothing(LvSubItemEdit) Then
                     LvSubItemEdit.BackColor = Color.White
                     LvSubItemEdit = Nothing
                 End If
 
-            Case 65 'TimerLogbuch
+            Case eTeleDef.LogDataDeleteFinish 'TimerLogbuch
                 ' Re-enables the scroll bar that a delete request disabled.
                 VS_Log.Enabled = True
                 If (LV_Logs.Items.Count > 1) Then
                     With VS_Log
                         If (.Visible = False) Then
                             ' Without a scroll bar, the view starts at record 1.
-                            oNetworkClient.SendDataTCP(19, 1, LV_Logs.VisibleLines.ToString)
+                            oNetworkClient.SendDataTCP(eTeleDef.LogSliderChanged, 1, LV_Logs.VisibleLines.ToString)
                         Else
                             ' The page at the scroll position is requested only while a full page
                             ' fits below it. With Maximum 100 and 20 lines, values up to 80 are
                             ' requested directly; at 85 the value drops to 84, and
                             ' VS_Log_ValueChanged sends that request.
                             If .Value <= (.Maximum - NumberOfLvLines) Then
-                                oNetworkClient.SendDataTCP(19, .Value.ToString, LV_Logs.VisibleLines.ToString)
+                                oNetworkClient.SendDataTCP(eTeleDef.LogSliderChanged, .Value.ToString, LV_Logs.VisibleLines.ToString)
                             Else
                                 .Value -= 1
                             End If
@@ -1133,7 +1133,7 @@ Friend Class frmLogbuch
             ' Tag is True only while code resets the value, and bInitializeFlag blocks requests
             ' during startup.
             If Not .Tag And Not bInitializeFlag Then
-                oNetworkClient.SendDataTCP(19, .Value.ToString, LV_Logs.VisibleLines.ToString)
+                oNetworkClient.SendDataTCP(eTeleDef.LogSliderChanged, .Value.ToString, LV_Logs.VisibleLines.ToString)
             End If
         End With
     End Sub
@@ -1143,9 +1143,9 @@ Friend Class frmLogbuch
     Private Sub SentLogViewStatus(ByVal ModeSelect As Integer)
         ' For list type 4, the call goes out with command 21 before view request 18.
         If (lcQsoType = 4) Then
-            oNetworkClient.SendDataTCP(21, TBox_Call.Text)
+            oNetworkClient.SendDataTCP(eTeleDef.WrkdCall, TBox_Call.Text)
         End If
-        oNetworkClient.SendDataTCP(18, ModeSelect.ToString, LV_Logs.VisibleLines.ToString)
+        oNetworkClient.SendDataTCP(eTeleDef.LogViewStatus, ModeSelect.ToString, LV_Logs.VisibleLines.ToString)
     End Sub
 #End Region
 
@@ -1197,7 +1197,7 @@ Friend Class frmLogbuch
                 If (GetAsyncKeyState(VK_LBUTTON) And &H8000) = 0 Then
                     TimerResize.Enabled = False
                     NumberOfLvLines = LV_Logs.VisibleLines
-                    oNetworkClient.SendDataTCP(19, VS_Log.Value.ToString, LV_Logs.VisibleLines.ToString)
+                    oNetworkClient.SendDataTCP(eTeleDef.LogSliderChanged, VS_Log.Value.ToString, LV_Logs.VisibleLines.ToString)
                 End If
             End If
         End If
@@ -1221,7 +1221,7 @@ Friend Class frmLogbuch
             And CBool(State And 56)) Then
             ' On return from Connect or Logout into a state sharing a bit with 56, command 20 is
             ' sent as at startup.
-            If (oNetworkClient.IsConnected()) Then oNetworkClient.SendDataTCP(20)
+            If (oNetworkClient.IsConnected()) Then oNetworkClient.SendDataTCP(eTeleDef.DB_AccessStateRequest)
             If bMenueEnabled Then LabHeadline_Call.Text = SetHeadLineText()
         End If
         Btn_Log.Enabled = (bMenueEnabled And (State = clsClientInfo.eClientState.OP))
@@ -1320,9 +1320,9 @@ Friend Class frmLogbuch
         Lab_Slash1.Visible = (TBox_CallPraefix.Text <> String.Empty)
         ' With a prefix the lookup is by prefix; with none, it falls back to the main call.
         If TBox_CallPraefix.Text = "" Then
-            oNetworkClient.SendDataTCP(21, TBox_Call.Text)
+            oNetworkClient.SendDataTCP(eTeleDef.WrkdCall, TBox_Call.Text)
         Else
-            oNetworkClient.SendDataTCP(21, TBox_CallPraefix.Text)
+            oNetworkClient.SendDataTCP(eTeleDef.WrkdCall, TBox_CallPraefix.Text)
         End If
     End Sub
 
@@ -1488,7 +1488,7 @@ Friend Class frmLogbuch
         If MsgBox(oLanguage.GetString("MessageDelete"), MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
             oItem = CType(ContextMenuStrip.Tag, ListViewItem)
 
-            oNetworkClient.SendDataTCP(32, CType(oItem.Tag, strucItemProperty).RecordIdentDB)
+            oNetworkClient.SendDataTCP(eTeleDef.LogDataDelete, CType(oItem.Tag, strucItemProperty).RecordIdentDB)
             With oItem
                 ' The row is recoloured and deselected but stays in the list until the next
                 ' rebuild.
@@ -1530,7 +1530,7 @@ Friend Class frmLogbuch
                     ' written back here, or the next edit of this cell would start from the old
                     ' call.
                     LvSubItemEdit.Tag = SubItemProperty
-                    oNetworkClient.SendDataTCP(24, SubItemProperty.RecordIdentDB, UserCall, Praefix, Suffix)
+                    oNetworkClient.SendDataTCP(eTeleDef.LogCallChanged, SubItemProperty.RecordIdentDB, UserCall, Praefix, Suffix)
                 Else
                     LvSubItemEdit.BackColor = Color.White
                     LvSubItemEdit = Nothing
@@ -1601,7 +1601,7 @@ Friend Class frmLogbuch
 
                     ' The enum member name, such as "QTH" or "Locator", goes out as the field
                     ' identifier. The value is the cell text after the locator check.
-                    oNetworkClient.SendDataTCP(23, SubItemProperty.RecordIdentDB, SubItemProperty.FieldType.ToString, LvSubItemEdit.Text)
+                    oNetworkClient.SendDataTCP(eTeleDef.LogDataChanged, SubItemProperty.RecordIdentDB, SubItemProperty.FieldType.ToString, LvSubItemEdit.Text)
                 Else
                     LvSubItemEdit.BackColor = Color.White
                     LvSubItemEdit = Nothing
@@ -1645,7 +1645,7 @@ Friend Class frmLogbuch
                     SubItemProperty = CType(LvSubItemEdit.Tag, strucSubItemProperty)
                     ' CShort of a Boolean is -1 for checked and 0 for unchecked, so "-1" or "0" is
                     ' sent.
-                    oNetworkClient.SendDataTCP(23, SubItemProperty.RecordIdentDB, SubItemProperty.FieldType.ToString, CShort(CBoxOverlay.Checked).ToString)
+                    oNetworkClient.SendDataTCP(eTeleDef.LogDataChanged, SubItemProperty.RecordIdentDB, SubItemProperty.FieldType.ToString, CShort(CBoxOverlay.Checked).ToString)
                 Else
                     LvSubItemEdit.BackColor = Color.White
                     LvSubItemEdit = Nothing
@@ -1685,7 +1685,7 @@ Friend Class frmLogbuch
                     If LvSubItemEdit.Text <> .Text Then
                         LvSubItemEdit.Text = .Text
                         ' The picked date is sent as its OLE date in hex, without UTC conversion.
-                        oNetworkClient.SendDataTCP(23, SubItemProperty.RecordIdentDB, SubItemProperty.FieldType.ToString, DoubleToHexString(.Value.ToOADate))
+                        oNetworkClient.SendDataTCP(eTeleDef.LogDataChanged, SubItemProperty.RecordIdentDB, SubItemProperty.FieldType.ToString, DoubleToHexString(.Value.ToOADate))
                     Else
                         LvSubItemEdit.BackColor = Color.White
                         LvSubItemEdit = Nothing
@@ -1693,7 +1693,7 @@ Friend Class frmLogbuch
                 Else
                     ' "DELETE" is sent in place of a hex value and the cell is emptied.
                     LvSubItemEdit.Text = String.Empty
-                    oNetworkClient.SendDataTCP(23, SubItemProperty.RecordIdentDB, SubItemProperty.FieldType.ToString, "DELETE")
+                    oNetworkClient.SendDataTCP(eTeleDef.LogDataChanged, SubItemProperty.RecordIdentDB, SubItemProperty.FieldType.ToString, "DELETE")
                 End If
                 .Enabled = False
                 .Visible = False
@@ -1991,7 +1991,7 @@ Friend Class frmLogbuch
     ''' ReadLastLogbookName reads it back.
     ''' </summary>
     Private Function SetLogbookName(ByVal Name As String) As Boolean
-        oNetworkClient.SendDataTCP(67, Name)
+        oNetworkClient.SendDataTCP(eTeleDef.SetLogBook, Name)
         Return oStationList.SetLogbookForIpAddress(Name, oNetworkClient.RemoteIP)
     End Function
 #End Region
@@ -1999,7 +1999,7 @@ Friend Class frmLogbuch
     Private Sub frmLogbuch_FormClosing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.FormClosing
         ' In list type 4, sending an empty call stops the call lookup.
         If (lcQsoType = 4) Then 'Stopp letztes LogbuchCall Request
-            oNetworkClient.SendDataTCP(21, String.Empty)
+            oNetworkClient.SendDataTCP(eTeleDef.WrkdCall, String.Empty)
         End If
         oIniFile.SetInfoString(Me.Name, "PositionX", Location.X.ToString)
         oIniFile.SetInfoString(Me.Name, "PositionY", Location.Y.ToString)

@@ -41,7 +41,7 @@ Public Class frmMessageDialog
             ' Empty or whitespace-only input is not sent or recorded, but the box is still cleared
             ' below.
             If sMessage.Length > 0 Then
-                oNetworkClient.SendDataTCP(70, DestinationID.ToString, sMessage)
+                oNetworkClient.SendDataTCP(eTeleDef.ChatMessage, DestinationID.ToString, sMessage)
                 WriteMessage2Box(Me.Tag, sMessage)
             End If
 

@@ -63,7 +63,7 @@ Public Class frmPassword
         Lab_ErrorMessage.Text = String.Empty
 
         With oCrypt
-            oNetworkClient.SendDataTCP(6, .EnCrypt2String(TBox_OldPwd.Text), .EnCrypt2String(TBox_NewPwd.Text), .EnCrypt2String(TBox_RetypeNewPwd.Text))
+            oNetworkClient.SendDataTCP(eTeleDef.ChangePwd, .EnCrypt2String(TBox_OldPwd.Text), .EnCrypt2String(TBox_NewPwd.Text), .EnCrypt2String(TBox_RetypeNewPwd.Text))
         End With
 
     End Sub
@@ -108,7 +108,7 @@ Public Class frmPassword
 
         Dim Answer As String = String.Empty
 
-        If Command = 45 Then
+        If Command = eTeleDef.ChangePwdResult Then
 
             'PwdChangeAnswer
 

@@ -220,7 +220,7 @@ Friend Class frmSetup_Speicher
             ViewDataChange(MemoryID, Data)
             ' The payload is "Release:Name:fVFO:dfTx:Mode:CTCSS", which is why names may not
             ' contain a colon. CByte(True) is 255, so "And 1" turns it into "1".
-            oNetworkClient.SendDataTCP(73, MemoryID.ToString, (CByte(Data.Release) And 1).ToString & ":" & Data.Name & ":" & Data.fVFO.ToString & ":" & Data.dfTx.ToString & ":" & CByte(Data.Mode).ToString & ":" & Data.CTCSS.ToString)
+            oNetworkClient.SendDataTCP(eTeleDef.MemoryChange, MemoryID.ToString, (CByte(Data.Release) And 1).ToString & ":" & Data.Name & ":" & Data.fVFO.ToString & ":" & Data.dfTx.ToString & ":" & CByte(Data.Mode).ToString & ":" & Data.CTCSS.ToString)
         End If
 
         Btn_Save.Enabled = False
@@ -249,7 +249,7 @@ Friend Class frmSetup_Speicher
         If oMemory.SetData(MemoryID, Data) Then
             ViewDataChange(MemoryID, Data)
             ' Clearing sends only the memory index, with no data part.
-            oNetworkClient.SendDataTCP(74, MemoryID.ToString)
+            oNetworkClient.SendDataTCP(eTeleDef.MemoryRemove, MemoryID.ToString)
         End If
 
         Btn_Save.Enabled = False

@@ -206,7 +206,7 @@ Partial Friend Class frmTransceiver
 
     Private Sub ButtonDown(ByVal KeyCode As UInt32)
         ' Command 8 carries the control's key code as decimal text.
-        Me.oNetworkClient.SendDataTCP(8, KeyCode.ToString)
+        Me.oNetworkClient.SendDataTCP(eTeleDef.KeyPressed, KeyCode.ToString)
     End Sub
 
     Private Sub ButtonUp(ByVal KeyCode As UInt32)
@@ -217,9 +217,9 @@ Partial Friend Class frmTransceiver
         ' Shortcut keys send plain key code 8 normally and code 75 while memory mode is on. The
         ' same button therefore acts on memory slots in that mode.
         If (Not Me.oMemory.State) Then
-            Me.oNetworkClient.SendDataTCP(8, KeyCode.ToString)
+            Me.oNetworkClient.SendDataTCP(eTeleDef.KeyPressed, KeyCode.ToString)
         Else
-            Me.oNetworkClient.SendDataTCP(75, KeyCode.ToString)
+            Me.oNetworkClient.SendDataTCP(eTeleDef.MemoryActivated, KeyCode.ToString)
         End If
     End Sub
 
@@ -260,13 +260,13 @@ Partial Friend Class frmTransceiver
         ' nothing.
         If (Me.Timer_KeyTuner.Enabled) Then
             Me.Timer_KeyTuner.Stop()
-            Me.oNetworkClient.SendDataTCP(8, CULng(1).ToString)
+            Me.oNetworkClient.SendDataTCP(eTeleDef.KeyPressed, CULng(1).ToString)
         End If
     End Sub
 
     Private Sub Timer_KeyTuner_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer_KeyTuner.Tick
         Me.Timer_KeyTuner.Stop()
-        Me.oNetworkClient.SendDataTCP(8, CULng(2).ToString)
+        Me.oNetworkClient.SendDataTCP(eTeleDef.KeyPressed, CULng(2).ToString)
     End Sub
 
     Private Sub Cmd_PTT_ButtonDown(ByVal KeyCode As UInt32) Handles Cmd_PTT.ButtonDown

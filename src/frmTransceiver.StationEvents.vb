@@ -411,10 +411,10 @@ Partial Friend Class frmTransceiver
             If Target = 0 Then
                 ' VFO A changes go out as command 7 and VFO B changes as 39, with the frequency as
                 ' a decimal string. Only OP and SWL_Active may send.
-                oNetworkClient.SendDataTCP(7, Value.ToString)
+                oNetworkClient.SendDataTCP(eTeleDef.VFO_A_Increment, Value.ToString)
 
             ElseIf Target = 1 Then
-                oNetworkClient.SendDataTCP(39, Value.ToString)
+                oNetworkClient.SendDataTCP(eTeleDef.VFO_Wheel_Increment, Value.ToString)
             End If
         End If
 
@@ -859,14 +859,14 @@ Partial Friend Class frmTransceiver
         If State Then
 
             If Cmd = ctlRotor.enBtnCmd.CmdLeft Then
-                oNetworkClient.SendDataTCP(17, Number.ToString(), "0", "0")
+                oNetworkClient.SendDataTCP(eTeleDef.RotorCommand, Number.ToString(), "0", "0")
             ElseIf Cmd = ctlRotor.enBtnCmd.CmdRight Then
-                oNetworkClient.SendDataTCP(17, Number.ToString(), "1", "0")
+                oNetworkClient.SendDataTCP(eTeleDef.RotorCommand, Number.ToString(), "1", "0")
             End If
 
         Else
             ' Releasing any rotor button sends the stop code "3", whichever direction was pressed.
-            oNetworkClient.SendDataTCP(17, Number.ToString(), "3", "0")
+            oNetworkClient.SendDataTCP(eTeleDef.RotorCommand, Number.ToString(), "3", "0")
         End If
 
     End Sub
@@ -874,7 +874,7 @@ Partial Friend Class frmTransceiver
     Private Sub ctlRotor_evSetValue(ByVal Number As Integer, ByVal Data As UInt16) Handles ctlRotor.evSetValue
         ' Subcommand "2" carries the target value, and the other rotor commands send "0" in that
         ' slot.
-        oNetworkClient.SendDataTCP(17, Number.ToString(), "2", Data.ToString())
+        oNetworkClient.SendDataTCP(eTeleDef.RotorCommand, Number.ToString(), "2", Data.ToString())
     End Sub
 
     Private Sub oVFO_Wheel_evWheelIncrement(ByVal Increment As Integer) Handles oVFO_Wheel.evWheelIncrement

@@ -286,7 +286,7 @@ Partial Friend Class frmTransceiver
           MyMode = clsClientInfo.eClientState.SWL_Passive
       End Select
       '--- Moduswechel persönlich senden -----------------------
-      Me.oNetworkClient.SendDataTCP(5, 1.ToString, oClientInfo.MyUserCall, CInt(MyMode).ToString, String.Empty, CInt(oAudioOut.DelayMode).ToString)
+      Me.oNetworkClient.SendDataTCP(eTeleDef.Login, 1.ToString, oClientInfo.MyUserCall, CInt(MyMode).ToString, String.Empty, CInt(oAudioOut.DelayMode).ToString)
     End If
   End Sub
 
@@ -301,7 +301,7 @@ Partial Friend Class frmTransceiver
       MyState = clsClientInfo.eClientState.SWL_Passive
     End If
     '--- Moduswechel persönlich senden -----------------------
-    Me.oNetworkClient.SendDataTCP(5, 1.ToString, oClientInfo.MyUserCall, CInt(MyState).ToString, String.Empty, CInt(oAudioOut.DelayMode).ToString)
+    Me.oNetworkClient.SendDataTCP(eTeleDef.Login, 1.ToString, oClientInfo.MyUserCall, CInt(MyState).ToString, String.Empty, CInt(oAudioOut.DelayMode).ToString)
   End Sub
 
   Private Sub SetRbtnState(ByVal State As clsClientInfo.eClientState)
@@ -368,11 +368,11 @@ Partial Friend Class frmTransceiver
   End Sub
 
   Private Sub AntSelect_evAnschlussRequest(ByVal Anschluss As Byte) Handles ctlAntSelect.evAnschlussRequest
-    Me.oNetworkClient.SendDataTCP(69, Anschluss.ToString)
+    Me.oNetworkClient.SendDataTCP(eTeleDef.SetAnschlussRequest, Anschluss.ToString)
   End Sub
 
   Private Sub AntSelect_evAntenneRequest(ByVal AntRequest As Byte) Handles ctlAntSelect.evAntenneRequest
-    Me.oNetworkClient.SendDataTCP(31, AntRequest.ToString)
+    Me.oNetworkClient.SendDataTCP(eTeleDef.SetAntRequest, AntRequest.ToString)
   End Sub
 
   Private Sub MemoryDataSent(ByVal Data As clsMemory.strucMemory)
@@ -413,7 +413,7 @@ Partial Friend Class frmTransceiver
 
   Private Sub ReceiveDataTCP_Worker(ByVal Command As Byte, ByVal Data As String)
     Select Case Command
-      Case 44
+      Case eTeleDef.LoginResult
         ' Converts the text to the enum numerically. Text that is not a number throws, and the
         ' exception is shown by the handler in oNetworkClient_ReceiveDataTCP.
         Select Case CType(Data, eLoginResult)
@@ -423,7 +423,7 @@ Partial Friend Class frmTransceiver
             Me.oMessageStorage.Clear()
         End Select
 
-      Case 70
+      Case eTeleDef.ChatMessage
         ' The data is "ID;text". ID -1 means the message comes from the first station; an unknown
         ' ID drops the message.
         Dim Buffer As New clsStringSplit(Data, ";"c)

@@ -374,7 +374,7 @@ Public Class ServerTests
         If Ui(Function() Main.oClientInfo.MyState = clsClientInfo.eClientState.OP) Then Exit Sub
         If Ui(Function() Main.oClientInfo.MyState <> clsClientInfo.eClientState.SWL_Passive) Then Ui(Sub() SendLogin(Main.oNetworkClient, "DL1TST", "1234"))
         Assert.True(WaitFor(Function() Main.oClientInfo.MyState = clsClientInfo.eClientState.SWL_Passive AndAlso Main.oClientInfo.MyMaxState = clsClientInfo.eClientState.OP), "login failed: " & Server.Log)
-        Ui(Sub() Main.oNetworkClient.SendDataTCP(5, 1.ToString, Main.oClientInfo.MyUserCall, CInt(Main.oClientInfo.MyMaxState).ToString, String.Empty, CInt(Main.oAudioOut.DelayMode).ToString))
+        Ui(Sub() Main.oNetworkClient.SendDataTCP(eTeleDef.Login, 1.ToString, Main.oClientInfo.MyUserCall, CInt(Main.oClientInfo.MyMaxState).ToString, String.Empty, CInt(Main.oAudioOut.DelayMode).ToString))
         Assert.True(WaitFor(Function() Main.oClientInfo.MyState = clsClientInfo.eClientState.OP AndAlso Main.oCatInterface.EnablePTT), "not operator: " & Server.Log)
     End Sub
 
