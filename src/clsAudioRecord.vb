@@ -68,7 +68,7 @@ Friend Class clsAudioRecord
         ByRef CwData() As Byte) As Boolean
         ' $B??(BCW$B$N%G!<%?$rFsL\0J9_$N%3%l%/%-%s%0$K#RKY2U=q$-9~$`(B
         SyncLock SyncObject.SyncRoot
-            CwRecordBuffer.Add(CType(CwData, Byte()))
+            CwRecordBuffer.Add(CwData)
         End SyncLock
         ' The CW block is buffered before the recording check, under the lock.
         Return (PutData(Data))

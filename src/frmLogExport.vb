@@ -171,7 +171,7 @@ Public Class frmLogExport
                 Dim tBegin As String = oStringSplit.GetStr(1)
                 Dim tEnde As String = oStringSplit.GetStr(2)
                 ' Any exception here is caught and shown in oNetworkClient_ReceiveDataTCP.
-                Dim nRecords As Integer = CInt(oStringSplit.GetInt(3))
+                Dim nRecords As Integer = oStringSplit.GetInt(3)
                 Dim sBegin As DateTime
                 Dim sEnde As DateTime
 
