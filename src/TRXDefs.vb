@@ -81,8 +81,8 @@ Public Class clsClientInfo
         SyncLock htClientInfo.SyncRoot
             Dim ClientData As sClientInfo = CType(htClientInfo.Item(Key), sClientInfo)
             ClientData.ConnectCheckTime = Time
-            ' sClientInfo is a value type, so the changed copy must be written back. For a missing key
-            ' this adds a default entry that has only ConnectCheckTime set.
+            ' sClientInfo is a value type, so the changed copy must be written back. For a missing
+            ' key this adds a default entry that has only ConnectCheckTime set.
             htClientInfo(Key) = ClientData
         End SyncLock
     End Sub

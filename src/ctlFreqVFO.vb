@@ -253,8 +253,8 @@ Public Class ctlFreqVFO
 
     ''' <summary>
     ''' WParam carries the signed wheel delta in its high word. Shifting the low 32 bits to the top
-    ''' and then right by 48 extracts it with its sign: one notch forward gives &amp;H00780000, which becomes 120,
-    ''' and 120 / 120.0 is one step.
+    ''' and then right by 48 extracts it with its sign: one notch forward gives &amp;H00780000,
+    ''' which becomes 120, and 120 / 120.0 is one step.
     ''' </summary>
     Protected Overloads Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         If (m.Msg = WM_MOUSEWHEEL) Then

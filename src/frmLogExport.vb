@@ -194,10 +194,10 @@ Public Class frmLogExport
                     ' The pickers are reset to the server's range only when field 0 is false.
                     ' Otherwise they keep whatever the user had selected.
                     If oStringSplit.GetBool(0) = False Then
-                        ' The range is widened back to the stored minimum and the latest allowed date before
-                        ' assigning Value. Assigning a date outside the current MinDate to MaxDate
-                        ' throws, and the new range may lie outside the old one. Narrowing comes
-                        ' only after Value is set.
+                        ' The range is widened back to the stored minimum and the latest allowed
+                        ' date before assigning Value. Assigning a date outside the current MinDate
+                        ' to MaxDate throws, and the new range may lie outside the old one.
+                        ' Narrowing comes only after Value is set.
                         DateBegin.MinDate = CDate(DateBegin.Tag)
                         DateBegin.MaxDate = DateTimePicker.MaximumDateTime
                         DateEnd.MinDate = CDate(DateEnd.Tag)

@@ -53,8 +53,8 @@
 '   (frmMain should open frmPassword), 12 first login of this call since server start, 0 other logins.
 '   After a good login: LoginResult, ClientInfo2Client (State 32 SWL_Passive) to all,
 '   ChangeMaximalPossibleState, RxDataTele.
-' - Login &H05 (sent by frmTransceiver.UsersAndMessages): `"1;UserCall;<state>;;<DelayMode>"`. State 32, or the
-'   user's MaxPossibleState when no other client holds OP/SWL_Active/SysAdmin; otherwise the server
+' - Login &H05 (sent by frmTransceiver.UsersAndMessages): `"1;UserCall;<state>;;<DelayMode>"`.
+'   State 32, or the user's MaxPossibleState when no other client holds OP/SWL_Active/SysAdmin; otherwise the server
 '   answers LoginResult &H2C "5" (OperatorIsRunning) and the state stays. Reply: ClientInfo2Client to all.
 ' - LogoutTrigger &H03 (empty): log out; State = Logout (2), UserCall "" -> ClientInfo2Client to all.
 ' - NewPwdRequest &H1E (empty): for the call of the client's last failed LoginRequest. User with mail:
