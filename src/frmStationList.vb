@@ -276,8 +276,9 @@ Friend Class frmStationList
             If iIDX <> oLVI.Index Then
                 Dim oLVIT As ListViewItem = LV_Station.Items(iIDX)
 
-                ' oLVI.Index is read after the removal, so the list view insert and
-                ' oStationList.Move get the same position and both orders stay aligned.
+                ' oLVI.Index is read after the removal and again after the insert, which moves the
+                ' target row down one. oStationList.Move counts its destination from 1, so both
+                ' orders stay aligned.
                 LV_Station.Items.RemoveAt(iIDX)
                 LV_Station.Items.Insert(oLVI.Index, oLVIT)
                 oStationList.Move(CInt(oSplit.GetStr(1)), oLVI.Index)
