@@ -431,9 +431,7 @@ Friend Class frmSetup_FKeys
                 ' Stoppt wiedergabe
                 oAudioOut.PlayStop()
                 ' Laufende Aufnahme schließen
-                If oAudioRecord.IsRecord Then
-                    oAudioRecord.Close()
-                End If
+                oAudioRecord.Close()
                 ' Alle Dateien löschen
                 ClearAllFilesInDir(TempDirInfo.FullName)
                 ' Zeichnet Buttons neu auf .. versch. Verzeichnisse 
@@ -552,9 +550,7 @@ Friend Class frmSetup_FKeys
         oKeyCW = Nothing
         oLanguage = Nothing
         ' Laufende Aufnahme schließen
-        If oAudioRecord.IsRecord Then
-            oAudioRecord.Close()
-        End If
+        oAudioRecord.Close()
         oAudioRecord = Nothing
     End Sub
 #End Region
