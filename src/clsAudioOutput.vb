@@ -744,19 +744,16 @@ Friend Class clsAudioOutput
         OutBufferNumberC = 0
         OutBufferUsedCountC = 0
         '**** Read-Thread initialisieren
-        If Not IsNothing(threadWaitNotifyPointsA) Then threadWaitNotifyPointsA.Abort()
         threadWaitNotifyPointsA = New Threading.Thread(AddressOf WaitNotifyPointsA)
         With threadWaitNotifyPointsA
             .IsBackground = True
             .Start()
         End With
-        If Not IsNothing(threadWaitNotifyPointsB) Then threadWaitNotifyPointsB.Abort()
         threadWaitNotifyPointsB = New Threading.Thread(AddressOf WaitNotifyPointsB)
         With threadWaitNotifyPointsB
             .IsBackground = True
             .Start()
         End With
-        If Not IsNothing(threadWaitNotifyPointsC) Then threadWaitNotifyPointsC.Abort()
         threadWaitNotifyPointsC = New Threading.Thread(AddressOf WaitNotifyPointsC)
         With threadWaitNotifyPointsC
             .IsBackground = True
