@@ -1,4 +1,6 @@
 Imports TrxClient.modDefinitions
+Imports System.Security.Cryptography
+Imports System.Text
 
 Public Class frmLogin
 
@@ -66,7 +68,8 @@ Public Class frmLogin
         If (oIniFile.GetInfoString("Application", "PasswordStore", sDummy) = True) Then
             CBox_Password.Checked = CBool(sDummy)
             If (CBox_Password.Checked = True) Then
-                oIniFile.GetInfoString("Application", "Password", TBox_Password.Text)
+                oIniFile.GetInfoString("Application", "Password", sDummy)
+                TBox_Password.Text = UnprotectPassword(sDummy)
             Else
                 TBox_Password.Text = ""
                 TBox_Password.Focus()
@@ -194,6 +197,25 @@ Public Class frmLogin
 #Region "Switch Password Store "
     ''' -------------------------------------------------------------------------------------------
     ''' <summary>
+    ''' The stored password is encrypted for the user logged in to the computer, so that the
+    ''' settings file does not show it. A value that does not decrypt, as one stored in clear
+    ''' before, is read as it stands.
+    ''' </summary>
+    ''' -------------------------------------------------------------------------------------------
+    Friend Shared Function ProtectPassword(ByVal Password As String) As String
+        Return Convert.ToBase64String(ProtectedData.Protect(Encoding.UTF8.GetBytes(Password), Nothing, DataProtectionScope.CurrentUser))
+    End Function
+
+    Friend Shared Function UnprotectPassword(ByVal Stored As String) As String
+        Try
+            Return Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(Stored), Nothing, DataProtectionScope.CurrentUser))
+        Catch
+            Return Stored
+        End Try
+    End Function
+
+    ''' -------------------------------------------------------------------------------------------
+    ''' <summary>
     ''' Change the mode for storing the password and update the Ini file
     ''' </summary>
     ''' <param name="sender"></param>
@@ -206,7 +228,7 @@ Public Class frmLogin
             oIniFile.SetInfoString("Application", "PasswordStore", CInt(CBox_Password.Checked).ToString())
 
             If (CBox_Password.Checked = True) Then
-                oIniFile.SetInfoString("Application", "Password", TBox_Password.Text)
+                oIniFile.SetInfoString("Application", "Password", ProtectPassword(TBox_Password.Text))
             Else
                 oIniFile.RemoveInfoString("Application", "Password")
                 TBox_Password.Text = ""
@@ -236,7 +258,7 @@ Public Class frmLogin
     Private Sub TBox_Password_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TBox_Password.TextChanged
         If (InitFlag = False) Then
             If (CBox_Password.Checked = True) Then
-                oIniFile.SetInfoString("Application", "Password", TBox_Password.Text)
+                oIniFile.SetInfoString("Application", "Password", ProtectPassword(TBox_Password.Text))
             End If
         End If
     End Sub

@@ -118,7 +118,7 @@ Public Class frmPassword
 
                     If oIniFile.GetInfoString("Application", "PasswordStore", Answer) Then
                         If CType(Answer, Boolean) Then
-                            oIniFile.SetInfoString("Application", "Password", TBox_NewPwd.Text)
+                            oIniFile.SetInfoString("Application", "Password", frmLogin.ProtectPassword(TBox_NewPwd.Text))
                         End If
                     End If
 

@@ -52,9 +52,10 @@ Public Class ServerTests
                    Assert.False(Main.Logout_Item.Enabled)
                End Sub)
 
-            ' As the user goes on: OK takes the message away, then the right password.
+            ' As the user goes on: OK takes the message away, then the right password, saved.
             Ui(Sub()
                    Login.Btn_OK.PerformClick()
+                   Login.CBox_Password.Checked = True
                    Login.TBox_Password.Text = "1234"
                    Login.Btn_OK.PerformClick()
                End Sub)
@@ -65,6 +66,19 @@ Public Class ServerTests
                    Assert.Equal(clsClientInfo.eClientState.OP, Main.oClientInfo.MyMaxState)
                    Assert.True(Main.Logout_Item.Enabled)
                End Sub)
+
+            ' The saved password is not in the settings in clear; the next login window shows it.
+            Dim Stored As String = String.Empty
+            Ui(Sub() Main.oIniFile.GetInfoString("Application", "Password", Stored))
+            Assert.NotEqual("1234", Stored)
+            Assert.Equal("1234", Ui(Function()
+                                       Dim Again As New frmLogin
+                                       Again.Show()
+                                       Dim Shown As String = Again.TBox_Password.Text
+                                       Again.CBox_Password.Checked = False
+                                       Again.Close()
+                                       Return Shown
+                                   End Function))
         Finally
             Ui(Sub() If Not Login.IsDisposed Then Login.Close())
         End Try
