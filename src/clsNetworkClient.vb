@@ -67,6 +67,7 @@ Friend Class clsNetworkClient
     Private Delegate Sub myReceiveUdpDataDelegate(ByVal Data() As Byte)
     Private Delegate Sub myResponseTimeDelegate(ByVal Time As Integer)
     Private Delegate Sub myUdpAvilable()
+    Private Delegate Sub myTickDelegate()
 
     '#########################################
     '#### Funktionen für Initialisierung ####
@@ -375,7 +376,14 @@ Friend Class clsNetworkClient
                             End SyncLock
 
                             If lcDisableUDP = False Then
-                                RaiseEvent Tick()
+                                If lcObjCaller IsNot Nothing Then
+                                    Try
+                                        lcObjCaller.Invoke(New myTickDelegate(AddressOf EventTick))
+                                    Catch
+                                    End Try
+                                Else
+                                    RaiseEvent Tick()
+                                End If
                             End If
                         End If
                         Thread.Sleep(100)
@@ -555,6 +563,10 @@ Friend Class clsNetworkClient
 
     Private Sub EventUdpAvilable()
         RaiseEvent evUdpAvialable()
+    End Sub
+
+    Private Sub EventTick()
+        RaiseEvent Tick()
     End Sub
 
     Private Sub oTeleCodec_Data(ByVal ID As Integer, ByVal Command As Byte, ByVal Data As String)

@@ -29,6 +29,14 @@ Public Class ServerTests
     <Fact>
     Public Sub Login_WrongPassword_IsRefused_RightPassword_LogsIn()
         Connect()
+        ' The keep-alive's tick reaches frmMain on its own thread, as the other events do.
+        Dim UiThreadID As Integer = Ui(Function() Threading.Thread.CurrentThread.ManagedThreadId)
+        Dim TickThreadID As Integer = 0
+        Dim OnTick As clsNetworkClient.TickEventHandler = Sub() TickThreadID = Threading.Thread.CurrentThread.ManagedThreadId
+        Ui(Sub() AddHandler Main.oNetworkClient.Tick, OnTick)
+        Assert.True(WaitFor(Function() TickThreadID <> 0, 3000), "no keep-alive tick")
+        Ui(Sub() RemoveHandler Main.oNetworkClient.Tick, OnTick)
+        Assert.Equal(UiThreadID, TickThreadID)
         ' From logged out: a user already logged in logs out first, as with the menu.
         If Ui(Function() Main.Logout_Item.Enabled) Then
             Ui(Sub() Main.Logout_Item.PerformClick())
