@@ -111,7 +111,7 @@ Friend Class clsStationList
                             Dim OpenBracket As Integer = IPAddressDataStr.IndexOf("[")
                             Dim ClosedBracket As Integer = IPAddressDataStr.IndexOf("]")
                             StationSection.IP.Address = Trim(IPAddressDataStr.Substring(OpenBracket + 1, ClosedBracket - OpenBracket - 1))
-                            Dim Str As String = Trim(IPAddressDataStr.Substring(IPAddressDataStr.IndexOf(":") + 1))
+                            Dim Str As String = Trim(IPAddressDataStr.Substring(IPAddressDataStr.IndexOf(":", ClosedBracket) + 1))
                             'Prüfen ob es sich um eine Zahl handelt
                             If IsNumeric(Str) = True Then
                                 StationSection.IP.Port = CUInt(Str)

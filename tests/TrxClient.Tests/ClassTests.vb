@@ -118,6 +118,12 @@ Public Class StationListTests
             Assert.Equal("Contest", List.GetStationData(Station.ID).LogBook)
             Assert.Equal(modDefinitions.NetPortPool(1), List.GetStationData(Station.ID).IP.Port)
             Assert.Equal("Contest", New clsStationList(Ini).GetStationData(Station.ID).LogBook)
+
+            ' An IPv6 station keeps its port in the settings read at the next start.
+            Station.IP.Address = "::1"
+            Station.IP.Type = clsNetworkClient.enIpType.IPv6
+            List.SetStation(Station)
+            Assert.Equal(modDefinitions.NetPortPool(1), New clsStationList(Ini).GetStationData(Station.ID).IP.Port)
         Finally
             File.Delete(Ini.FileName)
         End Try
