@@ -120,7 +120,18 @@ Public Class frmListQSO
             Dim fPath As String = WaveFilePath & IO.Path.DirectorySeparatorChar & e.Label & ".wav"
             ' If the new name equals the current path, nothing is moved.
             If LV_AudioFiles.FocusedItem.Name = fPath Then Exit Sub
-            IO.File.Move(LV_AudioFiles.FocusedItem.Name, fPath)
+            ' A name that is no plain file name, or that another file in the folder has, is
+            ' refused: the item keeps its old name.
+            If e.Label.IndexOfAny(IO.Path.GetInvalidFileNameChars) >= 0 Then
+                e.CancelEdit = True
+                Exit Sub
+            End If
+            Try
+                IO.File.Move(LV_AudioFiles.FocusedItem.Name, fPath)
+            Catch
+                e.CancelEdit = True
+                Exit Sub
+            End Try
             ' The key must follow the move, or the watcher's delete event would no longer find
             ' this item.
             LV_AudioFiles.FocusedItem.Name = fPath 'neuer Dateiname als Key entspricht Volle Dateiname

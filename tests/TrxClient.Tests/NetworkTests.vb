@@ -179,7 +179,8 @@ Public Class NetworkTests
     <Fact>
     Public Sub RecordedQso_HoldsReceivedAudio()
         OwnRecord()
-        Dim FileName As String = Path.Combine(Path.GetTempPath, "TrxRecord_" & Guid.NewGuid.ToString("N") & ".wav")
+        Dim Folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath, "TrxRecord_" & Guid.NewGuid.ToString("N"))).FullName
+        Dim FileName As String = Path.Combine(Folder, "QSO.wav")
         Dim Blocks As New List(Of Byte())
         For n As Integer = 1 To 3
             Blocks.Add(Sine(3000 * n))
@@ -201,12 +202,27 @@ Public Class NetworkTests
             Assert.Equal(44 + Expected.Length, Wav.Length)
             Assert.Equal(Expected.Length, BitConverter.ToInt32(Wav, 40))
             Assert.Equal(Expected, Wav.Skip(44).ToArray)
+
+            ' In the recording list, renaming a copy to the recording's name is refused.
+            Dim Copy As String = Path.Combine(Folder, "Copy.wav")
+            File.Copy(FileName, Copy)
+            Ui(Sub()
+                   Dim List As New frmListQSO With {.WaveFilePath = Folder}
+                   List.Show()
+                   Dim Item As ListViewItem = List.LV_AudioFiles.Items(Copy)
+                   Item.Focused = True
+                   Dim Edit As New LabelEditEventArgs(Item.Index, "QSO")
+                   GetType(ListView).GetMethod("OnAfterLabelEdit", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(List.LV_AudioFiles, {Edit})
+                   List.Close()
+                   Assert.True(Edit.CancelEdit)
+               End Sub)
+            Assert.True(File.Exists(Copy))
         Finally
             Ui(Sub()
                    Main.oKeyCW.Enable = False
                    Main.oAudioRecord.Close()
                End Sub)
-            File.Delete(FileName)
+            Directory.Delete(Folder, True)
         End Try
     End Sub
 
